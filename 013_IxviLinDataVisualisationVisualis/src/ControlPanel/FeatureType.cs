@@ -1,0 +1,13 @@
+namespace IxviLin.DataVisualisation.Visualisation3dUC.ControlPanel
+{
+    /// <summary>
+    /// Kinds of supplementary display options. Settings store them by name.
+    /// </summary>
+    public enum FeatureType
+    {
+        Layers,
+        Labels,
+        ColorOverlay,
+        LayerAndLabel
+    }
+}
