@@ -68,7 +68,7 @@ namespace IxviLin.Common.Core
 
                     // Boundary condition tables prefix their relative short names with the
                     // increment sign, replacing the first character.
-                    if (relative.TableName.EndsWith(TableName.BoundaryConditions.ToCapitalizedString()))
+                    if (relative.TableName.EndsWith(TableName.Condi.ToCapitalizedString()))
                     {
                         _switchableColumns[0].RelativeShortName = char.ConvertFromUtf32(8710) +
                                                                   _switchableColumns[0].RelativeShortName.Substring(1);

@@ -31,6 +31,12 @@ namespace IxviLin.Utils.ReduceDataPoints {
       }
 
       var lastPointToKeep = points.Length / 2 - 1;//The last point to keep
+      // A closed polyline ends where it starts: the line from the first to the last point has no
+      // length there, so the reduction runs up to the last point that differs from the first.
+      while (lastPointToKeep > 0 && points[0, 0] == points[lastPointToKeep, 0] && points[0, 1] == points[lastPointToKeep, 1])
+      {
+        lastPointToKeep--;
+      }
 
       // The tolerance is squared so that it can be compared with a squared distance, which avoids
       // a square root. The first and last points are never cleared.

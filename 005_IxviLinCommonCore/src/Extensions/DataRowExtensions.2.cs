@@ -7,7 +7,7 @@ namespace IxviLin.Common.Core.Extensions
     /// <summary>
     /// Class for operation with <see cref="DataRow"/>
     /// </summary>
-    public static class DataRowExtensions
+    public static partial class DataRowExtensions
     {
         /// <summary>
         /// Gets the int value of the datar row.

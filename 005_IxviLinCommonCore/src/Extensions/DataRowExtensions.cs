@@ -5,7 +5,7 @@ using IxviLin.Common.Core.Entities;
 
 namespace IxviLin.Common.Core.Extensions
 {
-    public static class DataRowExtensions
+    public static partial class DataRowExtensions
     {
         /// <summary>
         /// Reads columns "X", "Y" and "Z"; each must be present and not DBNull, and non-double
@@ -72,12 +72,6 @@ namespace IxviLin.Common.Core.Extensions
         {
             var name = row.Table.Columns[position].ColumnName;
             return row.GetDoubleOrNull(name);
-        }
-
-        public static int GetInt(this DataRow row, string name)
-        {
-            row.ThrowOnEmptyValue(name);
-            return row[name].GetInt();
         }
 
         /// <summary>
