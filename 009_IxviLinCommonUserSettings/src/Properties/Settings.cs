@@ -203,5 +203,13 @@ namespace IxviLin.Common.UserSettings.Properties
             get { return (int)this["OpenGLRenderer"]; }
             set { this["OpenGLRenderer"] = value; }
         }
+
+        [global::System.Configuration.UserScopedSettingAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("https://www.pipeline-app.example/support/current-version/")]
+        public string VersionCheckUrl
+        {
+            get { return (string)this["VersionCheckUrl"]; }
+            set { this["VersionCheckUrl"] = value; }
+        }
     }
 }

@@ -224,7 +224,7 @@ namespace IxviLin.Common.Utils.VersionCheck
       // Create an HttpClient instance.
       var client = new HttpClient();
       string result;
-      Task<string> getStringTask = client.GetStringAsync("https://www.pipeline-app.example/support/current-version/");
+      Task<string> getStringTask = client.GetStringAsync(IxviLin.Common.UserSettings.GlobalSettings.Instance.VersionCheckUrl);
       try
       {
         result = await getStringTask;
