@@ -1,11 +1,19 @@
 Public Class DataManagerSoilModel
     Inherits IxviLin.Wizards.DataLayer.DataLayer
 
-    Protected coDataSet As SoilModelDataSet
+    ''' <summary>
+    ''' Opens the soil model data of the project: the x0_ tables are loaded into the base
+    ''' DataLayer's data set as a SoilModelDataSet, and the table adapters save to this project.
+    ''' </summary>
+    Public Sub New(connectionString As String)
+        MyBase.New(connectionString, New SoilModelDataSet)
+        SoilModelDataSetTableAdapters.SoilModelTableAdapter.ConnectionString = connectionString
+        LoadData()
+    End Sub
 
-    Public ReadOnly Property DataSet() As SoilModelDataSet
+    Public Shadows ReadOnly Property DataSet() As SoilModelDataSet
         Get
-            Return coDataSet
+            Return CType(coDataSet, SoilModelDataSet)
         End Get
     End Property
 
