@@ -387,7 +387,7 @@ Public Class DefDefin
                             If point.PipePoint.IsVertical Or point(table) = 0 Then
                                 ' ' Don't sig fig a real 0
                                 SetData(resultRow, "NB", ident, 0)
-                            ElseIf point.SoilNB = EnumSoilNB.Norm Then
+                            ElseIf point.SoilNB = EnumSoilNB.Neutral Then
                                 SetData(resultRow, "NB", ident, SigFig(point.CalcSoilNB / tabType, _sf_))
                             Else
                                 SetData(resultRow, "NB", ident, SigFig(point.CalcSoilRB / tabType, _sf_))

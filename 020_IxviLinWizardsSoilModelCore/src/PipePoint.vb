@@ -125,7 +125,7 @@ Public Class PipePoint
         Dim inputLocPlLogRow As DataRow
 
         Select Case soilPointType
-            Case EnumSoilPointType.LoadPointPipePoint, EnumSoilPointType.ResultPointPipePoint
+            Case EnumSoilPointType.AtPipePoint, EnumSoilPointType.ToPipePoint
 
 
                 inputLocPlLogRow = pipePointRow.GetParentRow("x0_InputProperties_x0_PleInput1")

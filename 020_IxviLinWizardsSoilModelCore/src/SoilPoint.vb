@@ -43,7 +43,7 @@ Public Class SoilPoint
         ' columns of this soil-point row.
         Dim pointRow As DataRow = soilPointRow.GetParentRow("x0_PleInput_x0_SoilPoints")
         Select Case soilPointType
-            Case EnumSoilPointType.AtPipePoint1, EnumSoilPointType.AtPipePoint2
+            Case EnumSoilPointType.AtPipePoint, EnumSoilPointType.ToPipePoint
                 profileRow = soilPointRow.GetParentRow("x0_Profile_x0_SoilPoints1")
                 _soilNB = soilPointRow("soilnb1")
                 _installationMethod = soilPointRow("install_method1")
@@ -403,7 +403,7 @@ Public Class SoilPoint
                     ' The KLS <> 0 check guards the division KLT/KLS in the trench formula below.
                     If _pipePoint.GLevel > _pipePoint.ZTop AndAlso CalcSoilKLS <> 0D Then
                         Select Case InstallationMethod
-                            Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchLoose
+                            Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchUnCompressed
                                 Dim soilNB As Double = CalcSoilNB
                                 Dim reducedRVT As Double = 0D
                                 If UseReducedRVT Then
@@ -427,7 +427,7 @@ Public Class SoilPoint
                                 End If
                             ' Drilled installations take only the soil load, with no extra bearing
                             ' term.
-                            Case EnumInstallationMethod.HDD, EnumInstallationMethod.HDP
+                            Case EnumInstallationMethod.HDD, EnumInstallationMethod.Boring
                                 sv = CalcSoilNB
                         End Select
                     Else
@@ -787,7 +787,7 @@ Public Class SoilPoint
                     End If
                 Case NEN3650.Update2017, NEN3650.Update2020
                     Select Case InstallationMethod
-                        Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchLoose
+                        Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchUnCompressed
                             If heightSand.HasValue Then
                                 Dim pointerva3 As Double = GetErealForDepth(Math.Min(_pipePoint.GLevel, _pipePoint.ZCoordinate), _pipePoint.ZTop - _pipePoint.Diameter, _pipePoint.ZTop - _pipePoint.Diameter, EnumSoilType.Sand)
                                 ' Trench sand stiffness: 0.5·Ereal·RVS_sand/D. Ereal is taken at
@@ -811,7 +811,7 @@ Public Class SoilPoint
                         ' 1e-8, or after 100 passes. Every outer pass leaves through Exit Property
                         ' without calling SetSoilParam. A second store under the same key would
                         ' throw.
-                        Case EnumInstallationMethod.HDD, EnumInstallationMethod.HDP
+                        Case EnumInstallationMethod.HDD, EnumInstallationMethod.Boring
                             'iteration for factorKLS - finite difference method
                             If _iterationCounter = 0 Then
                                 ' The iteration is seeded with 0.02 only on the first pass. Later
@@ -869,7 +869,7 @@ Public Class SoilPoint
                 ' arrived with.
                 If HeightSoilGroundPipetop.HasValue AndAlso Not (HeightSoilGroundPipetop.Value <= 0) Then
                     Select Case InstallationMethod
-                        Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchLoose
+                        Case EnumInstallationMethod.TrenchCompressed, EnumInstallationMethod.TrenchUnCompressed
                             Dim heightSand As Double = _soilProfile.GetHeight(_pipePoint.GLevel, _pipePoint.ZTop, EnumSoilType.Sand)
                             Dim heightClay As Double = _soilProfile.GetHeight(_pipePoint.GLevel, _pipePoint.ZTop, EnumSoilType.Clay)
                             Dim pointerva As Double
@@ -920,7 +920,7 @@ Public Class SoilPoint
                         ' tracked in _iteratedkvT and seeded at 0.02. _iterationCounter is shared
                         ' with CalcSoilKLS. It is zero between computations only because each
                         ' converged branch resets it before storing.
-                        Case EnumInstallationMethod.HDD, EnumInstallationMethod.HDP
+                        Case EnumInstallationMethod.HDD, EnumInstallationMethod.Boring
                             If _iterationCounter = 0 Then
                                 _iteratedkvT = 0.02
                             End If
@@ -2691,7 +2691,7 @@ Public Class SoilPoint
         Set(ByVal sv As Double?)
             ' Reads the field, which holds the same installation method as the InstallationMethod
             ' property.
-            If _installationMethod = EnumInstallationMethod.TrenchCompressed OrElse _installationMethod = EnumInstallationMethod.TrenchLoose Then
+            If _installationMethod = EnumInstallationMethod.TrenchCompressed OrElse _installationMethod = EnumInstallationMethod.TrenchUnCompressed Then
                 sv = 0.6
             Else
                 sv = 1

@@ -18,6 +18,7 @@ Public Enum EnumSoilNB
 End Enum
 
 Public Enum EnumSoilType
+  NotDefined = 0
   Sand = 1
   Clay
   Peat
@@ -161,7 +162,7 @@ Public Class SoilProfile
           End If
         End If
 
-        If CBool(row("layerIsLocked")) Then _allCustomLayers = False
+        If CBool(row.GetParentRow("x0_Layer_x0_ProfileLayers")("layerIsLocked")) Then _allCustomLayers = False
 
         ' The top is the ground level or the previous bottom, never fixedTop. A gap or overlap
         ' from the table is closed this way.
