@@ -26,8 +26,6 @@ Partial Friend Class FormLocationsEditor
 
 #End Region
 
-	Private Property _locationContextMenuStrip As ContextMenuStrip
-
 #Region "Profile Editor Tab"
 
 #Region "Methods"

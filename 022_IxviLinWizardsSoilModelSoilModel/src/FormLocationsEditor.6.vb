@@ -3,6 +3,7 @@ Imports IxviLin.Common.UI
 Imports IxviLin.Wizards.Core
 Imports IxviLin.Wizards.SoilModel.DataLayer
 Imports IxviLin.Wizards.SoilModel.Eyeshot
+Imports SoilConfiguration = IxviLin.Wizards.SoilModel.SoilModel.SoilSection.SoilConfiguration
 
 Partial Friend Class FormLocationsEditor
     Inherits System.Windows.Forms.Form

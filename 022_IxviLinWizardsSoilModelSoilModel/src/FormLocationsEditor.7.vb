@@ -329,10 +329,6 @@ Partial Friend Class FormLocationsEditor
         End Get
     End Property
 
-    Private Sub ctr_PipeConfig_SelectionChanged(sender As Object, e As devDept.Eyeshot.Environment.SelectionChangedEventArgs) Handles ctr_PipeConfig.SelectionChanged
-
-    End Sub
-
 #Region "Nested type(s)"
     Private Enum ContextMenuSection
         EmptyIdent = 0
@@ -344,16 +340,5 @@ Partial Friend Class FormLocationsEditor
         SectionProperties = 6
     End Enum
 
-    ''' <summary>
-    ''' These values are not those of SoilSection.SoilConfiguration, which the sections use. For
-    ''' example, InnerSIS is 4 here and 9 there, so values must not be cast between them.
-    ''' </summary>
-    Friend Enum SoilConfiguration
-        Zaxis = 0
-        Glevel = 1
-        Wlevel = 2
-        Diameter = 3
-        InnerSIS = 4
-    End Enum
 #End Region '"Nested type(s)"
 End Class

@@ -1,0 +1,79 @@
+Imports IxviLin.Wizards.Core
+Imports IxviLin.Wizards.SoilModel.DataLayer
+Imports IxviLin.Wizards.SoilModel.DataLayer.SoilModelDataSetTableAdapters
+
+''' <summary>
+''' Page 3, Locations: lists the idents with the profiles assigned to them and opens the
+''' FormLocationsEditor on them; OK there saves x0_SoilPoints, Cancel leaves them.
+''' </summary>
+Public Class SoilPointsPage
+    Inherits WizardPage
+
+    Friend WithEvents lstLocations As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
+    Friend WithEvents btnEditLocations As New Button With {.Text = "Edit locations...", .Dock = DockStyle.Bottom, .Height = 30}
+
+    Public Sub New()
+        MyBase.New()
+        PageName = "Locations"
+        PageInformation = "Assign the soil profiles to the idents of the pipeline."
+        HelpTopic = "ProfileLocationEditor"
+        Controls.Add(lstLocations)
+        Controls.Add(btnEditLocations)
+    End Sub
+
+    Protected Overrides Sub ActivatePage(ByRef wizardForm As WizardForm, ByRef dataManager As IxviLin.Wizards.DataLayer.DataLayer)
+        MyBase.ActivatePage(wizardForm, dataManager)
+        _tableName = "x0_SoilPoints"
+        For Each table As String In {"x0_PleInput", "x0_InputProperties", "x0_Profile", "x0_ProfileLayers", "x0_Layer"}
+            _dataManager.LoadMeData(table)
+        Next
+        _dataManager.LoadMeDataFreestyle(_tableName, "SELECT [x0_SoilPoints].* FROM [x0_SoilPoints] LEFT JOIN [x0_PleInput] ON [x0_PleInput].Input_id = [x0_SoilPoints].ident_id ORDER BY ID_number ASC")
+        BuildList()
+    End Sub
+
+    ''' <summary>
+    ''' The profile rows assigned at each ident, keyed by the ident's name.
+    ''' </summary>
+    Private Function GetProfileCollection() As Collection
+        Dim profiles As New Collection
+        For Each soilPointRow As DataRow In _dataManager.GetMeData(_tableName).Rows
+            Dim identRow As DataRow = soilPointRow.GetParentRow("x0_PleInput_x0_SoilPoints")
+            If IsNothing(identRow) Then Continue For
+            Dim profileRows As New List(Of DataRow)
+            For Each relation As String In {"x0_Profile_x0_SoilPoints1", "x0_Profile_x0_SoilPoints2"}
+                Dim profileRow As DataRow = soilPointRow.GetParentRow(relation)
+                If Not IsNothing(profileRow) Then profileRows.Add(profileRow)
+            Next
+            If profileRows.Count > 0 AndAlso Not profiles.Contains(identRow("ID_string").ToString) Then profiles.Add(profileRows, identRow("ID_string").ToString)
+        Next
+        Return profiles
+    End Function
+
+    Private Sub BuildList()
+        lstLocations.Items.Clear()
+        For Each soilPointRow As DataRow In _dataManager.GetMeData(_tableName).Rows
+            Dim identRow As DataRow = soilPointRow.GetParentRow("x0_PleInput_x0_SoilPoints")
+            If IsNothing(identRow) Then Continue For
+            Dim names As New List(Of String)
+            For Each relation As String In {"x0_Profile_x0_SoilPoints1", "x0_Profile_x0_SoilPoints2"}
+                Dim profileRow As DataRow = soilPointRow.GetParentRow(relation)
+                If Not IsNothing(profileRow) Then names.Add(profileRow("profile_name").ToString)
+            Next
+            lstLocations.Items.Add(identRow("ID_string").ToString & ": " & If(names.Count = 0, "-", String.Join(" / ", names)))
+        Next
+    End Sub
+
+    Private Sub btnEditLocations_Click(sender As Object, e As EventArgs) Handles btnEditLocations.Click
+        Dim wizard As SoilModelWizard = CType(_wizardForm.WizardCommunicator, SoilModelWizard)
+        Dim inputTables As Dictionary(Of String, DataTable) = wizard.Tables(SoilModelWizard.TableCategories.InputTables)
+        Using editor As New FormLocationsEditor(_wizardForm, inputTables, GetProfileCollection(), wizard.UnitsLength, IsReadOnly)
+            If editor.ShowDialog(Me) = DialogResult.OK AndAlso Not IsReadOnly Then
+                Call New x0_SoilPointsTableAdapter().Update(CType(_dataManager.GetMeData(_tableName), SoilModelDataSet.x0_SoilPointsDataTable))
+            Else
+                _dataManager.GetMeData(_tableName).RejectChanges()
+            End If
+        End Using
+        BuildList()
+    End Sub
+
+End Class
