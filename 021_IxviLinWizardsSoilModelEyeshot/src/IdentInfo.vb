@@ -71,8 +71,8 @@ Imports IxviLin.Wizards.SoilModel.Core
         _ident = identName
         _jointIdents = jointIdents
 
-        ' NodeNumber comes from the base constructor, so it depends on useEndPoint.
-        _verticalIndicator = PipePoint.IsVerticalNode(NodeNumber, firstNodeRow.Table, elementRow.Table, continuedBendAssignment)
+        ' IsVerticalNode takes the 1-based row position of the node the ident sits on.
+        _verticalIndicator = PipePoint.IsVerticalNode(firstNodeRow.Table.Rows.IndexOf(If(useEndPoint, secondNodeRow, firstNodeRow)) + 1, firstNodeRow.Table, elementRow.Table, continuedBendAssignment)
         _innerPipeSISEndIndicator = innerPipeSISEndIndicator
 
     End Sub

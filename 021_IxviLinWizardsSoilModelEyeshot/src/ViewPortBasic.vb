@@ -131,7 +131,7 @@ Public Class ViewportBasic
         ' Skips the shortcuts when the base handler already consumed the key.
         If Not e.Handled Then
             ' Shortcut keys will work only if not in Zoom Window mode.
-            If 1 = (AllowedActions And AllowedActions.RotateBeZoomPan) Then
+            If 1 = (AllowedActions And AllowedActions.MoveAround) Then
 
                 Dim handled As Boolean = True
                 Select Case e.KeyCode
@@ -175,7 +175,7 @@ Public Class ViewportBasic
         MyBase.OnMouseDown(e)
 
         'When changing the ActionMode and the current mouse pointer is inside the 3D viewport area, the LostFocus and GotFocus events are not fired, therefore we need to manually set the correct mouse pointer
-        If Not 1 = (AllowedActions And AllowedActions.RotateBeZoomPan) Then 'not rotate/zoom/pan allowed
+        If Not 1 = (AllowedActions And AllowedActions.MoveAround) Then 'not rotate/zoom/pan allowed
             ' Only selection and zoom modes are reset; any other mode is left as it is.
             If ActionMode = actionType.Select OrElse ActionMode = actionType.SelectBox OrElse ActionMode = actionType.SelectPolygon OrElse ActionMode = actionType.Zoom Then
                 ActionMode = actionType.None 'and not rotate
@@ -186,7 +186,7 @@ Public Class ViewportBasic
 
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
         ' zooming of mouse wheel is on rotate only
-        If 1 = (AllowedActions And AllowedActions.RotateBeZoomPan) Then
+        If 1 = (AllowedActions And AllowedActions.MoveAround) Then
             ' Without rotate/zoom/pan the wheel event is dropped entirely.
             MyBase.OnMouseWheel(e)
         End If

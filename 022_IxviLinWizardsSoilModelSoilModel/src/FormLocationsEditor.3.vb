@@ -88,7 +88,7 @@ Partial Friend Class FormLocationsEditor
         Dim pipelineEntities As ViewportEntities = _pipeline.GetEntirePipeline(False)
         With ctr_PipeConfig
             ' Drawing and defining the node pages both happen between DrawingBegin and DrawingEnd.
-            .DrawingBegin(AllowedActions.SelectAndZoom, Nothing)
+            .DrawingBegin(AllowedActions.MoveAround Or AllowedActions.Click, Nothing)
             .Draw(pipelineEntities)
             _pipelineProfileDriver.DefineAllNodePages()
             .ActionMode = actionType.RubberBandZoom
@@ -232,7 +232,7 @@ Partial Friend Class FormLocationsEditor
                 _pipelineProfileDriver.IdentPagesVisible = True
                 AddHandler toolLayerButtonIdentPages.ToolClick, AddressOf Me.OnToolLayerIdentPagesClicked
             End With
-            Dim toolLayerButtonVerticals As New Infragistics.Win.UltraWinToolbars.StateButtonTool("Layer_" & PlePipeline.Layer.Vertical)
+            Dim toolLayerButtonVerticals As New Infragistics.Win.UltraWinToolbars.StateButtonTool("Layer_" & PlePipeline.Layer.VerticalElements)
             With toolLayerButtonVerticals
                 .SharedProps.Caption = "Color/uncolor vertical elements"
                 .SharedProps.AppearancesSmall.Appearance.Image = My.Resources.verticalPipelinePH

@@ -44,7 +44,7 @@ Public Class SoilAdvancedNENOptions2
             ' null means no separate value. These assignments mark the rows as modified, so the
             ' next SaveTable writes the defaults too.
             If IsDBNull(row.Item("soilnb1")) Then row.Item("soilnb1") = EnumSoilNB.Neutral
-            If IsDBNull(row.Item("install_method1")) Then row.Item("install_method1") = EnumInstallationMethod.[Default]
+            If IsDBNull(row.Item("install_method1")) Then row.Item("install_method1") = EnumInstallationMethod.TrenchUnCompressed
             If IsDBNull(row.Item("deformation_speed1")) Then row.Item("deformation_speed1") = EnumDeformationSpeed.Slow
         Next
 
@@ -82,7 +82,7 @@ Public Class SoilAdvancedNENOptions2
         End With
 
         'Set the page to selection mode since this should be the default mode.
-        PageMode = IxviLin.Wizards.Core.WizardPageMode.Selection
+        PageMode = IxviLin.Wizards.Core.WizardPageMode.ShowNonItem
 
         'Set Gui parameters and events
         SetGuiParametersForControls(Controls, Nothing)
@@ -119,15 +119,15 @@ Public Class SoilAdvancedNENOptions2
     Protected Overrides Function DoActionsForPage(ByVal pageMode As IxviLin.Wizards.Core.WizardPageMode) As Boolean
         ' Read-only pages map the editable modes to Disabled, so DisableFields below keeps both
         ' option sets locked.
-        If IsReadOnly AndAlso (pageMode = IxviLin.Wizards.Core.WizardPageMode.ItemSaved _
-                            Or pageMode = IxviLin.Wizards.Core.WizardPageMode.ItemSelected) Then
+        If IsReadOnly AndAlso (pageMode = IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem _
+                            Or pageMode = IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem) Then
             'If read-only then do NOT change the page mode to 'saved' because changes can not be saved
-            pageMode = IxviLin.Wizards.Core.WizardPageMode.Disabled
+            pageMode = IxviLin.Wizards.Core.WizardPageMode.ReadOnlyMode
         End If
 
         'Set gui elements depending on new page mode
         Select Case pageMode
-            Case IxviLin.Wizards.Core.WizardPageMode.ItemSaved, IxviLin.Wizards.Core.WizardPageMode.ItemSelected
+            Case IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem, IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem
                 DisableFields(boolLocked:=False)
             Case Else
                 DisableFields(boolLocked:=True)
@@ -284,7 +284,7 @@ Public Class SoilAdvancedNENOptions2
             'Clear fields
             ClearFields()
             'No nodes selected, so clear fields
-            PageMode = IxviLin.Wizards.Core.WizardPageMode.Selection
+            PageMode = IxviLin.Wizards.Core.WizardPageMode.ShowNonItem
         End If
         ' Always set focus, everywhere
         trList.Focus()
@@ -295,7 +295,7 @@ Public Class SoilAdvancedNENOptions2
         Dim itemRow As DataRow = GetSelectedNodeRow
         'Fill grid
         WriteFields(itemRow)
-        PageMode = IxviLin.Wizards.Core.WizardPageMode.ItemSelected
+        PageMode = IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem
     End Sub
 
     ''' <summary>
@@ -399,7 +399,7 @@ Public Class SoilAdvancedNENOptions2
             .EndUpdate()
         End With
 
-        PageMode = IxviLin.Wizards.Core.WizardPageMode.ItemSelected
+        PageMode = IxviLin.Wizards.Core.WizardPageMode.ShowEditableItem
 
     End Sub
 
@@ -782,12 +782,12 @@ Public Class SoilAdvancedNENOptions2
                 UltraLabel2.Text = Nothing
                 UltraPictureBox5.Image = Nothing
             Case 1
-                optAdvanced1.Items.Add(EnumInstallationMethod.[Default], "Trench uncompr. fill (default)")
-                optAdvanced1.Items.Add(EnumInstallationMethod.Compressed, "Trench compr. fill")
+                optAdvanced1.Items.Add(EnumInstallationMethod.TrenchUnCompressed, "Trench uncompr. fill (default)")
+                optAdvanced1.Items.Add(EnumInstallationMethod.TrenchCompressed, "Trench compr. fill")
                 optAdvanced1.Items.Add(EnumInstallationMethod.Boring, "Boring")
                 optAdvanced1.Items.Add(EnumInstallationMethod.HDD, "HDD")
-                optAdvanced2.Items.Add(EnumInstallationMethod.[Default], "Trench uncompr. fill (default)")
-                optAdvanced2.Items.Add(EnumInstallationMethod.Compressed, "Trench compr. fill")
+                optAdvanced2.Items.Add(EnumInstallationMethod.TrenchUnCompressed, "Trench uncompr. fill (default)")
+                optAdvanced2.Items.Add(EnumInstallationMethod.TrenchCompressed, "Trench compr. fill")
                 optAdvanced2.Items.Add(EnumInstallationMethod.Boring, "Boring")
                 optAdvanced2.Items.Add(EnumInstallationMethod.HDD, "HDD")
                 UltraLabel5.Text = "Trench uncompr. fill"

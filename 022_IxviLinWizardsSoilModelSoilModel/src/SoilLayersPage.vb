@@ -92,16 +92,16 @@ Public Class SoilLayersPage
             ' A folder shows empty fields but still counts as a selection.
             If Not TypeOf selNode Is SoilTypeNode Then
                 ClearFields()
-                PageMode = WizardPageMode.Selected
+                PageMode = WizardPageMode.ShowEditableItem
             Else
                 Dim typeNode As SoilTypeNode = selNode
                 selRow = GetSelectedNodeRow()
                 If Not IsNothing(selRow) Then
                     WriteFields(selRow)
                     If typeNode.IsLocked Then
-                        PageMode = WizardPageMode.Locked
+                        PageMode = WizardPageMode.ShowLockedItem
                     Else
-                        PageMode = WizardPageMode.Selected
+                        PageMode = WizardPageMode.ShowEditableItem
                     End If
                 End If
             End If
@@ -974,7 +974,7 @@ Public Class SoilLayersPage
             Handles cmbSoilType.ValueChanged
         ' Only reacts in New or Selected mode, so values loaded into a locked item do not change
         ' the required fields.
-        If (PageMode = WizardPageMode.New OrElse PageMode = WizardPageMode.Selected) Then
+        If (PageMode = WizardPageMode.EditItem OrElse PageMode = WizardPageMode.ShowEditableItem) Then
             If cmbSoilType.SelectedIndex + 1 = 1 Then
                 RequiredFields.SetIsRequired(cmbSoilSubtype, True)
                 cmbSoilSubtype.Visible = True

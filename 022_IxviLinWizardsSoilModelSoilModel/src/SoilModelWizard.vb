@@ -310,30 +310,32 @@ Public Class SoilModelWizard
             Throw New HandledException(exc.Message)
         Finally
             '----------------------------------------------------------------------
-            For Each wizardPage1 As WizardPage In wizards.WizardPages
-                If Not IsNothing(wizardPage1) Then
-                    wizardPage1.Dispose()
-                End If
-                wizardPage1 = Nothing
-            Next
+            If Not IsNothing(wizards) Then
+                For Each wizardPage1 As WizardPage In wizards.WizardPages
+                    If Not IsNothing(wizardPage1) Then
+                        wizardPage1.Dispose()
+                    End If
+                    wizardPage1 = Nothing
+                Next
+            End If
             wizards = Nothing
             ' A full garbage collection runs after the pages are disposed.
             Call IxviLin.Common.Core.Utils.GcHelper.PerformFullGc()
         End Try
         ' OK means finished without warnings and Yes means finished with warnings. Any other
-        ' dialog result maps to Wcnc.
+        ' dialog result maps to Cancelled.
         If wizardDialogResult = DialogResult.OK Then
             ' Wizard finished without holdups
             '--------------------------------------------------------------------
             Me._hasWarnings = False
-            Return WizardResult.Ok
+            Return WizardResult.Success
         ElseIf wizardDialogResult = DialogResult.Yes Then 'Wizard finished with warnings
             '------------------------------------------------------------------------------
             Me._hasWarnings = True
-            Return WizardResult.OkWithWarnings
+            Return WizardResult.SuccessWithWarnings
         Else ' Wizard was cancelled, error or tables locked
             '-------------------------------------------------------------------------
-            Return WizardResult.Wcnc
+            Return WizardResult.Cancelled
         End If
     End Function  'Run wizard
 
@@ -617,7 +619,7 @@ Public Class SoilModelWizard
     ''' <summary>
     ''' Saves tables to X0_TableInfo table in case of successful completion
     ''' </summary>
-    Public Overrides Sub MemorizeTableStatus()
+    Public Overrides Sub MemorizeTableStates()
         ' Only input and result tables are recorded, and each category is committed by its own
         ' Update. If the second call fails, the first one stays saved.
         SaveUsedTableInfo(TableCategories.InputTables)

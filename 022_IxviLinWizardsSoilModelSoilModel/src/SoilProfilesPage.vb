@@ -82,10 +82,10 @@ Public Class SoilProfilesPage
         If Not MyBase.DoActionsForPage(mode) Then Return False
 
         ' A read-only page never stays in SelectSingle, so btnEdit stays hidden there.
-        If IsReadOnly And mode = WizardPageMode.SelectSingle Then mode = WizardPageMode.Edit
+        If IsReadOnly And mode = WizardPageMode.ShowEditableItem Then mode = WizardPageMode.ShowItem
 
         Select Case mode
-            Case WizardPageMode.SelectSingle
+            Case WizardPageMode.ShowEditableItem
                 btnEdit.Enabled = True
                 btnEdit.Visible = True
             Case Else
@@ -104,7 +104,7 @@ Public Class SoilProfilesPage
             _profileRow = profileRow
 
             WriteFields(profileRow)
-            PageMode = WizardPageMode.SelectSingle
+            PageMode = WizardPageMode.ShowEditableItem
 
         End If
 
@@ -113,7 +113,7 @@ Public Class SoilProfilesPage
     Protected Overrides Sub SelectItems()
 
         ClearFields()
-        PageMode = WizardPageMode.SelectMultiple
+        PageMode = WizardPageMode.ShowItems
 
     End Sub
 
@@ -538,7 +538,7 @@ Public Class SoilProfilesPage
             Dim profile As New Profile(itemRow, CType(_wizardForm.WizardCommunicator, SoilModelWizard).UnitsLength)
             ViewPortSoilProfile1.Invalidate()
             ViewPortSoilProfile1.ActionMode = devDept.Eyeshot.actionType.None
-            ViewPortSoilProfile1.DrawingBegin(AllowedActions.None, Nothing)
+            ViewPortSoilProfile1.DrawingBegin(AllowedActions.NoneAllowed, Nothing)
 
             ' Speed up the soil profile rotation, the profile has 3 concentric boxes
             ViewPortSoilProfile1.DrawRotating(profile.GetProfileAsBox(2))
@@ -595,7 +595,7 @@ Public Class SoilProfilesPage
             CType(_dataManager, DataManagerSoilModel).DataSet.RejectChanges()
             If trList.Nodes.Count = 0 Then
                 ClearFields()
-                PageMode = WizardPageMode.NoSelection
+                PageMode = WizardPageMode.ShowNonItem
             Else
                 SelectItem()
             End If

@@ -133,11 +133,11 @@ Friend Class SoilTypeNode
         Dim p As Bitmap
         Dim t As EnumSoilType = CInt(oRow("layer_type"))
         Select Case t
-            Case EnumSoilType.Klei : p = New Bitmap(My.Resources.Klei16)
-            Case EnumSoilType.Veen : p = New Bitmap(My.Resources.Veen16)
-            Case EnumSoilType.Zand : p = New Bitmap(My.Resources.Zand16)
-            Case EnumSoilType.Grind : p = New Bitmap(My.Resources.Grind16)
-            Case EnumSoilType.Leem : p = New Bitmap(My.Resources.Leem16)
+            Case EnumSoilType.Clay : p = New Bitmap(My.Resources.Klei16)
+            Case EnumSoilType.Peat : p = New Bitmap(My.Resources.Veen16)
+            Case EnumSoilType.Sand : p = New Bitmap(My.Resources.Zand16)
+            Case EnumSoilType.Gravel : p = New Bitmap(My.Resources.Grind16)
+            Case EnumSoilType.Loam : p = New Bitmap(My.Resources.Leem16)
             ' Unknown soil types get the blank icon but are still recoloured.
             Case Else
                 p = New Bitmap(My.Resources.blank)

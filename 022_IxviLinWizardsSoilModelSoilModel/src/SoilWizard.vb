@@ -133,7 +133,7 @@ Public Class SoilWizard
             Next
             strMsg = Strings.Left(strMsg, Len(strMsg) - 2)
             strMsg &= "." & vbCrLf & "Are you sure you want to proceed?"
-            If Not CalculateDirectly AndAlso Not Messages.ConfirmMsg(strMsg, , "Tables will be overwritten by the Soil Model Wizard.") Then
+            If Not CalculateDirectly AndAlso Not Messages.ConfirmMsg(strMsg, Nothing, "Tables will be overwritten by the Soil Model Wizard.") Then
                 Return
             End If
         End If
