@@ -39,7 +39,12 @@ namespace IxviLin.Common.DAL
 		UserInfo,
 		Airwght,
 		OutDiam,
-		Weld
+		Weld,
+		Settlements,
+		Conists,
+		Clasect,
+		Hangers,
+		HgFace
 	}
 }
 

@@ -51,19 +51,19 @@ namespace IxviLin.Common.Visualisation3d.Core
             {
                 TableName.Elemnts,
                 TableName.Nodes,
-                TableName.Prisitn
+                TableName.Origin
             };
 
         public static IEnumerable<TableName> OptionalTables = new List<TableName>
             {
-                TableName.Diamtrs,
-                TableName.Matdats,
+                TableName.PipeDim,
+                TableName.PipeMat,
                 TableName.Conists,
-                TableName.Conntns,
+                TableName.Condata,
                 TableName.Clasect,
-                TableName.Shapeb,
-                TableName.Shapep,
-                TableName.Endcons
+                TableName.ShapeB,
+                TableName.ShapeP,
+                TableName.Condi
             };
 
         /// <summary>
@@ -79,7 +79,8 @@ namespace IxviLin.Common.Visualisation3d.Core
         public static List<LayerType> StandAloneLabelTypes = new List<LayerType>
             {
                 LayerType.Constraints,
-                LayerType.Connections
+                LayerType.Connections,
+                LayerType.BendIndicators
             };
     }
 }

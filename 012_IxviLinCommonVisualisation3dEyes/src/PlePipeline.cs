@@ -25,7 +25,6 @@ using IxviLin.Common.Visualisation3d.Core.Memory;
 using IxviLin.Common.Visualisation3d.Core.Mappers;
 using IxviLin.Common.Visualisation3d.Core.Coloring;
 using Coloring = IxviLin.Common.Visualisation3d.Eyeshot.Entities.Coloring;
-using IxviLin.Common.Visualisation3d.Core.Entities.Sis;
 using IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo;
 
 namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
@@ -62,7 +61,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
         /// Indexes the Water key directly, so this throws KeyNotFoundException until a Water list
         /// has been added.
         /// </summary>
-        public bool HasWaterLevel => LayerEntities[LayerType.Water].Any();
+        public bool HasWaterLevel => LayerEntities[LayerType.WaterLevel].Any();
 
 
         public string Units { get; set; }
@@ -71,8 +70,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
         /// True only when the table is present and has at least one row.
         /// </summary>
         public bool SupportsDisplacements =>
-                                        MainTables.ContainsKey(TableName.Displacements) &&
-                                        MainTables[TableName.Displacements].Rows.Count > 0;
+                                        MainTables.ContainsKey(TableName.Displac) &&
+                                        MainTables[TableName.Displac].Rows.Count > 0;
 
         private readonly ColoringInputData _coloringInputData;
         private readonly GradientColorPicker _gradientColorSelector;
@@ -146,25 +145,25 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
             {
                 // MainProperties must have at least one row. The origin is read from its
                 // "S"-suffixed coordinate columns.
-                OriginPoint = MainTables[TableName.MainProperties].Rows[0].Parse3DPointPosfix("S");
+                OriginPoint = MainTables[TableName.Origin].Rows[0].Parse3DPointPosfix("S");
                 // Converts the 1-based start node number into an offset. For example, SNODE 101
                 // gives an offset of 100, and a value of 1 gives 0.
-                NodeOffset = MainTables[TableName.MainProperties].Rows[0].GetIntOrOne("SNODE") - 1;
-                // Diameter and thickness tables are passed as null when they hold no rows.
+                NodeOffset = MainTables[TableName.Origin].Rows[0].GetIntOrOne("SNODE") - 1;
+                // Diameter and material tables are passed as null when they hold no rows.
                 ElementData = RowsToBasicElementData.Rows2ElementData(
-                                        MainTables[TableName.Elements],
                                         MainTables[TableName.Nodes],
-                                        MainTables.HasData(TableName.Diameters) ?
-                                                    MainTables[TableName.Diameters] :
+                                        MainTables[TableName.Elemnts],
+                                        MainTables.HasData(TableName.PipeDim) ?
+                                                    MainTables[TableName.PipeDim] :
                                                     null,
-                                        MainTables.HasData(TableName.Thicknesses) ?
-                                                    MainTables[TableName.Thicknesses] :
+                                        MainTables.HasData(TableName.PipeMat) ?
+                                                    MainTables[TableName.PipeMat] :
                                                     null, OriginPoint);
 
                 // SiS must be created before AssignDefaultDiameters, which calls into it.
                 SiS = new SiS(_sisData, ElementData);
 
-                if (!MainTables.HasData(TableName.Diameters))
+                if (!MainTables.HasData(TableName.PipeDim))
                 {
                     AssignDefaultDiameters();
                 }
@@ -175,7 +174,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
                     // precision of 24. It is separate from the displayed main mesh.
                     Displacements = new Displacements(this, new PipelineAsMesh(ElementData, (Type == PipelineType.Sis),
                             null, true, 24),
-                            RowsToDisplacementData.Rows2Displacements(MainTables[TableName.Displacements]));
+                            RowsToDisplacementData.Rows2Displacements(MainTables[TableName.Displac]));
                 }
 
                 // Precision scales with the element count to limit memory on large models.
@@ -196,11 +195,11 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
                 SiS.PipelineAsMesh = PipelineAsMesh;
 
                 ConditionsData = new ConditionData(SiS.IsSiSDataAvailable,
-                            MainTables.ContainsKey(TableName.StandardConditions) ?
-                                                    MainTables[TableName.StandardConditions] :
+                            MainTables.ContainsKey(TableName.Condi) ?
+                                                    MainTables[TableName.Condi] :
                                                     null,
-                            MainTables.ContainsKey(TableName.FluidConditions) ?
-                                                    MainTables[TableName.FluidConditions] :
+                            MainTables.ContainsKey(TableName.Condata) ?
+                                                    MainTables[TableName.Condata] :
                                                     null);
 
                 ConditionsData.SetPiplineClosedEnds(this);
@@ -247,8 +246,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
                 // Corrections run after the mesh is created and before its entities are collected
                 // into layers.
                 PipelineCorrection.PerformCorrections(PipelineAsMesh);
-                LayerEntities.Add(LayerType.Main, PipelineAsMesh.GetEntitities().ToList());
-                LayerEntities.Add(LayerType.FixPoints, PipelineAsMesh.GetFixEntitities().ToList());
+                LayerEntities.Add(LayerType.Elements, PipelineAsMesh.GetEntitities().ToList());
+                LayerEntities.Add(LayerType.ElementDiameterFixes, PipelineAsMesh.GetFixEntitities().ToList());
 
             }
             catch (Exception)
@@ -296,12 +295,12 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
             // Displacements and UndisplacedMain are expected to exist together, so only one key is
             // checked. Lists are cleared before removal so any other holder of the same list also
             // sees it empty.
-            if (LayerEntities.ContainsKey(LayerType.Displacements))
+            if (LayerEntities.ContainsKey(LayerType.UndisplacedCenterline))
             {
-                LayerEntities[LayerType.Displacements].Clear();
-                LayerEntities.Remove(LayerType.Displacements);
-                LayerEntities[LayerType.UndisplacedMain].Clear();
-                LayerEntities.Remove(LayerType.UndisplacedMain);
+                LayerEntities[LayerType.UndisplacedCenterline].Clear();
+                LayerEntities.Remove(LayerType.UndisplacedCenterline);
+                LayerEntities[LayerType.UndisplacedPipeline].Clear();
+                LayerEntities.Remove(LayerType.UndisplacedPipeline);
             }
         }
 
@@ -309,7 +308,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
         {
             EventLogger.LogVerbose("PlePipeline.DisplaceElements()", "V");
             // Needs both the displacement rows and the Displacements object built in Initialize.
-            if (!MainTables.HasData(TableName.Displacements) || Displacements == null)
+            if (!MainTables.HasData(TableName.Displac) || Displacements == null)
                 return;
 
             Displacements.Displace(displacementFactor);
@@ -317,8 +316,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
             Labels.DisplacePoints(displacementFactor);
             // Fix-point entities are rebuilt because their positions change with the displacement
             // factor. The old list is emptied for anyone still holding it.
-            LayerEntities[LayerType.FixPoints].Clear();
-            LayerEntities[LayerType.FixPoints] = PipelineAsMesh.GetFixEntitities().ToList();
+            LayerEntities[LayerType.ElementDiameterFixes].Clear();
+            LayerEntities[LayerType.ElementDiameterFixes] = PipelineAsMesh.GetFixEntitities().ToList();
         }
 
         #endregion

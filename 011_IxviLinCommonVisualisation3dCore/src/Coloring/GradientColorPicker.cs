@@ -42,7 +42,7 @@ namespace IxviLin.Common.Visualisation3d.Core.Coloring
 				if (referenceValue < max)
 				{
 					var rangeOfReference = _colorRanges.First(loop => loop.IsInInterval((double)referenceValue));
-					rangeOfReference.MaxColor = rangeOfReference.GetColorByNormalizedValue((double)referenceValue);
+					rangeOfReference.MaxColor = rangeOfReference.GetColorByValue((double)referenceValue);
 					rangeOfReference.MaxVal = (double)referenceValue;
 					var index = _colorRanges.IndexOf(rangeOfReference);
 					if (index < DefaultColorRanges.Count-1)

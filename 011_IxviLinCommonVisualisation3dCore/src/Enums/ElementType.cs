@@ -10,6 +10,9 @@ namespace IxviLin.Common.Visualisation3d.Core.Enums
 	{
 		Normal = 1,
 		Bend = 2,
-		Weak = 4
+		Weak = 4,
+		Node = 8,
+		External = 16,
+		Soil = 32
 	}
 }

@@ -16,6 +16,10 @@ namespace IxviLin.Common.Visualisation3d.Core.Enums
 		/// <summary>
 		/// Specifies polygon type label
 		/// </summary>
-		Polygon
+		Polygon,
+		/// <summary>
+		/// Specifies node information and user-selected labels
+		/// </summary>
+		Other
 	}
 }

@@ -12,6 +12,10 @@ namespace IxviLin.Common.Visualisation3d.Core.Enums
 		/// <summary>
 		/// Regular
 		/// </summary>
-		Regular
+		Regular,
+		/// <summary>
+		/// Pipe-in-pipe (SiS)
+		/// </summary>
+		Sis
 	}
 }

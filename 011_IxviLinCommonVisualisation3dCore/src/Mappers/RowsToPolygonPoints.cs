@@ -11,7 +11,7 @@ namespace IxviLin.Common.Visualisation3d.Core.Mappers
     /// </summary>
     public static class RowsToPolygonPoints
     {
-        public static Point3D[] Rows2ShapeInfoPoints(DataTable shapeP, Point3D originPoint)
+        public static Point3D[] Rows2ShapeInfoPoints(this DataTable shapeP, Point3D originPoint)
         {
             var points = shapeP.AsEnumerable().Select(s => ParsePolygonPoint(s, originPoint));
 

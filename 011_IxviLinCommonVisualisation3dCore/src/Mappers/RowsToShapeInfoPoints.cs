@@ -12,7 +12,7 @@ namespace IxviLin.Common.Visualisation3d.Core.Mappers
     /// </summary>
     public static class RowsToShapeInfoPoints
     {
-        public static Point3D[][] Rows2ShapeInfoPoints(DataTable shapeB, DataTable shapeP, Point3D originPoint)
+        public static Point3D[][] Rows2ShapeInfoPoints(this DataTable shapeB, DataTable shapeP, Point3D originPoint)
         {
             var result = shapeB.AsEnumerable().Select(s => new[]
                                         {

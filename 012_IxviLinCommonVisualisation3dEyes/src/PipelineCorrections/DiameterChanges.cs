@@ -19,7 +19,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.PipelineCorrections
             //If the element has a diameter transition bend
             //The diameter has been changed in such way that we could put the ring somewhere else
             //Get the other Endpoint
-            BasicElementData nextEl = el.ElementData.Next != null && el.ElementData.Next.DetailedElementType == DetailedElementType.DiameterTransitionBend ? el.ElementData.Next.Next : el.ElementData.Next;
+            BasicElementData nextEl = el.ElementData.Next != null && el.ElementData.Next.DetailedElementType == DetailedElementType.Trun ? el.ElementData.Next.Next : el.ElementData.Next;
             // Caps only the larger pipe at a shared point, so the smaller pipe inside is hidden;
             // closed ends are always capped.
             if ((nextEl != null
@@ -29,10 +29,10 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.PipelineCorrections
             {
                 // Uses the second half of the vertices, which is the end ring.
                 var newEntity = new devDept.Eyeshot.Entities.Region(new devDept.Eyeshot.Entities.LinearPath(el.ElementEntity.Vertices.Skip(el.ElementEntity.Vertices.Length / 2).ToArray())).ConvertToMesh(0, devDept.Eyeshot.Entities.Mesh.natureType.Smooth);
-                el.DiameterJumpFix.Add(new ElementDiameterJumpFix { FixEntity = newEntity, PositioNode = ElementNode.EndNode });
+                el.DiameterJumpFix.Add(new ElementDiameterJumpFix { FixEntity = newEntity, PositioNode = ElementNode.End });
             }
 
-            BasicElementData prevEl = el.ElementData.Previous != null && el.ElementData.Previous.DetailedElementType == DetailedElementType.DiameterTransitionBend ? el.ElementData.Previous.Previous : el.ElementData.Previous;
+            BasicElementData prevEl = el.ElementData.Previous != null && el.ElementData.Previous.DetailedElementType == DetailedElementType.Trun ? el.ElementData.Previous.Previous : el.ElementData.Previous;
 
             if ((prevEl != null
                       && prevEl.ElementType != ElementType.Node
@@ -41,7 +41,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.PipelineCorrections
             {
                 // Uses the first half of the vertices, which is the start ring.
                 var newEntity = new devDept.Eyeshot.Entities.Region(new devDept.Eyeshot.Entities.LinearPath(el.ElementEntity.Vertices.Take(el.ElementEntity.Vertices.Length / 2).ToArray())).ConvertToMesh(0, devDept.Eyeshot.Entities.Mesh.natureType.Smooth);
-                el.DiameterJumpFix.Add(new ElementDiameterJumpFix { FixEntity = newEntity, PositioNode = ElementNode.StartNode });
+                el.DiameterJumpFix.Add(new ElementDiameterJumpFix { FixEntity = newEntity, PositioNode = ElementNode.Begin });
             }
         }
 

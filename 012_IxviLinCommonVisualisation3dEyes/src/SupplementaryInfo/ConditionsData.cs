@@ -1,4 +1,4 @@
-using IxviLin.Common.Utils.ExtensionMethods;
+using IxviLin.Common.Utils.Extensions;
 using IxviLin.Common.Visualisation3d.Core.Entities.PipeConditions;
 using IxviLin.Common.Visualisation3d.Core.Enums;
 using IxviLin.Common.Visualisation3d.Core.Mappers;
@@ -33,14 +33,14 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
         private void SetConditionClassification()
         {
             ConditionClassification = new Dictionary<ConditionType, LayerType> {
-                { ConditionType.FixedEnd, LayerType.ConditionFixedEnd },
-                { ConditionType.Restraint, LayerType.ConditionFixedEnd },
-                { ConditionType.SupportVerticalDown, LayerType.ConditionSpringVertical },
-                { ConditionType.SpringVertical, LayerType.ConditionSpringVertical }
+                { ConditionType.EndPoint, LayerType.Constraints },
+                { ConditionType.Restraint, LayerType.Constraints },
+                { ConditionType.Support, LayerType.Constraints },
+                { ConditionType.SpringVertical, LayerType.Constraints }
             };
             if (_isSiSEnabled) {
                 // Soil interaction shares the vertical spring layer, and only when SiS is enabled.
-                ConditionClassification.Add(ConditionType.SoilInteraction, LayerType.ConditionSpringVertical);
+                ConditionClassification.Add(ConditionType.SoilInteraction, LayerType.Constraints);
             }
         }
 
@@ -79,7 +79,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
         public void SetPiplineClosedEnds(PlePipeline pipeline)
         {
             // Cast assumes every FixedEnd condition is an Endpoint; any other type throws here.
-            foreach (int nodeNr in ConditionList.Where(c => c.Type == ConditionType.FixedEnd).Cast<Endpoint>().Where(c => c.IsClosed).Select(el => el.NodeNr))
+            foreach (int nodeNr in ConditionList.Where(c => c.Type == ConditionType.EndPoint).Cast<Endpoint>().Where(c => c.IsClosed).Select(el => el.NodeNr))
             {
                 try
                 {

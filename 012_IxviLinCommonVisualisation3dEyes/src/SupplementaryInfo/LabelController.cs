@@ -42,15 +42,15 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             // positions.
             _nodeToPointMapperOriginal = _nodeToPointMapperActual;
             _currentlyUserSelectedPoints = new Dictionary<Point3D, LabelsFactory>();
-            if (PlePipeline.MainTables.HasData(TableName.Ident))
+            if (PlePipeline.MainTables.HasData(TableName.Idents))
             {
-                Idents = this.PlePipeline.MainTables[TableName.Ident];
+                Idents = this.PlePipeline.MainTables[TableName.Idents];
             }
 
             // Hidden5 is created here so that AddDistanceLabel works before DefineLabelInfo is
             // called. DefineLabelInfo uses Add, so calling it a second time throws on duplicate
             // keys.
-            LayerLabels.Add(LayerType.OtherQuickBasicPipelineInfoHidden5, new List<Label>());
+            LayerLabels.Add(LayerType.DistanceMeasurement, new List<Label>());
         }
 
         #endregion Public Constructors
@@ -106,20 +106,20 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                 // DrawLabels indexes this layer whenever Info0 is turned on.
                 if (_nodeIdents.Any())
                 {
-                    this.LayerLabels.Add(LayerType.OtherQuickBasicPipelineInfo0, new List<Label>());
+                    this.LayerLabels.Add(LayerType.Idents, new List<Label>());
                 }
                 
-                this.LayerLabels.Add(LayerType.OtherQuickBasicPipelineInfoHidden3, new List<Label>());
-                this.LayerLabels.Add(LayerType.OtherQuickBasicPipelineInfo2, new List<Label>());
+                this.LayerLabels.Add(LayerType.NodeNumbers, new List<Label>());
+                this.LayerLabels.Add(LayerType.PolygonPoints, new List<Label>());
             }
-            this.LayerLabels.Add(LayerType.OtherQuickBasicPipelineInfoHidden4, new List<Label>());
+            this.LayerLabels.Add(LayerType.ElementInformation, new List<Label>());
         }
 
         public void DrawLabels(HashSet<LayerType> turnedOnfeatures, bool nodesOn)
         {
             // Hidden4 (user-selected element labels) and Hidden5 (distance labels) are kept across
             // redraws. Every other layer is cleared and refilled below.
-            foreach (var keyvaluepair in LayerLabels.Where(kvp => kvp.Key != LayerType.OtherQuickBasicPipelineInfoHidden4 && kvp.Key != LayerType.OtherQuickBasicPipelineInfoHidden5))
+            foreach (var keyvaluepair in LayerLabels.Where(kvp => kvp.Key != LayerType.ElementInformation && kvp.Key != LayerType.DistanceMeasurement))
             {
                 keyvaluepair.Value.Clear();
             }
@@ -129,7 +129,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                 DrawLabels(nodesOn, turnedOnfeatures);
             }
 
-            if (turnedOnfeatures.Contains(LayerType.OtherQuickBasicPipelineInfo2))
+            if (turnedOnfeatures.Contains(LayerType.PolygonPoints))
             {
                 DrawPolygonPointLabels();
             }
@@ -142,10 +142,10 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                 _currentlyUserSelectedPoints.Remove(point3D);
                 // A distance below Double.Epsilon is in practice an exact anchor match. Only the
                 // first matching label is removed.
-                var indxMinDist = LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].FindIndex(l => l.AnchorPoint.DistanceTo(point3D.ToEyeshotPoint()) < Double.Epsilon);
+                var indxMinDist = LayerLabels[LayerType.ElementInformation].FindIndex(l => l.AnchorPoint.DistanceTo(point3D.ToEyeshotPoint()) < Double.Epsilon);
                 if (indxMinDist >= 0)
                 {
-                    LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].RemoveAt(indxMinDist);
+                    LayerLabels[LayerType.ElementInformation].RemoveAt(indxMinDist);
                 }
             }
             else
@@ -153,7 +153,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                 var lf = new LabelsFactory(point3D, new List<string> { info }, LabelType.Other) { ElementNumber = elementNr};
                 _currentlyUserSelectedPoints.Add(point3D, lf);
 
-                LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].AddRange(lf.CreateMiddleElementLabel());
+                LayerLabels[LayerType.ElementInformation].AddRange(lf.CreateMiddleElementLabel());
             }
         }
 
@@ -165,7 +165,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             var d1 = new DistanceLeader(p1.ToEyeshotPoint(), "", new Font(Constants.CommonFont, 8), Color.Black, distCont);
             var d2 = new DistanceLeader(p2.ToEyeshotPoint(), "", new Font(Constants.CommonFont, 8), Color.Black, distCont);
             var res = new List<Label> {d1, d2, distCont};
-            LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden5].AddRange(res);
+            LayerLabels[LayerType.DistanceMeasurement].AddRange(res);
             return res;
         }
 
@@ -173,19 +173,19 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
         {
             if (_currentlyUserSelectedPoints.ContainsKey(point3D))
             {
-                var indxMinDist = LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].FindIndex(l => l.AnchorPoint.DistanceTo(point3D.ToEyeshotPoint()) < Double.Epsilon);
+                var indxMinDist = LayerLabels[LayerType.ElementInformation].FindIndex(l => l.AnchorPoint.DistanceTo(point3D.ToEyeshotPoint()) < Double.Epsilon);
                 if (indxMinDist >= 0)
                 {
                     // The offset the user dragged the label to is carried over to the recreated
                     // label. The cast requires the stored label to be a LeaderAndText.
-                    var offset = ((LeaderAndText) LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4][indxMinDist]).Offset;
-                    LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].RemoveAt(indxMinDist);
+                    var offset = ((LeaderAndText) LayerLabels[LayerType.ElementInformation][indxMinDist]).Offset;
+                    LayerLabels[LayerType.ElementInformation].RemoveAt(indxMinDist);
                     var lf = new LabelsFactory(point3D, new List<string> { info }, LabelType.Other) { ElementNumber = elementNr};
 
                     foreach (LeaderAndText label in lf.CreateMiddleElementLabel())
                     {
                         label.Offset = offset;
-                        LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden4].Add(label);
+                        LayerLabels[LayerType.ElementInformation].Add(label);
                     }
                 }
             }
@@ -293,14 +293,14 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                 // end point rather than its own start point.
                 var point = el.ElementType == ElementType.External && i > 0 ? this.PlePipeline.ElementData[i - 1].EndPoint : el.StartPoint;
                 _nodeToPointMapperActual.Add(el.Number, new NodeInfo() { Point = point });
-                if (el.DetailedElementType == DetailedElementType.Elbow)
+                if (el.DetailedElementType == DetailedElementType.Bend)
                 {
-                    _nodeToPointMapperActual[el.Number].Features[LayerType.Elbows1].Add(DetailedElementType.Elbow.ToString());
-                    LayerLabels.UpdateOrAdd(LayerType.Elbows1, new List<Label>());
+                    _nodeToPointMapperActual[el.Number].Features[LayerType.BendIndicators].Add(DetailedElementType.Bend.ToString());
+                    LayerLabels.UpdateOrAdd(LayerType.BendIndicators, new List<Label>());
                 }
-                else if (i > 1 && el.Previous.DetailedElementType == DetailedElementType.Elbow)
+                else if (i > 0 && el.Previous.DetailedElementType == DetailedElementType.Bend)
                 {
-                    _nodeToPointMapperActual[el.Number].Features[LayerType.Elbows1].Add(DetailedElementType.Elbow.ToString());
+                    _nodeToPointMapperActual[el.Number].Features[LayerType.BendIndicators].Add(DetailedElementType.Bend.ToString());
                 }
             });
 
@@ -350,17 +350,17 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
         private void DrawLabels(bool nodesOn, HashSet<LayerType> turnedOnfeatures)
         {
-            if (turnedOnfeatures != null && turnedOnfeatures.Contains(LayerType.OtherQuickBasicPipelineInfo0))
+            if (turnedOnfeatures != null && turnedOnfeatures.Contains(LayerType.Idents))
             {
                 // Only points that have ident texts get ident labels. The stored offsets are
                 // passed on so manual placements survive a redraw.
-                var labelsFactories = new List<LabelsFactory>(_importantPoints.Where(l => l.Value.Labels.Any()).Select(p => new LabelsFactory(p.Key, p.Value.Labels, LabelType.Point, p.Value.OffsetX, p.Value.OffsetY)));
-                this.LayerLabels[LayerType.OtherQuickBasicPipelineInfo0].AddRange(labelsFactories.SelectMany(v => v.CreateLabels(_importantPoints[v.Point].CountAllNodeIds(), nodesOn, true)));
+                var labelsFactories = new List<LabelsFactory>(_importantPoints.Where(l => l.Value.Labels.Any()).Select(p => new LabelsFactory(p.Key, p.Value.Labels, LabelType.Ident, p.Value.OffsetX, p.Value.OffsetY)));
+                this.LayerLabels[LayerType.Idents].AddRange(labelsFactories.SelectMany(v => v.CreateLabels(_importantPoints[v.Point].CountAllNodeIds(), nodesOn, true)));
             }
 
             if (turnedOnfeatures != null)
             {
-                if ((nodesOn && turnedOnfeatures.Contains(LayerType.OtherQuickBasicPipelineInfo0)) ||
+                if ((nodesOn && turnedOnfeatures.Contains(LayerType.Idents)) ||
                     Constants.StandAloneLabelTypes.Any(f => turnedOnfeatures.Contains(f)))
                 {
                     AddNodeInfos(turnedOnfeatures, nodesOn);
@@ -373,7 +373,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             // Named polygon points are grouped by their rounded position, so names at the same
             // rounded location appear on one label.
             var labelsFactories = new List<LabelsFactory>(this.PlePipeline.VisualisationAddIns.PolygonPointList.Where(p => !string.IsNullOrEmpty(p.Name)).Select(p => p.ToRounded()).GroupBy(g => g).Select(g => new LabelsFactory(g.Key, g.Select(el => el.Name).ToList(), LabelType.Polygon)));
-            LayerLabels[LayerType.OtherQuickBasicPipelineInfo2].AddRange(labelsFactories.SelectMany(p => p.CreateLabels()));
+            LayerLabels[LayerType.PolygonPoints].AddRange(labelsFactories.SelectMany(p => p.CreateLabels()));
         }
 
         private void AddNodeInfos(HashSet<LayerType> turnedOnfeatures, bool nodesOn)
@@ -381,7 +381,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             // The filter starts by rejecting everything and is widened with OR, once for ident
             // labels and once for each enabled stand-alone feature.
             Predicate<PointLabelsInfo> filter = i => false;
-            if (nodesOn && turnedOnfeatures.Contains(LayerType.OtherQuickBasicPipelineInfo0))
+            if (nodesOn && turnedOnfeatures.Contains(LayerType.Idents))
             {
                 filter = i => i.Labels.Count > 0;
             }
@@ -403,8 +403,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
                 // When the ident layer is off, or this point has no idents, only the additional
                 // texts are drawn.
-                bool nodeOnOnlyAddTexts = !turnedOnfeatures.Contains(LayerType.OtherQuickBasicPipelineInfo0) || !val.Value.Labels.Any(); // IdentLayer ist draussen...
-                this.LayerLabels[LayerType.OtherQuickBasicPipelineInfoHidden3].AddRange(labelsFactory.CreateLabels(_importantPoints[labelsFactory.Point].CountAllTexts(), nodesOn, nodeOnOnlyAddTexts));
+                bool nodeOnOnlyAddTexts = !turnedOnfeatures.Contains(LayerType.Idents) || !val.Value.Labels.Any(); // IdentLayer ist draussen...
+                this.LayerLabels[LayerType.NodeNumbers].AddRange(labelsFactory.CreateLabels(_importantPoints[labelsFactory.Point].CountAllTexts(), nodesOn, nodeOnOnlyAddTexts));
             }
             
         }

@@ -84,11 +84,11 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
         private void AddPolygonPoints()
         {
-            if (!_pipeline.MainTables.HasData(ElementType.ShapePoints))
+            if (!_pipeline.MainTables.HasData(ElementType.ShapeP))
                 return;
             try
             {
-                var shapePointsTable = _pipeline.MainTables[ElementType.ShapePoints];
+                var shapePointsTable = _pipeline.MainTables[ElementType.ShapeP];
                 var pipelineOrigin = _pipeline.OriginPoint;
                 var polygonPoints = shapePointsTable.Rows2ShapeInfoPoints(pipelineOrigin);
                 
@@ -114,7 +114,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                         }
                     }
 
-                    _pipeline.LayerEntities.Add(LayerType.ShapeInfoPoints, entities);
+                    _pipeline.LayerEntities.Add(LayerType.PolygonPoints, entities);
 
                     // This is set only when points exist. With no shape points, it keeps whatever
                     // value it had before.
@@ -131,13 +131,13 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
         private void AddBends()
         {
-            if (!_pipeline.MainTables.HasData(ElementType.ShapeInfo))
+            if (!_pipeline.MainTables.HasData(ElementType.ShapeB))
                 return;
 
             try
             {
-                var shapeInfoPointsTable = _pipeline.MainTables[ElementType.ShapeInfo];
-                var shapePointsTable = _pipeline.MainTables[ElementType.ShapePoints];
+                var shapeInfoPointsTable = _pipeline.MainTables[ElementType.ShapeB];
+                var shapePointsTable = _pipeline.MainTables[ElementType.ShapeP];
                 var originPoint = _pipeline.OriginPoint;
 
 
@@ -155,7 +155,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
                     
                 if (bends.Any())
                 {
-                    _pipeline.LayerEntities.Add(LayerType.Bends, bends);
+                    _pipeline.LayerEntities.Add(LayerType.BendIndicators, bends);
                 }
             }
             catch (System.Exception e)
@@ -167,8 +167,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
         private void AddWeaks(double displacementFactor)
         {
-            if (_pipeline.LayerEntities.ContainsKey(LayerType.Weaks))
-                _pipeline.LayerEntities.Remove(LayerType.Weaks);
+            if (_pipeline.LayerEntities.ContainsKey(LayerType.WeakElements))
+                _pipeline.LayerEntities.Remove(LayerType.WeakElements);
 
             var weakLines = new List<Entity>();
             
@@ -206,21 +206,21 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
             if (allWeaks.Any())
             {
-                _pipeline.LayerEntities.Add(LayerType.Weaks, weakLines);
+                _pipeline.LayerEntities.Add(LayerType.WeakElements, weakLines);
             }
         }
 
         private void AddElastics()
         {
-            if (_pipeline.LayerEntities.ContainsKey(LayerType.Elastics))
-                _pipeline.LayerEntities.Remove(LayerType.Elastics);
+            if (_pipeline.LayerEntities.ContainsKey(LayerType.ElasticElements))
+                _pipeline.LayerEntities.Remove(LayerType.ElasticElements);
             
             var elasticLines = new List<Entity>();
 
             //get all elastics from pipe-as-a-mesh
             //they have all necessary information: bottom of SpringElement 
             //and appropriate plane with the given center of the spring
-            var allElastics = _pipeline.PipelineAsMesh.Elements.Where(el => el.ElementData.DetailedElementType == DetailedElementType.Elastic).ToList();
+            var allElastics = _pipeline.PipelineAsMesh.Elements.Where(el => el.ElementData.DetailedElementType == DetailedElementType.Elas).ToList();
             allElastics.ForEach(w =>
             {
                 elasticLines.AddRange(ConnectWithSurroundingLines(w.CurrentPlaneBegin.Origin, w.ElementData.Radius, w.CurrentPlaneEnd.Origin));
@@ -228,7 +228,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
             if (allElastics.Any())
             {
-                _pipeline.LayerEntities.Add(LayerType.Elastics, elasticLines);
+                _pipeline.LayerEntities.Add(LayerType.ElasticElements, elasticLines);
             }
         }
 
@@ -277,10 +277,10 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             var profileToDraw = new ProfilesBetweenNodes(_pipeline.ElementData, _pipeline.MainTables[ElementType.Nodes], _pipeline.OriginPoint.Z, _pipeline.NodeOffset);
 
             if (profileToDraw.GroundProfile.Any())
-                _pipeline.LayerEntities.Add(LayerType.GroundProfile, profileToDraw.GroundProfile);
+                _pipeline.LayerEntities.Add(LayerType.GroundLevel, profileToDraw.GroundProfile);
 
             if(profileToDraw.WaterProfile.Any())
-                _pipeline.LayerEntities.Add(LayerType.WaterProfile, profileToDraw.WaterProfile);
+                _pipeline.LayerEntities.Add(LayerType.WaterLevel, profileToDraw.WaterProfile);
         }
         private void DefinePipelineDirectionArrow()
         {

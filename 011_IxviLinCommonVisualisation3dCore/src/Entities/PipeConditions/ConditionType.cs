@@ -9,7 +9,10 @@ namespace IxviLin.Common.Visualisation3d.Core.Entities.PipeConditions
 		Support = 1,
 		Connect = 2,
 		Tee = 3,
-		Roller = 4
+		Roller = 4,
+		Restraint = 5,
+		SpringVertical = 6,
+		SoilInteraction = 7
 	}
 
 	public enum EndType
