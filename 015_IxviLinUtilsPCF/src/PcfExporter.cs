@@ -1,12 +1,14 @@
 using IxviLin.Common.Core.Entities;
 using IxviLin.Common.Core.Extensions;
 using IxviLin.Common.DAL;
+using IxviLin.Common.DAL.Extensions;
 using IxviLin.Utils.PCF.Enums;
 using IxviLin.Utils.PCF.Extensions;
 using IxviLin.Wizards.Core2;
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Globalization;
 using System.IO;
 using System.Text;
 
@@ -39,7 +41,17 @@ namespace IxviLin.Utils.PCF
         public string ProjectName { get; private set; }
 
         /// <summary>
-        /// SetUnits must be called before Export, otherwise the header setters receive null units
+        /// Takes the project's tables by their short name (di_ORIGIN as ORIGIN): ORIGIN and POLYDIF,
+        /// and SHAPEB where the bends' tangent points have been computed.
+        /// </summary>
+        public void SetTables(params DataTable[] tables)
+        {
+            this._tables = new Dictionary<string, DataTable>();
+            foreach (DataTable table in tables) this._tables.Add(table.TableName.TableNameOnly(), table);
+        }
+
+        /// <summary>
+        /// SetTables and SetUnits must be called before Export, otherwise the header setters receive null units
         /// and throw.
         /// </summary>
         public PcfExporter(PcfData data, string fileName, string projectName) : base(data)
@@ -50,10 +62,6 @@ namespace IxviLin.Utils.PCF
 
         public Results SetUnits(UnitStructure length, UnitStructure force, UnitStructure time)
         {
-            //Needed for TESTING!!
-            this.GenerateUnits(ref length, ref force);
-            //Few lines above are only needed for TESTING!!
-
             if (length == null || string.IsNullOrEmpty(length.Unit)) return Results.ExportError;
             // Both units must be present; the time unit is not used.
             if (force == null || string.IsNullOrEmpty(force.Unit)) return Results.ExportError;
@@ -156,8 +164,6 @@ namespace IxviLin.Utils.PCF
         /// </summary>
         public Results Export()
         {
-            this.GenerateTables();
-
             Results res = this.CheckPrerequisites();
             if (res != Results.Success) return res;
 
@@ -221,9 +227,7 @@ namespace IxviLin.Utils.PCF
             // Date format is day/month/year; slashes can be replaced by the current culture's date
             // separator.
             pipe.AddAttribute("DATE-DMY", DateTime.Now.ToString("dd/MM/yyyy"));
-            // Numbers use the current culture, so a comma decimal separator can appear in the
-            // output.
-            pipe.AddAttribute("START-CO-ORDS", points.X.ToString() + " " + points.Y.ToString() + " " + points.Z.ToString());
+            pipe.AddAttribute("START-CO-ORDS", Coords(points));
 
             this._data.Pipelines = new List<Pipeline> { pipe };
 
@@ -238,9 +242,13 @@ namespace IxviLin.Utils.PCF
 			Point3D bendTail = null;
 			Point3D bendCenter = null;
 			bool bend = false;
+			double bendRadius = 0;
 
 			for (int i = 0; i < this._tables[_polydif_].Rows.Count; i++)
 			{
+				// The previous route point: the origin, the last bend's intersection point or the
+				// last tail.
+				Point3D previous = (i == 0) ? this._data.Pipelines[0].Origin : (bend) ? bendCenter : tail;
 				// The first segment starts at the pipeline origin; after a bend it starts at the
 				// bend's second tangent point, otherwise at the last tail.
 				head = (i == 0) ? this._data.Pipelines[0].Origin : (bend) ? bendTail : tail;
@@ -261,12 +269,23 @@ namespace IxviLin.Utils.PCF
 					// The computed point is the bend's intersection point; the pipe then stops at
 					// the first tangent point T1 and the bend runs to T2.
 					bendCenter = tail;
-					// Find needs IDENT as primary key on SHAPEB; a missing row makes row null and
-					// the cast below throws.
-					DataRow row = this._tables[_shapeb_].Rows.Find(ident);
-					tail = new Point3D((double)row["T1-X"], (double)row["T1-Y"], (double)row["T1-Z"]);
+					bendRadius = (double)this._tables[_polydif_].Rows[i]["BENDRAD"];
+					// Find needs IDENT as primary key on SHAPEB. Without a SHAPEB row (the bend
+					// shape not computed) the tangent points follow from the radius and the
+					// neighbouring route points.
+					DataRow row = this._tables.ContainsKey(_shapeb_) ? this._tables[_shapeb_].Rows.Find(ident) : null;
+					if (row == null)
+					{
+						DataRow next = this._tables[_polydif_].Rows[i + 1];
+						Point3D after = new Point3D((double)next["DX-N"] + bendCenter.X, (double)next["DY-N"] + bendCenter.Y, (double)next["Z-N"]);
+						Tangents(previous, bendCenter, after, bendRadius, out tail, out bendTail);
+					}
+					else
+					{
+						tail = new Point3D((double)row["T1-X"], (double)row["T1-Y"], (double)row["T1-Z"]);
+						bendTail = new Point3D((double)row["T2-X"], (double)row["T2-Y"], (double)row["T2-Z"]);
+					}
 					bendHead = tail;
-					bendTail = new Point3D((double)row["T2-X"], (double)row["T2-Y"], (double)row["T2-Z"]);
 				}
 				else
 				{
@@ -279,7 +298,7 @@ namespace IxviLin.Utils.PCF
 				{
 					// The bend is added right after the pipe leading into it, which keeps
 					// components in path order.
-					this._data.Pipelines[0].Components.Add(this.GenerateBend(bendHead, bendTail, bendCenter));
+					this._data.Pipelines[0].Components.Add(this.GenerateBend(bendHead, bendTail, bendCenter, bendRadius));
 				}
 
 			}
@@ -306,15 +325,37 @@ namespace IxviLin.Utils.PCF
             return Results.Success;
         }
 
-        private Component GenerateBend(Point3D head, Point3D tail, Point3D centre)
+        /// <summary>
+        /// The tangent points of a bend of the given radius at the intersection point ip of the
+        /// lines from p0 and to p2: each lies radius * tan(deflection / 2) from ip.
+        /// </summary>
+        private static void Tangents(Point3D p0, Point3D ip, Point3D p2, double radius, out Point3D t1, out Point3D t2)
+        {
+            double l1 = Calc.Length(p0, ip), l2 = Calc.Length(ip, p2);
+            double cos = ((ip.X - p0.X) * (p2.X - ip.X) + (ip.Y - p0.Y) * (p2.Y - ip.Y) + (ip.Z - p0.Z) * (p2.Z - ip.Z)) / (l1 * l2);
+            double t = radius * Math.Tan(Math.Acos(Math.Max(-1.0, Math.Min(1.0, cos))) / 2);
+            t1 = new Point3D(ip.X - (ip.X - p0.X) * t / l1, ip.Y - (ip.Y - p0.Y) * t / l1, ip.Z - (ip.Z - p0.Z) * t / l1);
+            t2 = new Point3D(ip.X + (p2.X - ip.X) * t / l2, ip.Y + (p2.Y - ip.Y) * t / l2, ip.Z + (p2.Z - ip.Z) * t / l2);
+        }
+
+        /// <summary>
+        /// A point as PCF text, in the invariant culture.
+        /// </summary>
+        private static string Coords(Point3D p)
+        {
+            return string.Format(CultureInfo.InvariantCulture, "{0} {1} {2}", p.X, p.Y, p.Z);
+        }
+
+        private Component GenerateBend(Point3D head, Point3D tail, Point3D centre, double radius)
         {
             Component comp = new Component("BEND");
             // Every component and material reference uses identifier 1, tying them all to the
             // single material.
             comp.AddAttribute("COMPONENT-IDENTIFIER", 1.ToString());
-            comp.AddAttribute("END-POINT", head.X.ToString() + " " + head.Y.ToString() + " " + head.Z.ToString());
-            comp.AddAttribute("END-POINT", tail.X.ToString() + " " + tail.Y.ToString() + " " + tail.Z.ToString());
-            comp.AddAttribute("CENTRE-POINT", centre.X.ToString() + " " + centre.Y.ToString() + " " + centre.Z.ToString());
+            comp.AddAttribute("END-POINT", Coords(head));
+            comp.AddAttribute("END-POINT", Coords(tail));
+            comp.AddAttribute("CENTRE-POINT", Coords(centre));
+            comp.AddAttribute("BEND-RADIUS", radius.ToString(CultureInfo.InvariantCulture));
             comp.AddAttribute("SKEY", "PBBW");
             comp.AddAttribute("MATERIAL-IDENTIFIER", 1.ToString());
 
@@ -325,8 +366,8 @@ namespace IxviLin.Utils.PCF
         {
             Component comp = new Component("PIPE");
             comp.AddAttribute("COMPONENT-IDENTIFIER", 1.ToString());
-            comp.AddAttribute("END-POINT", head.X.ToString() + " " + head.Y.ToString() + " " + head.Z.ToString());
-            comp.AddAttribute("END-POINT", tail.X.ToString() + " " + tail.Y.ToString() + " " + tail.Z.ToString());
+            comp.AddAttribute("END-POINT", Coords(head));
+            comp.AddAttribute("END-POINT", Coords(tail));
             comp.AddAttribute("MATERIAL-IDENTIFIER", 1.ToString());
 
             return comp;
@@ -375,59 +416,5 @@ namespace IxviLin.Utils.PCF
         }
 
         #endregion Core functions
-
-        #region Testing
-
-        /// <summary>
-        /// Replaces whatever units the caller passed with millimetres and newtons.
-        /// </summary>
-        private void GenerateUnits(ref UnitStructure length, ref UnitStructure force)
-        {
-            length = new UnitStructure(1, "Millimeter", "mm", 1.0);
-            force = new UnitStructure(1, "Newton", "N", 1.0);
-        }
-
-        /// <summary>
-        /// Builds fixed sample tables each time, replacing any previous tables.
-        /// </summary>
-        private void GenerateTables()
-        {
-            this._tables = new Dictionary<string, DataTable>();
-
-            DataTable tableOrigin = new DataTable(_origin_);
-            tableOrigin.Columns.AddRange(new DataColumn[] { new DataColumn("IDENT", typeof(string)),
-                new DataColumn("X-S", typeof(double)), new DataColumn("Y-S", typeof(double)), new DataColumn("Z-S", typeof(double)),
-                new DataColumn("SNODE", typeof(int)), new DataColumn("SAX-L", typeof(double)), new DataColumn("SAX-LP", typeof(double))});
-            tableOrigin.Rows.Add(new object[] { "start", 0, 12990.4, -2007.2, 1, 0, 0 });
-            this._tables.Add(_origin_, tableOrigin);
-
-            DataTable tablePolydif = new DataTable(_polydif_);
-            tablePolydif.Columns.AddRange(new DataColumn[] { new DataColumn("IDENT", typeof(string)),
-                new DataColumn("DX-N", typeof(double)), new DataColumn("DY-N", typeof(double)), new DataColumn("Z-N", typeof(double)),
-                new DataColumn("BENDRAD", typeof(double)), new DataColumn("ETYPE", typeof(string)), new DataColumn("BEND_EL", typeof(double)),
-                new DataColumn("PIPE_EL", typeof(double)), new DataColumn("EXT", typeof(int)), new DataColumn("N-KINK", typeof(int)), new DataColumn("L-SEGM", typeof(double))});
-            // IDENT is the key, so duplicate idents in a table throw on Add.
-            tablePolydif.PrimaryKey = new DataColumn[] { tablePolydif.Columns["IDENT"] };
-            tablePolydif.Rows.Add(new object[] { "BEND1", 7500, -12990.4, -2007.2, 9144, null, 300, 600 });
-            tablePolydif.Rows.Add(new object[] { "CENTRE", 13750, 00, -2007.2, 0, null, null, 600 });
-            tablePolydif.Rows.Add(new object[] { "BEND2", 13750, 00, -2007.2, 9144, null, 300, 600 });
-            tablePolydif.Rows.Add(new object[] { "END", 7500, -12990.4, -2007.2, 0, null, null, 600 });
-            this._tables.Add(_polydif_, tablePolydif);
-
-            DataTable tableShapeb = new DataTable(_shapeb_);
-            tableShapeb.Columns.AddRange(new DataColumn[] { new DataColumn("IDENT", typeof(string)),
-                new DataColumn("M-X", typeof(double)), new DataColumn("M-Y", typeof(double)), new DataColumn("M-Z", typeof(double)),
-                new DataColumn("T1-X", typeof(double)), new DataColumn("T1-Y", typeof(double)), new DataColumn("T1-Z", typeof(double)),
-                new DataColumn("T2-X", typeof(double)), new DataColumn("T2-Y", typeof(double)), new DataColumn("T2-Z", typeof(double))});
-            tableShapeb.PrimaryKey = new DataColumn[] { tableShapeb.Columns["IDENT"] };
-            tableShapeb.Rows.Add(new object[] { "start", 0, 12990.4, -2007.2, 0, 12990.4, -2007.2, 0, 12990.4, -2007.2 });
-            tableShapeb.Rows.Add(new object[] { "BEND1", 12779.29471, 9144, -2007.2, 4860.355532, 4572.005, -2007.2, 12779.29471, 0, -2007.2 });
-            tableShapeb.Rows.Add(new object[] { "CENTRE", 21250, 0, -2007.2, 21250, 0, -2007.2, 21250, 0, -2007.2 });
-            tableShapeb.Rows.Add(new object[] { "BEND2", 29720.70529, -9144, -2007.2, 29720.70529, 0, -2007.2, 37639.64447, -4572.005, -2007.2 });
-            tableShapeb.Rows.Add(new object[] { "END", 42500, -12990.4, -2007.2, 42500, -12990.4, -2007.2, 42500, -12990.4, -2007.2 });
-            this._tables.Add(_shapeb_, tableShapeb);
-        }
-
-        #endregion Testing
     }
 }

@@ -310,8 +310,8 @@ namespace IxviLin.Utils.PCF
 					// the first fails.
 					if (!IsMaterialReference(line) && !IsItemReference(line))
 					{
-						// The error is reported but not returned, so reading continues and
-						// attributes that follow go to the previous material.
+						// The error is recorded and reading continues, attributes that follow going
+						// to the previous material; GetMaterials then returns FaultyMaterial.
 						Error(Results.FaultyMaterial, "Illegal reference found:" + line.GetWord(0), "PcfImporter.GetMaterials()");
 					}
 				}
@@ -320,8 +320,8 @@ namespace IxviLin.Utils.PCF
 					string keyword = line.GetWord(0);
 					string value = line.GetWord(-1);
 					// Needs a material reference above; an indented line straight after MATERIALS
-					// finds no current material.
-					if (_currentMaterial.AddAttribute(keyword, value))
+					// finds no current material and is an error.
+					if (_currentMaterial != null && _currentMaterial.AddAttribute(keyword, value))
 					{
 						continue;
 					}
@@ -334,7 +334,7 @@ namespace IxviLin.Utils.PCF
 			} while (!_reader.EndOfStream);
 			// Cleared so the next file cannot add attributes to a material from the previous one.
 			_currentMaterial = null;
-			return Results.Success;
+			return ErrorOccurred ? Results.FaultyMaterial : Results.Success;
 		}
 
 		/// <summary>

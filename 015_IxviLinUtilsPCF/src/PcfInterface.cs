@@ -4,6 +4,8 @@ using System.Data;
 using System.Linq;
 using IxviLin.Common.DAL.Extensions;
 using IxviLin.Common.Core.DataTable;
+using IxviLin.Common.Core.Entities;
+using IxviLin.Utils.PCF.Enums;
 using IxviLin.Wizards.Core2;
 
 namespace IxviLin.Utils.PCF
@@ -218,7 +220,7 @@ namespace IxviLin.Utils.PCF
 				// locked.
 				if (rows[0]["Status"].ToString().Contains("L"))
 				{
-					result.Add(unitPath, new List<RequiredDataStatus> { RequiredDataStatus.StatusL });
+					result.Add(unitPath, new List<RequiredDataStatus> { RequiredDataStatus.Locked });
 				}
 			}
 			return result;
@@ -322,11 +324,97 @@ namespace IxviLin.Utils.PCF
 		}
 
 		/// <summary>
-		/// Completely run a wizard, automatically. Not supported by this interface.
+		/// Gets why the last run failed
+		/// </summary>
+		public string LastError { get; private set; }
+
+		/// <summary>
+		/// Imports the file(s), lets the user choose the pipelines, processes the route and
+		/// writes its points to ORIGIN and POLYDIF and its diameters to DIAM.
 		/// </summary>
 		public override WizardResult RunWizard()
 		{
-			throw new NotSupportedException();
+			var data = new PcfData();
+			bool multi = PathFileNames != null;
+			var importer = multi ? new PcfImporter(data, PathFileNames) : new PcfImporter(data, PathFileName);
+			if (importer.Import() != Results.Success) return Failed(importer);
+			var selector = new PipelineSelector(data, multi);
+			Results result = selector.Select();
+			if (result == Results.UserAbort) return WizardResult.Cancelled;
+			if (result != Results.Success) return Failed(selector);
+			var processor = new PcfProcessor(data);
+			result = processor.Process();
+			if (result != Results.Success && result != Results.SuccessSkipped) return Failed(processor);
+			FillTables(data.Idents);
+			return WizardResult.Success;
+		}
+
+		private WizardResult Failed(PcfBase step)
+		{
+			LastError = step.LastError + " (" + step.LastErrorAdditional + ")";
+			return WizardResult.Failure;
+		}
+
+		/// <summary>
+		/// The first point is the origin. A bend's start point carries its radius to the
+		/// intersection point after it, which becomes the route point; its end point, the ident
+		/// after that, is left out. POLYDIF holds each point's DX and DY from the previous route
+		/// point and its Z.
+		/// </summary>
+		private void FillTables(List<Ident> idents)
+		{
+			DataTable origin = GetResultTable("di_ORIGIN"), polydif = GetResultTable("di_POLYDIF"), diam = GetResultTable("di_DIAM");
+			foreach (DataTable table in new[] { origin, polydif, diam })
+			{
+				foreach (DataRow row in table.Select()) row.Delete();
+			}
+			Point3D previous = null;
+			double radius = 0.0;
+			bool afterBend = false;
+			foreach (Ident ident in idents)
+			{
+				if (ident.Type == PipeType.Bend)
+				{
+					radius = ident.Radius > 0.0 ? ident.Radius : 0.0;
+					afterBend = false;
+					if (previous != null) continue;
+				}
+				else if (afterBend && ident != idents[idents.Count - 1])
+				{
+					afterBend = false;
+					continue;
+				}
+				Point3D p = ident.Coordinates;
+				DataRow row = (previous == null ? origin : polydif).NewRow();
+				row["IDENT"] = ident.Reference;
+				if (previous == null)
+				{
+					row["X-S"] = p.X;
+					row["Y-S"] = p.Y;
+					row["Z-S"] = p.Z;
+					origin.Rows.Add(row);
+				}
+				else
+				{
+					row["DX-N"] = p.X - previous.X;
+					row["DY-N"] = p.Y - previous.Y;
+					row["Z-N"] = p.Z;
+					row["BENDRAD"] = radius;
+					polydif.Rows.Add(row);
+					afterBend = radius > 0.0;
+					radius = 0.0;
+				}
+				DataRow diamRow = diam.NewRow();
+				diamRow["IDENT"] = ident.Reference;
+				diamRow["DOUT"] = ident.Diameter;
+				diam.Rows.Add(diamRow);
+				previous = p;
+			}
+			foreach (string tableName in TableNamesPerCategory(TableCategories.ResultToBeStoredInDb))
+			{
+				DataRow[] rows = TableOfTables?.Select("ShortName='" + tableName.TableNameOnly() + "'");
+				if (rows != null && rows.Length > 0) rows[0]["Status"] = RequiredDataStatus.Data.ToKey();
+			}
 		}
 
 		/// <summary>

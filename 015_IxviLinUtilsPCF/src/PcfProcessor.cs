@@ -583,12 +583,18 @@ namespace IxviLin.Utils.PCF
             };
 
             // Positions may begin above 0 if the components holding the low numbers are gone, so
-            // search until the first one that exists.
+            // search until the first one that exists; positions never exceed the component count.
+            int count = _data.Pipelines.Sum(p => p.Components.Count);
             do // find first unskipped component
             {
                 current = GetAnyComponentByPosition(seq);
                 seq++;
-            } while (current == null);
+            } while (current == null && seq <= count);
+            if (current == null)
+            {
+                Error(Results.ProcessError, "No component to import.", "No component got a position in PcfProcessor.GenerateIdents()");
+                return;
+            }
             seq--;
             do
             {

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 
 using IxviLin.Common.Core.Entities;
@@ -115,15 +116,15 @@ namespace IxviLin.Utils.PCF
 
             string sX = raw.GetWord(0);
             if (String.IsNullOrEmpty(sX)) return;
-            if (!Double.TryParse(sX, out x)) return;
+            if (!Double.TryParse(sX, NumberStyles.Float, CultureInfo.InvariantCulture, out x)) return;
 
             string sY = raw.GetWord(1);
             if (String.IsNullOrEmpty(sY)) return;
-            if (!Double.TryParse(sY, out y)) return;
+            if (!Double.TryParse(sY, NumberStyles.Float, CultureInfo.InvariantCulture, out y)) return;
 
             string sZ = raw.GetWord(2);
             if (String.IsNullOrEmpty(sZ)) return;
-            if (!Double.TryParse(sZ, out z)) return;
+            if (!Double.TryParse(sZ, NumberStyles.Float, CultureInfo.InvariantCulture, out z)) return;
 
             Origin = new Point3D(x, y, z);
         }
