@@ -121,7 +121,10 @@ Partial Class FormLicenseSelect
         '
         'NodesImageList
         '
-        Me.NodesImageList.ImageStream = CType(resources.GetObject("NodesImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.NodesImageList.ImageSize = New System.Drawing.Size(32, 32)
+        For Each imageKey As String In New String() {"ServerGray", "ServerGreen", "ServerRed", "DongleGray", "DongleGreen", "LicenseGray", "LicenseGreen", "DefaultLicense", "Empty", "NoScan"}
+            Me.NodesImageList.Images.Add(CType(resources.GetObject("NodesImageList." & imageKey), System.Drawing.Image))
+        Next
         Me.NodesImageList.TransparentColor = System.Drawing.Color.Transparent
         Me.NodesImageList.Images.SetKeyName(0, "ServerGray")
         Me.NodesImageList.Images.SetKeyName(1, "ServerGreen")

@@ -785,7 +785,7 @@ Public Class FormLicenseSelect
                         InstanceContainer.CodeMeterSettings.Type = InjectionContainer.KeyDeterminator.KeyFormat()
 
                         'Make sure the classic version of the dongle is handled correctly
-                        If InstanceContainer.CodeMeterSettings.Type <> LicenseType.IxviLin Then
+                        If InstanceContainer.CodeMeterSettings.Type <> LicenseType.Network Then
                             ' Reached only while the access mode is Local. HandleOldKeyFormat
                             ' closes the form, and the Exit Sub skips the remaining servers and
                             ' the summary messages.

@@ -1,6 +1,7 @@
 using Infragistics.Win;
 using Infragistics.Win.UltraWinListBar;
 using Infragistics.Win.UltraWinListView;
+using Appearance = Infragistics.Win.Appearance;
 using IxviLin.Common.Core;
 using System;
 using System.Drawing;

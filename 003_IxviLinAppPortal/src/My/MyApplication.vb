@@ -232,6 +232,9 @@ Partial Friend Class MyApplication
         Return True
     End Function
 
+    ' The PCL and batch handlers need PclControlForm (016), ModPCLCalls and FormBusy, which come
+    ' into the build with the PCL issue; until then PCL is not defined.
+#If PCL Then
     ''' <summary>
     ''' Handles PCL launch event.  Sets the necessary IsExecutingPcl
     ''' flag to true and then shows the PCL control form modally.
@@ -288,7 +291,7 @@ Partial Friend Class MyApplication
         EventLogger.LogVerbose("My.BatchProcess")
         Try
             ModPCLCalls.PCL_ExtendCDM(True)
-            ModPCLCalls.PCL_WaitOn(WaitState.False)
+            ModPCLCalls.PCL_WaitOn(WaitState.Nothing)
             ModPCLCalls.PCL_OpenProject(pleDbs)
             ModPCLCalls.PCL_SetBack(1)
             ModPCLCalls.PCL_Process(6)
@@ -315,6 +318,7 @@ Partial Friend Class MyApplication
         ModPCLCalls.PCL_ExitPle()
     End Sub
 
+#End If
 #End Region
 
 End Class

@@ -1,0 +1,13 @@
+// Stand-in for Infragistics.Win.Appearance (see README): the look a control or item takes on.
+using System.Drawing;
+
+namespace Infragistics.Win
+{
+    public class Appearance
+    {
+        public Color BackColor { get; set; } = Color.Empty;
+        public object Image { get; set; }
+        public string TextHAlignAsString { get; set; }
+        public string TextVAlignAsString { get; set; }
+    }
+}

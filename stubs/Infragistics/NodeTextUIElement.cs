@@ -1,0 +1,7 @@
+// Stand-in for Infragistics.Win.UltraWinTree.NodeTextUIElement (see README): the text of a tree node.
+namespace Infragistics.Win.UltraWinTree
+{
+    public class NodeTextUIElement : UIElement
+    {
+    }
+}
