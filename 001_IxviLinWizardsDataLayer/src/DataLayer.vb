@@ -312,9 +312,9 @@ Public Class DataLayer
 
 
                         ' Key columns are qualified by the last joined table if it has them, then
-                        ' by strTable, then by the row's own table. The table looked up must
-                        ' already be in CoDataSet.
-                        If colTablesAdded.Contains(strTable1) AndAlso CoDataSet.Tables(strTable1).Columns.Contains(oAdoptedColumn.ColumnName) Then
+                        ' by strTable, then by the row's own table. A table not in CoDataSet
+                        ' passes on to the next choice.
+                        If colTablesAdded.Contains(strTable1) AndAlso CoDataSet.Tables(strTable1)?.Columns.Contains(oAdoptedColumn.ColumnName) Then
                             boolContainsColumn = True
                         ElseIf colTableAliases.Contains(strTable1) Then
                             boolContainsColumn = CoDataSet.Tables(colTableAliases.Item(strTable1)).Columns.Contains(oAdoptedColumn.ColumnName)
@@ -326,7 +326,7 @@ Public Class DataLayer
 
                         If boolContainsColumn Then
                             strQuery = strQuery & strTable1 & "." & oAdoptedColumn.ColumnName & " = ? AND  "
-                        ElseIf CoDataSet.Tables(strTable).Columns.Contains(oAdoptedColumn.ColumnName) Then
+                        ElseIf CoDataSet.Tables(strTable)?.Columns.Contains(oAdoptedColumn.ColumnName) Then
                             strQuery = strQuery & strTable & "." & oAdoptedColumn.ColumnName & " = ? AND  "
                         Else
                             strQuery = strQuery & oRow.Table.TableName & "." & oAdoptedColumn.ColumnName & " = ? AND  "
@@ -472,8 +472,8 @@ Public Class DataLayer
                     oChildRelationsToLoad(0) = oRelation
                     strChildTable = oRelation.ChildTable.TableName
                     ' Recursion goes one level deeper only when the join raised the row count of
-                    ' that table. The table must already be in CoDataSet before its count is read.
-                    intChildsLoadedBefore = CoDataSet.Tables(strChildTable).Rows.Count
+                    ' that table. A table not yet in CoDataSet counts as empty.
+                    intChildsLoadedBefore = If(CoDataSet.Tables(strChildTable)?.Rows.Count, 0)
 
                     LoadMeDataJoin(strChildTable, {oParentRow}, oChildRelationsToLoad)
 
