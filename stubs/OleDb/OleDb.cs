@@ -29,7 +29,7 @@ public class OleDbConnection : DbConnection
     protected override void Dispose(bool disposing) { if (disposing) Inner.Dispose(); base.Dispose(disposing); }
 }
 
-public class OleDbCommand
+public class OleDbCommand : System.IDisposable
 {
     internal readonly SqliteCommand Inner;
 
@@ -40,6 +40,9 @@ public class OleDbCommand
     }
 
     public OleDbParameterCollection Parameters { get; }
+    public int ExecuteNonQuery() => Inner.ExecuteNonQuery();
+    public object ExecuteScalar() => Inner.ExecuteScalar();
+    public void Dispose() => Inner.Dispose();
 }
 
 public class OleDbParameterCollection
