@@ -45,6 +45,9 @@ Public Class CoreApplication
 
         EventLogger.LogInfo("Licence: " & key.ClientDescription())
         _canStartup = True
+        ' The main window handles the command line (a project or a PCL script) once it shows.
+        Dim main As FormMain = TryCast(TryCast(sender, WindowsFormsApplicationBase)?.ApplicationContext.MainForm, FormMain)
+        If main IsNot Nothing Then main.StartupCommandLine = e.CommandLine
     End Sub
 
     ''' <summary>

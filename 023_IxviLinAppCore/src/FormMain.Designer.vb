@@ -21,6 +21,10 @@ Partial Class FormMain
     Private Sub InitializeComponent()
         Me.MenuMain = New System.Windows.Forms.MenuStrip()
         Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileNew = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileOpen = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
         Me.SuspendLayout()
@@ -35,9 +39,30 @@ Partial Class FormMain
         '
         'MenuFile
         '
-        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFileExit})
+        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFileNew, Me.MenuFileOpen, Me.MenuFileSave, Me.MenuFileClose, Me.MenuFileExit})
         Me.MenuFile.Name = "MenuFile"
         Me.MenuFile.Text = "&File"
+        '
+        'MenuFileNew
+        '
+        Me.MenuFileNew.Name = "MenuFileNew"
+        Me.MenuFileNew.Text = "&New project..."
+        '
+        'MenuFileOpen
+        '
+        Me.MenuFileOpen.Name = "MenuFileOpen"
+        Me.MenuFileOpen.Text = "&Open project..."
+        '
+        'MenuFileSave
+        '
+        Me.MenuFileSave.Name = "MenuFileSave"
+        Me.MenuFileSave.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.MenuFileSave.Text = "&Save"
+        '
+        'MenuFileClose
+        '
+        Me.MenuFileClose.Name = "MenuFileClose"
+        Me.MenuFileClose.Text = "&Close project"
         '
         'MenuFileExit
         '
@@ -62,5 +87,9 @@ Partial Class FormMain
 
     Friend WithEvents MenuMain As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -10,26 +10,110 @@ Public Class FormMain
     ''' <summary>Batch-processes the project (FormBusy and BatchProcess, in My.MyApplication).</summary>
     Public Event RunBatch(ByVal pleDbs As String)
 
-    Private _projectName As String = ""
+    Private _project As Project
 
-    ''' <summary>The open project's name, shown in the title; empty while no project is open.</summary>
-    Public Property ProjectName As String
+    ''' <summary>The open project, or Nothing.</summary>
+    Public ReadOnly Property Project As Project
         Get
-            Return _projectName
+            Return _project
         End Get
-        Set(ByVal value As String)
-            _projectName = If(value, "")
-            Text = If(_projectName = "", "IxviLin", "IxviLin - " & _projectName)
-        End Set
     End Property
 
+    ''' <summary>The open project's name, shown in the title; empty while no project is open.</summary>
+    Public ReadOnly Property ProjectName As String
+        Get
+            Return If(_project Is Nothing, "", _project.Name)
+        End Get
+    End Property
+
+    ''' <summary>The command line the program was started with, handled once the window shows.</summary>
+    Public Property StartupCommandLine As IList(Of String)
+
+    Private Sub SetProject(ByVal value As Project)
+        _project = value
+        Text = If(_project Is Nothing, "IxviLin", "IxviLin - " & _project.Name)
+    End Sub
+
+    Public Sub NewProject(ByVal path As String)
+        If Not CloseProject() Then Return
+        SetProject(Project.Create(path))
+    End Sub
+
+    Public Sub OpenProject(ByVal path As String)
+        If Not CloseProject() Then Return
+        SetProject(Project.Open(path))
+    End Sub
+
+    Public Sub SaveProject()
+        If _project IsNot Nothing Then _project.Save()
+    End Sub
+
     ''' <summary>
-    ''' A second start of the program hands its command line to this window (through
-    ''' CoreApplication.HandleApplicationStartupNextInstance).
+    ''' Closes the open project; with unsaved changes the user is asked whether to save them
+    ''' (saveChanges answers in his place). False when he cancels.
+    ''' </summary>
+    Public Function CloseProject(Optional ByVal saveChanges As Boolean? = Nothing) As Boolean
+        If _project Is Nothing Then Return True
+        If _project.HasChanges Then
+            If Not saveChanges.HasValue Then
+                Select Case MessageBox.Show(Me, "Save the changes to " & _project.Name & "?", "IxviLin", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                    Case DialogResult.Cancel
+                        Return False
+                    Case DialogResult.Yes
+                        saveChanges = True
+                End Select
+            End If
+            If saveChanges.GetValueOrDefault() Then _project.Save()
+        End If
+        SetProject(Nothing)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' A command line (at start, or from a second start of the program): a project file is opened,
+    ''' a PCL script is run with the projects that follow it.
     ''' </summary>
     Public Sub HandleCommandLine(ByVal args As IList(Of String))
         EventLogger.LogInfo("FormMain.HandleCommandLine: " & String.Join(" ", args))
         Activate()
+        If args.Count = 0 Then Return
+        If args(0).EndsWith(".pcl", StringComparison.OrdinalIgnoreCase) Then
+            Dim arg As Func(Of Integer, String) = Function(i) If(args.Count > i, args(i), "")
+            RaiseEvent RunPCL(args(0), arg(1), arg(2), arg(3))
+        ElseIf args(0).EndsWith(Project.Extension, StringComparison.OrdinalIgnoreCase) Then
+            OpenProject(args(0))
+        End If
+    End Sub
+
+    Private Sub FormMain_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        If StartupCommandLine IsNot Nothing Then HandleCommandLine(StartupCommandLine)
+    End Sub
+
+    Private Sub FormMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        e.Cancel = Not CloseProject()
+    End Sub
+
+    Private Function AskProjectFile(ByVal dialog As FileDialog) As String
+        dialog.Filter = "IxviLin projects (*" & Project.Extension & ")|*" & Project.Extension
+        Return If(dialog.ShowDialog(Me) = DialogResult.OK, dialog.FileName, Nothing)
+    End Function
+
+    Private Sub MenuFileNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuFileNew.Click
+        Dim path As String = AskProjectFile(New SaveFileDialog())
+        If path IsNot Nothing Then NewProject(path)
+    End Sub
+
+    Private Sub MenuFileOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuFileOpen.Click
+        Dim path As String = AskProjectFile(New OpenFileDialog())
+        If path IsNot Nothing Then OpenProject(path)
+    End Sub
+
+    Private Sub MenuFileSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuFileSave.Click
+        SaveProject()
+    End Sub
+
+    Private Sub MenuFileClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuFileClose.Click
+        CloseProject()
     End Sub
 
     Private Sub MenuFileExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuFileExit.Click
