@@ -48,6 +48,7 @@ Public Class CoreApplication
         ' The main window handles the command line (a project or a PCL script) once it shows.
         Dim main As FormMain = TryCast(TryCast(sender, WindowsFormsApplicationBase)?.ApplicationContext.MainForm, FormMain)
         If main IsNot Nothing Then main.StartupCommandLine = e.CommandLine
+        ModApplication.CheckForNewVersion(True)
     End Sub
 
     ''' <summary>

@@ -26,12 +26,14 @@ Partial Class FormMain
         Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -69,6 +71,17 @@ Partial Class FormMain
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
         '
+        'MenuHelp
+        '
+        Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
+        Me.MenuHelp.Name = "MenuHelp"
+        Me.MenuHelp.Text = "&Help"
+        '
+        'MenuHelpCheckVersion
+        '
+        Me.MenuHelpCheckVersion.Name = "MenuHelpCheckVersion"
+        Me.MenuHelpCheckVersion.Text = "Check for new &version"
+        '
         'FormMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -92,4 +105,6 @@ Partial Class FormMain
     Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class

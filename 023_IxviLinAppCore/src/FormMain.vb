@@ -120,4 +120,8 @@ Public Class FormMain
         Close()
     End Sub
 
+    Private Sub MenuHelpCheckVersion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuHelpCheckVersion.Click
+        If ModApplication.CheckForNewVersion(False) Is Nothing Then Messages.InfoMsg("Internet access is not allowed in the settings.")
+    End Sub
+
 End Class

@@ -15,4 +15,23 @@ Public Module ModApplication
         Helpers.ApiFactory.DisposeApi()
     End Sub
 
+    ''' <summary>
+    ''' Looks for a newer version of the program, only where internet access is allowed, and tells the
+    ''' user what it found when the check ends: a newer version, none, or the error it met.
+    ''' </summary>
+    Public Function CheckForNewVersion(ByVal delayed As Boolean) As VersionCheck.VersionCheck
+        If Not GlobalSettings.Instance.InternetAccessAllowed Then Return Nothing
+        Dim check As New VersionCheck.VersionCheck(Reflection.Assembly.GetEntryAssembly().GetName().Version, GlobalSettings.Instance.TestMode)
+        AddHandler check.FinishedVersionCheck,
+            Sub()
+                If check.ErrorOccurred Then
+                    Messages.WarnMsg(check.Message, check.ErrorInformation)
+                Else
+                    Messages.InfoMsg(check.Message)
+                End If
+            End Sub
+        If delayed Then check.CheckNewVersionsDelayed() Else check.CheckNewVersions()
+        Return check
+    End Function
+
 End Module
