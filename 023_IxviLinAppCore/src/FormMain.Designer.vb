@@ -26,6 +26,11 @@ Partial Class FormMain
         Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImportPcf = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImportPcfRoute = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuExport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuExportPcf = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
@@ -33,7 +38,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -71,6 +76,33 @@ Partial Class FormMain
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
         '
+        'MenuImport
+        '
+        Me.MenuImport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuImportPcf, Me.MenuImportPcfRoute})
+        Me.MenuImport.Name = "MenuImport"
+        Me.MenuImport.Text = "&Import"
+        '
+        'MenuImportPcf
+        '
+        Me.MenuImportPcf.Name = "MenuImportPcf"
+        Me.MenuImportPcf.Text = "&PCF file..."
+        '
+        'MenuImportPcfRoute
+        '
+        Me.MenuImportPcfRoute.Name = "MenuImportPcfRoute"
+        Me.MenuImportPcfRoute.Text = "PCF &route to CSV/PLT..."
+        '
+        'MenuExport
+        '
+        Me.MenuExport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExportPcf})
+        Me.MenuExport.Name = "MenuExport"
+        Me.MenuExport.Text = "&Export"
+        '
+        'MenuExportPcf
+        '
+        Me.MenuExportPcf.Name = "MenuExportPcf"
+        Me.MenuExportPcf.Text = "&PCF file..."
+        '
         'MenuHelp
         '
         Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
@@ -105,6 +137,11 @@ Partial Class FormMain
     Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImportPcf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImportPcfRoute As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExportPcf As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -1,3 +1,7 @@
+Imports IxviLin.Utils.PCF
+Imports IxviLin.Utils.PCF.Enums
+Imports IxviLin.Wizards
+
 ''' <summary>
 ''' The main window: its menu bar opens the jobs on the open project. Each menu item asks for what
 ''' it needs and hands it to a public method that does the work, which tests call directly.
@@ -122,6 +126,82 @@ Public Class FormMain
 
     Private Sub MenuHelpCheckVersion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuHelpCheckVersion.Click
         If ModApplication.CheckForNewVersion(False) Is Nothing Then Messages.InfoMsg("Internet access is not allowed in the settings.")
+    End Sub
+
+    ''' <summary>
+    ''' Runs a wizard of the C# wizard base on the open project in the order its interface gives:
+    ''' the tables it needs, the units, the checks, then the wizard itself, which changes the
+    ''' project's tables in memory.
+    ''' </summary>
+    Public Function RunWizard(ByVal wizard As Core2.Wizard) As Core2.WizardResult
+        Dim tables As DataTable() = wizard.WhatTablesAreNeeded().Select(Function(name) _project.Tables.Tables(name)).ToArray()
+        wizard.SetTables(tables)
+        Dim length As New Core2.UnitStructure(0, "Length", _project.LengthUnit, 1.0)
+        Dim force As New Core2.UnitStructure(0, "Force", _project.ForceUnit, 1.0)
+        Dim time As New Core2.UnitStructure(0, "Time", "s", 1.0)
+        wizard.SetUnits(length, force, time)
+        If wizard.IsConnectionStringNeeded() Then wizard.ConnectionString = _project.ConnectionString
+        If wizard.IsProjectNameNeeded() Then wizard.ProjectName = _project.Name
+        Dim unacceptable = wizard.WhatDataAreUnacceptable()
+        If unacceptable.Count > 0 Then
+            Messages.ErrorMsg("These tables can not be changed now: " & String.Join(", ", unacceptable.Keys))
+            Return Core2.WizardResult.Failure
+        End If
+        Dim overwritten = wizard.WhatDataWillBeOverwritten()
+        If overwritten.Count > 0 AndAlso Not Messages.ConfirmMsg("The data of " & String.Join(", ", overwritten.Keys) & " will be overwritten.", "", "Continue?") Then
+            Return Core2.WizardResult.Cancelled
+        End If
+        Return wizard.RunWizard()
+    End Function
+
+    ''' <summary>Imports PCF files into the open project's input tables (pipelines chosen in FormSelect).</summary>
+    Public Function ImportPcf(ByVal files As String()) As Core2.WizardResult
+        Dim wizard As New PcfInterface With {.PathFileNames = files}
+        Dim result As Core2.WizardResult = RunWizard(wizard)
+        If result = Core2.WizardResult.Failure AndAlso wizard.LastError IsNot Nothing Then Messages.ErrorMsg(wizard.LastError)
+        Return result
+    End Function
+
+    ''' <summary>Processes a PCF file's route and writes its idents as CSV, or as a gnuplot script (.plt).</summary>
+    Public Function ExportPcfRoute(ByVal pcfFile As String, ByVal target As String) As Results
+        Dim data As New PcfData()
+        Dim result As Results = New PcfImporter(data, pcfFile).Import()
+        If result = Results.Success Then result = New PipelineSelector(data, False).Select()
+        If result = Results.Success Then result = New PcfProcessor(data).Process()
+        If result <> Results.Success AndAlso result <> Results.SuccessSkipped Then Return result
+        Dim utilities As New PcfUtilities(data)
+        Return If(target.EndsWith(".plt", StringComparison.OrdinalIgnoreCase), utilities.ExportPlt(target), utilities.ExportCsv(target))
+    End Function
+
+    ''' <summary>Writes the open project's pipeline to a PCF file.</summary>
+    Public Function ExportPcf(ByVal file As String) As Results
+        Dim exporter As New PcfExporter(New PcfData(), file, _project.Name)
+        exporter.SetTables(_project.Tables.Tables("di_ORIGIN"), _project.Tables.Tables("di_POLYDIF"), _project.Tables.Tables("do_SHAPEB"))
+        Dim result As Results = exporter.SetUnits(New Core2.UnitStructure(0, "Length", _project.LengthUnit, 1.0),
+                                                  New Core2.UnitStructure(0, "Force", _project.ForceUnit, 1.0), Nothing)
+        Return If(result = Results.Success, exporter.Export(), result)
+    End Function
+
+    Private Sub MenuImportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuImportPcf.Click
+        Using dialog As New OpenFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf", .Multiselect = True}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then ImportPcf(dialog.FileNames)
+        End Using
+    End Sub
+
+    Private Sub MenuImportPcfRoute_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuImportPcfRoute.Click
+        Using open As New OpenFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf"}, save As New SaveFileDialog With {.Filter = "CSV (*.csv)|*.csv|gnuplot (*.plt)|*.plt"}
+            If open.ShowDialog(Me) <> DialogResult.OK OrElse save.ShowDialog(Me) <> DialogResult.OK Then Return
+            Dim result As Results = ExportPcfRoute(open.FileName, save.FileName)
+            If result <> Results.Success Then Messages.ErrorMsg("The PCF route could not be written: " & result.ToString())
+        End Using
+    End Sub
+
+    Private Sub MenuExportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuExportPcf.Click
+        Using dialog As New SaveFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf"}
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
+            Dim result As Results = ExportPcf(dialog.FileName)
+            If result <> Results.Success Then Messages.ErrorMsg("The PCF file could not be written: " & result.ToString())
+        End Using
     End Sub
 
 End Class

@@ -7,3 +7,13 @@ CREATE TABLE [Info] ([ID] INT, [Norm] INT, [Material] INT, [L_UNIT] TEXT, [F_UNI
 CREATE TABLE [Functions] ([Code] INT, [ShortName] TEXT, [LongName] TEXT, [Status] INT, PRIMARY KEY ([Code]));
 
 INSERT INTO [Info] ([ID], [Norm], [Material], [L_UNIT], [F_UNIT]) VALUES (1, 0, 0, 'mm', 'N');
+
+-- PCF import and export: the route's origin, its polygon (bends with their radii) and diameters.
+CREATE TABLE [di_ORIGIN] ([IDENT] TEXT, [X-S] DOUBLE, [Y-S] DOUBLE, [Z-S] DOUBLE, [SNODE] INT, [SAX-L] DOUBLE, [SAX-LP] DOUBLE, PRIMARY KEY ([IDENT]));
+CREATE TABLE [di_POLYDIF] ([IDENT] TEXT, [DX-N] DOUBLE, [DY-N] DOUBLE, [Z-N] DOUBLE, [BENDRAD] DOUBLE, [ETYPE] TEXT, [BEND_EL] DOUBLE, [PIPE_EL] DOUBLE, [EXT] INT, [N-KINK] INT, [L-SEGM] DOUBLE, PRIMARY KEY ([IDENT]));
+CREATE TABLE [di_DIAM] ([IDENT] TEXT, [DOUT] DOUBLE, PRIMARY KEY ([IDENT]));
+CREATE TABLE [do_SHAPEB] ([IDENT] TEXT, [M-X] DOUBLE, [M-Y] DOUBLE, [M-Z] DOUBLE, [T1-X] DOUBLE, [T1-Y] DOUBLE, [T1-Z] DOUBLE, [T2-X] DOUBLE, [T2-Y] DOUBLE, [T2-Z] DOUBLE, PRIMARY KEY ([IDENT]));
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('ORIGIN', 'Origin', 'E', 'I', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('POLYDIF', 'Polygon', 'E', 'I', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('DIAM', 'Diameters', 'E', 'I', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('SHAPEB', 'Bend shapes', 'E', 'O', '', '');

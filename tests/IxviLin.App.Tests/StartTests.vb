@@ -17,10 +17,7 @@ Imports Infragistics.Win.UltraWinTree
 Public Class StartTests
 
     Shared Sub New()
-        StatusVectorContainer.StatusVector = Marshal.AllocHGlobal(33 * 4)
-        For i As Integer = 0 To 32
-            StatusVectorContainer.WriteStatusVector(i, 0)
-        Next
+        MessagesToLog.Ensure()
     End Sub
 
     Private Shared Function LogText() As String
