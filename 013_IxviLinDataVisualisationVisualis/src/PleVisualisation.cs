@@ -39,6 +39,7 @@ using Color = System.Drawing.Color;
 using Enum = System.Enum;
 using Environment = System.Environment;
 using Math = System.Math;
+using GcHelper = IxviLin.Common.Core.Utils.GcHelper;
 using Point = System.Drawing.Point;
 using Point3D = devDept.Geometry.Point3D;
 using Label = devDept.Eyeshot.Labels.Label;
@@ -52,6 +53,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
     private ToolBarButton _selectButton;
     private PipelineType _type;
     private bool _rightClick;
+    private bool _handlersAttached;
     private readonly ContextMenuStrip _contextMenuStrip;
     private readonly Dictionary<ContextMenuSection, ToolStripItemCollection> _contextMenuListDictionary;
     private Point3D _measureFromPoint;
@@ -148,17 +150,18 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
       Id = id;
       try
       {
+        _pipelineDrawer = null;
         // IsDrawingFinished starts as true so that the empty, too-large and out-of-memory paths
         // leave the control in a finished state. It becomes false only once a drawer has actually
         // been created.
         IsDrawingFinished = true; // start supposing tha drawing is finished and that then nothing will change
         _type = type;
-        if (!mainTables.HasData(TableName.Element))
+        if (!mainTables.HasData(TableName.Elemnts))
         {
           Messages.InfoMsg("No data to visualise.");
           OnDrawingCancelled();
         }
-        else if (mainTables[TableName.Element].Rows.Count > 15000)
+        else if (mainTables[TableName.Elemnts].Rows.Count > 15000)
         {
           Messages.ErrorMsg("Too many elements to visualise. Please reduce the number of elements to below " + 15000 + ".");
           OnDrawingCancelled();
@@ -169,8 +172,8 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
           Pipeline = new PlePipeline(mainTables, new GradientColorPicker(), _type, colorData, projectInfo, sisData);
           _pipelineDrawer = new FullPipelineDrawer(Pipeline);
         }
-        // _pipelineDrawer remains from any earlier successful call. When a later call here is
-        // rejected, this check alone does not stop the earlier drawer from being started again.
+        // _pipelineDrawer is set only when this call created a drawer, so a rejected call starts
+        // no work.
         if (viewPortMain != null && _pipelineDrawer != null)
         {
           viewPortMain.StartWork(_pipelineDrawer);
@@ -205,9 +208,12 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
 
       viewPortMain.Invalidate();
 
-      // FinishDraw runs once for every DrawPipeline call that starts work, and each run adds fresh
-      // handlers. The WorkFailed handler that calls OnDrawingFinishedOrCancelled is attached after
-      // the exception handler, so for a failure it runs last.
+      // The handlers are attached by the first draw only, so each event fires once per work. The
+      // WorkFailed handler that calls OnDrawingFinishedOrCancelled is attached after the exception
+      // handler, so for a failure it runs last.
+      if (_handlersAttached)
+        return;
+      _handlersAttached = true;
       viewPortMain.WorkFailed += (sender, args) =>
       {
         OnDrawingException(sender, new DrawingExceptionEventArgs { Message = args.Error });
@@ -414,7 +420,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
 
     private void ClearDistanceInfo(object sender, EventArgs e)
     {
-      Pipeline.Labels.LayerLabels[LayerType.DistanceLabel].Clear();
+      Pipeline.Labels.LayerLabels[LayerType.DistanceMeasurement].Clear();
       ResetLabels(true);
     }
 
@@ -434,11 +440,9 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
       ViewPortHelper.EyeshotBug7092Workaround(Pipeline);
       // Labels are rebuilt from the layer lists in a fixed order. The viewport label indices used
       // by mouse handling refer to this list as it stands at the time of use.
-      viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[LayerType.Ends]);
-      viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[LayerType.ElementNumber]);
-      viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[LayerType.Node]);
-      viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[LayerType.DataValue]);
-      viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[LayerType.DistanceLabel]);
+      // The pipeline's label layers; some exist only when the project has their data (idents).
+      foreach (var layer in new[] { LayerType.Idents, LayerType.ElementInformation, LayerType.NodeNumbers, LayerType.PolygonPoints, LayerType.DistanceMeasurement }.Where(Pipeline.Labels.LayerLabels.ContainsKey))
+        viewPortMain.Labels.AddRange(Pipeline.Labels.LayerLabels[layer]);
       if (doRefresh)
       {
         viewPortMain.Refresh();
@@ -535,12 +539,12 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
                 label.Selected = true;
               }
               viewPortMain.Refresh();
-              var pipelineLength = Pipeline.MainTables[TableName.Pipeline].Rows[0];
+              var pipelineLength = Pipeline.MainTables[TableName.Origin].Rows[0];
               // Node rows are looked up by position: node number minus one minus
               // Pipeline.NodeOffset. With NodeOffset 100, node 105 maps to row 4. This assumes the
               // Node table holds consecutive node numbers in order, starting at NodeOffset + 1.
-              var fromNode = Pipeline.MainTables[TableName.Node].Rows[_measureFromPointLabel.NodeIds[0] - 1 - Pipeline.NodeOffset];
-              var toNode = Pipeline.MainTables[TableName.Node].Rows[pointLabelInfo.NodeIds[0] - 1 - Pipeline.NodeOffset];
+              var fromNode = Pipeline.MainTables[TableName.Nodes].Rows[_measureFromPointLabel.NodeIds[0] - 1 - Pipeline.NodeOffset];
+              var toNode = Pipeline.MainTables[TableName.Nodes].Rows[pointLabelInfo.NodeIds[0] - 1 - Pipeline.NodeOffset];
               var pipelineStartPoint = pipelineLength.Parse3DPointPosfix("S");
               // Both measured points are shifted by the pipeline start point read from the first
               // Pipeline row, the same origin the drawn model uses. Without this shift the
@@ -730,7 +734,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
       {
         // Diameter is shown only when a Material table exists and the value is positive.
         // Non-positive or unavailable values show "---", as wall thickness and bend radius do.
-        info += Environment.NewLine + "Diameter: \t" + (Pipeline.MainTables.HasData(TableName.Material) && pipeElem.ElementData.Diameter > 0 ? pipeElem.ElementData.Diameter.FormatUsingSettings() + " " + Pipeline.ProjectInfo.LengthUnits : "---");
+        info += Environment.NewLine + "Diameter: \t" + (Pipeline.MainTables.HasData(TableName.PipeMat) && pipeElem.ElementData.Diameter > 0 ? pipeElem.ElementData.Diameter.FormatUsingSettings() + " " + Pipeline.ProjectInfo.LengthUnits : "---");
       }
       if (_elementInfo.Contains("wallthickness"))
       {
@@ -761,7 +765,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
 
     private Entity GetSelectedEntity()
     {
-      var layerName = visualisationControl.ConfigurationViewModel.IsCenterline ? LayerType.Centerline.ToString() : LayerType.Wireframe.ToString();
+      var layerName = visualisationControl.ConfigurationViewModel.IsCenterline ? LayerType.Centerline.ToString() : LayerType.Elements.ToString();
       return viewPortMain.Entities.FirstOrDefault(e => e.LayerName == layerName && e.Selected);
     }
 
@@ -964,13 +968,13 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
             break;
           // marks and labels
           case Keys.G:
-            visualisationControl.ConfigurationViewModel.ChangeIsLayer(LayerType.Mark);
+            visualisationControl.ConfigurationViewModel.ChangeIsLayer(LayerType.PolygonPoints);
             break;
           case Keys.W:
-            visualisationControl.ConfigurationViewModel.ChangeIsLayer(LayerType.Weight);
+            visualisationControl.ConfigurationViewModel.ChangeIsLayer(LayerType.WeakElements);
             break;
           case Keys.K:
-            visualisationControl.ConfigurationViewModel.ChangeIsLabel(LayerType.ElementNumber);
+            visualisationControl.ConfigurationViewModel.ChangeIsLabel(LayerType.ElementInformation);
             break;
           case Keys.N:
             if (visualisationControl.ConfigurationViewModel.IsNodesAvail)

@@ -12,6 +12,7 @@ namespace devDept.Eyeshot.Entities
     public abstract class Entity
     {
         public Point3D[] Vertices { get; set; }
+        public string LayerName { get; set; }
         public bool Selectable { get; set; } = true;
         public bool Selected { get; set; }
         public Color Color { get; set; }

@@ -118,7 +118,9 @@ namespace devDept.Geometry
         }
 
         /// <summary>A plane through the origin normal to the given direction.</summary>
-        public Plane(Vector3D normal) : this(Point3D.Origin, Perpendicular(normal), Vector3D.Cross(normal, Perpendicular(normal))) { }
+        public Plane(Vector3D normal) : this(Point3D.Origin, normal) { }
+
+        public Plane(Point3D origin, Vector3D normal) : this(origin, Perpendicular(normal), Vector3D.Cross(normal, Perpendicular(normal))) { }
 
         public static Plane XY => new Plane(Point3D.Origin, Vector3D.AxisX, Vector3D.AxisY);
 

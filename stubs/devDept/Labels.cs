@@ -29,6 +29,9 @@ namespace devDept.Eyeshot.Labels
 
         public Point3D AnchorPoint { get; set; }
         public bool Selectable { get; set; }
+        public bool Selected { get; set; }
+        public bool Visible { get; set; } = true;
+        public System.Drawing.Point OnScreenPosition { get; set; }
 
         public virtual void GetObjectData(SerializationInfo info, StreamingContext context) => info.AddValue(nameof(AnchorPoint), AnchorPoint);
 

@@ -24,6 +24,10 @@ namespace IxviLin.Common.Visualisation3d.Core.Enums
 		WeakElements,
 		NodeNumbers,
 		ElementInformation,
-		DistanceMeasurement
+		DistanceMeasurement,
+		/// <summary>
+		/// A surface used for cutting the foundation
+		/// </summary>
+		RuledSurface
 	}
 }

@@ -10,40 +10,40 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC.ControlPanel
         #region Definition of lists used in dictionaries
         private static readonly IEnumerable<LayerType> _generalLayersListA = new List<LayerType>
         {
-            LayerType.ActualPipe,
-            LayerType.InspectionData
+            LayerType.Settlements,
+            LayerType.WeakElements
         };
 
         private static readonly IEnumerable<LayerType> _generalLayersListB = new List<LayerType>
         {
-            LayerType.ReferenceProfile
+            LayerType.GroundLevel
         };
 
         private static readonly IEnumerable<LayerType> _schematicOnOfLayersListA = new List<LayerType>
         {
-            LayerType.JointsConnections
+            LayerType.ElasticElements
         };
 
         private static readonly IEnumerable<LayerType> _schematicOnOfLayersListB = new List<LayerType>
         {
-            LayerType.ReferenceProfileJointsConnections
+            LayerType.WaterLevel
         };
 
         private static readonly IEnumerable<LayerType> _dataVisualisationOnOfLayersList = new List<LayerType>
         {
-            LayerType.InspectionDataAnnotation
+            LayerType.DirectionArrow
         };
 
         private static readonly IEnumerable<LayerType> _generalLabelList = new List<LayerType>
         {
-            LayerType.Run,
-            LayerType.Length,
-            LayerType.InspectionDataLabels
+            LayerType.Idents,
+            LayerType.BendIndicators,
+            LayerType.Constraints
         };
 
         private static readonly IEnumerable<LayerType> _schematicLayersAndLabelList = new List<LayerType>
         {
-            LayerType.JointLine
+            LayerType.PolygonPoints
         };
         #endregion
         
@@ -65,8 +65,8 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC.ControlPanel
         /// </summary>
         private static readonly Dictionary<PipelineType, HashSet<LayerType>> _configurationOptions = new Dictionary<PipelineType, HashSet<LayerType>>
         {
-            { PipelineType.PigDetail, new HashSet<LayerType>(new IEnumerable<LayerType>[] { _generalLayersListA, _dataVisualisationOnOfLayersList, _schematicLayersAndLabelList, _schematicOnOfLayersListA, _generalLabelList, _generalLayersListB, _schematicOnOfLayersListB }.SelectMany(e => e))},
-            { PipelineType.PigOverview, new HashSet<LayerType>(new IEnumerable<LayerType>[] { _generalLayersListA, _dataVisualisationOnOfLayersList, _schematicLayersAndLabelList, _schematicOnOfLayersListA, _generalLabelList, _generalLayersListB, _schematicOnOfLayersListB }.SelectMany(e => e)) }
+            { PipelineType.Regular, new HashSet<LayerType>(new IEnumerable<LayerType>[] { _generalLayersListA, _dataVisualisationOnOfLayersList, _schematicLayersAndLabelList, _schematicOnOfLayersListA, _generalLabelList, _generalLayersListB, _schematicOnOfLayersListB }.SelectMany(e => e))},
+            { PipelineType.Schematic, new HashSet<LayerType>(new IEnumerable<LayerType>[] { _generalLayersListA, _dataVisualisationOnOfLayersList, _schematicLayersAndLabelList, _schematicOnOfLayersListA, _generalLabelList, _generalLayersListB, _schematicOnOfLayersListB }.SelectMany(e => e)) }
         };
 
         /// <summary>

@@ -18,6 +18,7 @@ using System.Windows;
 using System.Windows.Media;
 using System.Windows.Media.Imaging;
 using Math = System.Math;
+using ObjectCopier = IxviLin.Common.Core.Utils.ObjectCopier;
 using Size = System.Drawing.Size;
 using Point = System.Drawing.Point;
 using Brushes = System.Drawing.Brushes;

@@ -5,7 +5,6 @@ using IxviLin.Common.Visualisation3d.Core.Coloring;
 using IxviLin.Common.Visualisation3d.Eyeshot.Entities;
 using IxviLin.Common.Visualisation3d.Core.Enums;
 using System;
-using devDept = global::devDept;
 
 namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
 {
@@ -60,7 +59,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
                 return;
 
             // Isolation mode is switched off first so the colouring covers the whole model.
-            _plePipeline.SiS.SetSisState(isolationMode: false);
+            _plePipeline.SiS.SetSisState(hideOuter: false);
 
             if ((_colorData != null)  &&  _colorData.Description.HasTable)
                 _plePipeline.Coloring.ColorPipeline(_colorData, true);
@@ -82,7 +81,7 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
             _plePipeline.Labels.SwitchOffAllUserSelectedLabels();
             // Switching the labels off only hides them; clearing the result-value layer also drops
             // the label data.
-            _plePipeline.Labels.LayerLabels[LayerType.DisplayResultValues].Clear();
+            _plePipeline.Labels.LayerLabels[LayerType.ElementInformation].Clear();
         }
 
         /// <summary>

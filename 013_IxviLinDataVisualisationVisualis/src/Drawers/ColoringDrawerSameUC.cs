@@ -3,7 +3,6 @@
 using IxviLin.Common.Visualisation3d.Core.Coloring;
 using IxviLin.Common.Visualisation3d.Eyeshot.Entities;
 using System.ComponentModel;
-using devDept = global::devDept;
 
 namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
 {

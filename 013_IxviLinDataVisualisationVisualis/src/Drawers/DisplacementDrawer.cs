@@ -60,36 +60,36 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
             // Both displaced layers are added in every mode, so the TurnOn and TurnOff calls below
             // can reach them without a Contains check. Alpha 20 and 30 keep them translucent.
             ViewPortHelper.AddLayerWithEntitites(_plePipeline, (Model)viewportLayout,
-                new Layer(LayerType.PipesDisplaced.ToString(), Color.FromArgb(20, Color.Tomato), null, 3, true));
+                new Layer(LayerType.Elements.ToString(), Color.FromArgb(20, Color.Tomato), null, 3, true));
             ViewPortHelper.AddLayerWithEntitites(_plePipeline, (Model)viewportLayout,
-                new Layer(LayerType.CenterLineDisplaced.ToString(), Color.FromArgb(30, Color.Tomato), null, 3, true));
+                new Layer(LayerType.Centerline.ToString(), Color.FromArgb(30, Color.Tomato), null, 3, true));
             // The displaced layers exist but stay hidden, so only the original shape shows.
             if (_onlyDefineUndisplaced)
             {
-                if (viewportLayout.Layers.Contains(LayerType.PipesDisplaced.ToString()))
-                    viewportLayout.Layers.TurnOff(LayerType.PipesDisplaced.ToString());
-                if (viewportLayout.Layers.Contains(LayerType.CenterLineDisplaced.ToString()))
-                    viewportLayout.Layers.TurnOff(LayerType.CenterLineDisplaced.ToString());
+                if (viewportLayout.Layers.Contains(LayerType.Elements.ToString()))
+                    viewportLayout.Layers.TurnOff(LayerType.Elements.ToString());
+                if (viewportLayout.Layers.Contains(LayerType.Centerline.ToString()))
+                    viewportLayout.Layers.TurnOff(LayerType.Centerline.ToString());
             }
             else
             {
                 ViewPortHelper.AddElementDiameterFixes(_plePipeline, (Model)viewportLayout);
-                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.ArrowUndisplaced);
-                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.ArrowDisplaced);
-                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.Supports);
+                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.DirectionArrow);
+                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.DirectionArrow);
+                ViewPortHelper.ReloadLayerEntities(_plePipeline, (Model)viewportLayout, LayerType.Constraints);
                 // Exactly one of the displaced pipe and displaced centerline layers is left on.
                 // Centerline mode also hides the undisplaced centerline when that layer exists.
                 if (_isCenterline)
                 {
-                    viewportLayout.Layers.TurnOff(LayerType.PipesDisplaced.ToString());
-                    viewportLayout.Layers.TurnOn(LayerType.CenterLineDisplaced.ToString());
-                    if (viewportLayout.Layers.Contains(LayerType.CenterLineUndisplaced.ToString()))
-                        viewportLayout.Layers.TurnOff(LayerType.CenterLineUndisplaced.ToString());
+                    viewportLayout.Layers.TurnOff(LayerType.Elements.ToString());
+                    viewportLayout.Layers.TurnOn(LayerType.Centerline.ToString());
+                    if (viewportLayout.Layers.Contains(LayerType.UndisplacedCenterline.ToString()))
+                        viewportLayout.Layers.TurnOff(LayerType.UndisplacedCenterline.ToString());
                 }
                 else
                 {
-                    viewportLayout.Layers.TurnOn(LayerType.PipesDisplaced.ToString());
-                    viewportLayout.Layers.TurnOff(LayerType.CenterLineDisplaced.ToString());
+                    viewportLayout.Layers.TurnOn(LayerType.Elements.ToString());
+                    viewportLayout.Layers.TurnOff(LayerType.Centerline.ToString());
                 }
             }
             // Regenerate, then recompute the bounding box from the new entities, then repaint.

@@ -3,7 +3,6 @@
 using System.ComponentModel;
 using IxviLin.Common.Visualisation3d.Eyeshot.Entities;
 using System;
-using devDept = global::devDept;
 
 namespace IxviLin.DataVisualisation.Visualisation3dUC.Drawers
 {

@@ -1,0 +1,252 @@
+// Stand-in for Eyeshot's Model control (see README): a plain WinForms control that holds its
+// entities, labels, layers, materials and viewports and runs work units on a background worker
+// (DoWork, then WorkCompleted on the control's thread). Nothing is drawn.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using devDept.Eyeshot.Entities;
+using devDept.Eyeshot.Labels;
+using devDept.Geometry;
+using devDept.Graphics;
+using Label = devDept.Eyeshot.Labels.Label;
+
+namespace devDept.Eyeshot
+{
+    public enum actionType { None, SelectByPick, SelectVisibleByPick, ZoomWindow, Zoom, Pan, Rotate }
+
+    public enum backfaceColorMethodType { Cull, SingleColor, MaterialBackColor }
+
+    public class Layer
+    {
+        public Layer(string name) : this(name, Color.Black, null, 1, true) { }
+
+        public Layer(string name, Color color, string lineTypeName, float lineWeight, bool visible)
+        {
+            Name = name; Color = color; LineTypeName = lineTypeName; LineWeight = lineWeight; Visible = visible;
+        }
+
+        public string Name { get; }
+        public Color Color { get; set; }
+        public string LineTypeName { get; set; }
+        public float LineWeight { get; set; }
+        public bool Visible { get; set; }
+    }
+
+    public class LayerKeyedCollection : List<Layer>
+    {
+        public Layer this[string name] => this.First(l => l.Name == name);
+        public bool Contains(string name) => this.Any(l => l.Name == name);
+        public bool Remove(string name) => RemoveAll(l => l.Name == name) > 0;
+        public void TurnOn(string name) => this[name].Visible = true;
+        public void TurnOff(string name) => this[name].Visible = false;
+    }
+
+    public class EntityList : List<Entity>
+    {
+        public void Add(Entity entity, string layerName)
+        {
+            entity.LayerName = layerName;
+            Add(entity);
+        }
+
+        public void AddRange(IEnumerable<Entity> entities, string layerName)
+        {
+            foreach (var e in entities) Add(e, layerName);
+        }
+
+        /// <summary>The renderer would rebuild its graphics data here.</summary>
+        public void Regen() { }
+
+        public Point3D BoxMin { get; private set; }
+        public Point3D BoxMax { get; private set; }
+
+        public void UpdateBoundingBox()
+        {
+            var points = this.Where(e => e.Vertices != null).SelectMany(e => e.Vertices).ToList();
+            BoxMin = points.Count == 0 ? null : new Point3D(points.Min(p => p.X), points.Min(p => p.Y), points.Min(p => p.Z));
+            BoxMax = points.Count == 0 ? null : new Point3D(points.Max(p => p.X), points.Max(p => p.Y), points.Max(p => p.Z));
+        }
+    }
+
+    public class LabelList : List<Label>
+    {
+        public void ClearSelection() => ForEach(l => l.Selected = false);
+    }
+
+    public class Material
+    {
+        public Material(string name, Color ambient, Color diffuse, Color specular, float shininess)
+        {
+            Name = name; Ambient = ambient; Diffuse = diffuse; Specular = specular; Shininess = shininess;
+        }
+
+        public string Name { get; }
+        public Color Ambient { get; }
+        public Color Diffuse { get; }
+        public Color Specular { get; }
+        public float Shininess { get; }
+    }
+
+    public class MaterialKeyedCollection : List<Material>
+    {
+        public void Add(string name, Color ambient, Color diffuse, Color specular, float shininess) => Add(new Material(name, ambient, diffuse, specular, shininess));
+    }
+
+    public class BackfaceSettings
+    {
+        public backfaceColorMethodType ColorMethod { get; set; }
+    }
+
+    public class ZoomOptions
+    {
+        public bool FitLabels { get; set; }
+    }
+
+    public class WorkCompletedEventArgs : EventArgs
+    {
+        public WorkUnit WorkUnit { get; set; }
+    }
+
+    public class WorkFailedEventArgs : EventArgs
+    {
+        public WorkUnit WorkUnit { get; set; }
+        public string Error { get; set; }
+    }
+
+    /// <summary>Work run by Environment.StartWork: DoWork on a background worker, then WorkCompleted.</summary>
+    public abstract class WorkUnit
+    {
+        protected internal abstract void DoWork(BackgroundWorker worker, DoWorkEventArgs doWorkEventArgs);
+
+        protected internal virtual void WorkCompleted(Environment environment) { }
+
+        /// <summary>Reports the step; false (and the work marked cancelled) when a cancel is pending.</summary>
+        protected bool UpdateProgressAndCheckCancelled(int step, int totalSteps, string text, BackgroundWorker worker, DoWorkEventArgs doWorkEventArgs, bool progressBar = true)
+        {
+            if (worker.CancellationPending)
+            {
+                doWorkEventArgs.Cancel = true;
+                return false;
+            }
+            worker.ReportProgress(totalSteps == 0 ? 0 : 100 * step / totalSteps, text);
+            return true;
+        }
+    }
+
+    public abstract class Environment : Control, ISupportInitialize
+    {
+        private BackgroundWorker _worker;
+
+        public EntityList Entities { get; } = new EntityList();
+        public LayerKeyedCollection Layers { get; } = new LayerKeyedCollection();
+        public LabelList Labels { get; } = new LabelList();
+        public MaterialKeyedCollection Materials { get; } = new MaterialKeyedCollection();
+        public bool IsBusy => _worker != null;
+
+        public event EventHandler<WorkCompletedEventArgs> WorkCompleted;
+        public event EventHandler<WorkFailedEventArgs> WorkFailed;
+        public event EventHandler WorkCancelled;
+
+        /// <summary>Runs the unit on a background worker; its completion comes back on this thread's context.</summary>
+        public void StartWork(WorkUnit workUnit)
+        {
+            _worker = new BackgroundWorker { WorkerReportsProgress = true, WorkerSupportsCancellation = true };
+            _worker.DoWork += (s, e) => workUnit.DoWork((BackgroundWorker)s, e);
+            _worker.RunWorkerCompleted += (s, e) =>
+            {
+                _worker = null;
+                if (e.Error != null)
+                    WorkFailed?.Invoke(this, new WorkFailedEventArgs { WorkUnit = workUnit, Error = e.Error.Message });
+                else if (e.Cancelled)
+                    WorkCancelled?.Invoke(this, EventArgs.Empty);
+                else
+                {
+                    workUnit.WorkCompleted(this);
+                    WorkCompleted?.Invoke(this, new WorkCompletedEventArgs { WorkUnit = workUnit });
+                }
+            };
+            _worker.RunWorkerAsync();
+        }
+
+        public void CancelWork() => _worker?.CancelAsync();
+
+        public virtual void Clear()
+        {
+            Entities.Clear();
+            Layers.Clear();
+            Labels.Clear();
+        }
+
+        public void BeginInit() { }
+
+        public void EndInit() { }
+    }
+
+    public class Model : Environment
+    {
+        public Model()
+        {
+            Layers.Add(new Layer("Default"));
+        }
+
+        public List<Viewport> Viewports { get; } = new List<Viewport>();
+        public Viewport ActiveViewport => Viewports.FirstOrDefault();
+        public Camera Camera => ActiveViewport?.Camera;
+        public ToolBar ToolBar => ActiveViewport?.ToolBar;
+        public OriginSymbol OriginSymbol => ActiveViewport?.OriginSymbol;
+        public actionType ActionMode { get; set; }
+        public ZoomOptions Zoom { get; } = new ZoomOptions();
+        public BackfaceSettings Backface { get; } = new BackfaceSettings();
+
+        public Color AmbientLight { get; set; }
+        public bool AntiAliasing { get; set; }
+        public int AntiAliasingSamples { get; set; }
+        public bool AskForAntiAliasing { get; set; }
+        public bool AskForHardwareAcceleration { get; set; }
+        public rendererType Renderer { get; set; }
+        public bool UseShaders { get; set; }
+        public string RendererVersion => "";
+        public string RendererName => "stand-in (nothing is drawn)";
+        public string RendererVendor => "";
+        public int FramesPerSecond => 0;
+        public LightSettings Light1 { get; set; }
+        public LightSettings Light4 { get; set; }
+        public ProgressBar ProgressBar { get; set; }
+        public DisplayModeSettingsRendered Rendered { get; set; }
+        public DisplayModeSettingsShaded Shaded { get; set; }
+        public ShortcutKeysSettings ShortcutKeys { get; set; }
+        public Color SelectionColor { get; set; }
+
+        public event EventHandler SelectionChanged;
+
+        protected virtual void OnSelectionChanged(EventArgs e) => SelectionChanged?.Invoke(this, e);
+
+        /// <summary>The licence key of the renderer; the stand-in needs none.</summary>
+        public void Unlock(string key) { }
+
+        public void SetDefaultCursor(Cursor cursor) => Cursor = cursor;
+
+        /// <summary>Nothing is drawn, so no label lies under the cursor.</summary>
+        public int GetLabelUnderMouseCursor(System.Drawing.Point mousePosition, bool selectableOnly) => -1;
+
+        public void ZoomFit() { }
+
+        public void SetView(viewType view) => ActiveViewport.ViewType = view;
+
+        public void SetView(Vector3D direction, bool animate, int steps) => ActiveViewport.ViewType = viewType.Other;
+
+        /// <summary>A blank picture of the given size: nothing is drawn.</summary>
+        public Bitmap RenderToBitmap(Size size, bool transparentBackground, bool vectorStyle) => new Bitmap(size.Width, size.Height);
+
+        public Bitmap RenderToBitmap(int scale) => new Bitmap(Math.Max(1, Width * scale), Math.Max(1, Height * scale));
+
+        public override void Clear()
+        {
+            base.Clear();
+            Layers.Add(new Layer("Default"));
+        }
+    }
+}

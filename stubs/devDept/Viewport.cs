@@ -1,0 +1,184 @@
+// Stand-in for Eyeshot's viewport, camera, toolbar and display settings (see README): they keep
+// what the project's code reads back; the settings only the designer passes are taken and not kept.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using devDept.Geometry;
+using devDept.Graphics;
+
+namespace devDept.Graphics
+{
+    public enum rendererType { OpenGL, Direct3D, NativeWindow }
+    public enum projectionType { Perspective, Orthographic }
+    public enum lightType { Directional, Point, Spot }
+    public enum backgroundStyleType { Solid, LinearGradient, CubicSpline, Image }
+    public enum shadowType { None, Planar, Realistic }
+    public enum realisticShadowQualityType { Low, Medium, High }
+
+    public class LightSettings
+    {
+        public LightSettings(params object[] settings) { }
+        public double LinearAttenuation { get; set; }
+    }
+
+    public class BackgroundSettings
+    {
+        public BackgroundSettings(params object[] settings) { }
+    }
+}
+
+namespace devDept.Eyeshot
+{
+    public enum viewType { Top, Bottom, Front, Back, Left, Right, Isometric, Other }
+    public enum displayType { Wireframe, Shaded, Rendered }
+    public enum edgeColorMethodType { SingleColor, EntityColor }
+    public enum silhouettesDrawingType { Never, LastFrame, Always }
+    public enum originSymbolStyleType { Ball, CoordinateSystem }
+    public enum mouseButtonsZPR { None, Left, Middle, Right }
+    public enum modifierKeys { None, Shift, Ctrl, Alt }
+    public enum rotationType { Trackball, Turntable }
+    public enum rotationCenterType { ModelCenter, Point }
+    public enum zoomStyleType { Incremental, AtCursorLocation }
+    public enum coordinateSystemPositionType { TopLeft, TopRight, BottomLeft, BottomRight }
+
+    public class Camera
+    {
+        public enum perspectiveFitType { FieldOfView, Accurate }
+        public enum navigationType { Examine, Walk, Fly }
+
+        public Camera(Point3D target, double distance, Quaternion rotation, projectionType projectionMode, double fieldOfView, double zoomFactor, bool moveTargetWithZoom)
+        {
+            Target = target; Distance = distance; Rotation = rotation; ProjectionMode = projectionMode; ZoomFactor = zoomFactor;
+        }
+
+        public Point3D Target { get; set; }
+        public double Distance { get; set; }
+        public Quaternion Rotation { get; set; }
+        public projectionType ProjectionMode { get; set; }
+        public double ZoomFactor { get; set; }
+    }
+
+    public class Viewport
+    {
+        public class SavedViewsManager
+        {
+            public SavedViewsManager(int count) { }
+        }
+
+        public Viewport(System.Drawing.Point location, Size size, BackgroundSettings background, Camera camera, ToolBar toolBar, Legend[] legends, displayType displayMode, params object[] settings)
+        {
+            Camera = camera; ToolBar = toolBar; Legends = legends; DisplayMode = displayMode;
+            OriginSymbol = Array.Find(settings, s => s is OriginSymbol) as OriginSymbol ?? new OriginSymbol();
+            ViewType = settings.Length > 0 && settings[settings.Length - 1] is viewType v ? v : viewType.Isometric;
+        }
+
+        public Camera Camera { get; set; }
+        public ToolBar ToolBar { get; set; }
+        public Legend[] Legends { get; set; }
+        public displayType DisplayMode { get; set; }
+        public OriginSymbol OriginSymbol { get; }
+        public ViewCubeIcon ViewCubeIcon { get; set; }
+        public viewType ViewType { get; set; }
+    }
+
+    public class ToolBar
+    {
+        public enum positionType { HorizontalTopLeft, HorizontalTopCenter, HorizontalTopRight }
+
+        public ToolBar(positionType position, bool visible, ToolBarButton[] buttons)
+        {
+            Buttons = new ToolBarButtonList(this);
+            Buttons.AddRange(buttons);
+        }
+
+        public ToolBarButtonList Buttons { get; set; }
+    }
+
+    public class ToolBarButtonList : List<ToolBarButton>
+    {
+        public ToolBarButtonList(ToolBar owner) { }
+
+        public new int Add(ToolBarButton button)
+        {
+            base.Add(button);
+            return Count - 1;
+        }
+    }
+
+    public class ToolBarButton : IDisposable
+    {
+        public enum styleType { PushButton, ToggleButton, Separator }
+
+        public ToolBarButton(Image image, string name, string toolTipText, styleType style, bool visible)
+        {
+            Image = image; Name = name; ToolTipText = toolTipText; Style = style; Visible = visible;
+        }
+
+        public Image Image { get; }
+        public string Name { get; }
+        public string ToolTipText { get; }
+        public styleType Style { get; }
+        public bool Visible { get; set; }
+        public bool Pushed { get; set; }
+
+        public event EventHandler Click;
+
+        /// <summary>What a click on the button does: a toggle button flips, then Click fires.</summary>
+        public void PerformClick()
+        {
+            if (Style == styleType.ToggleButton) Pushed = !Pushed;
+            Click?.Invoke(this, EventArgs.Empty);
+        }
+
+        public void Dispose() { }
+    }
+
+    /// <summary>The built-in buttons are named after the action they start.</summary>
+    public class ZoomWindowToolBarButton : ToolBarButton { public ZoomWindowToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "ZoomWindow", toolTipText, style, visible) { } }
+    public class ZoomToolBarButton : ToolBarButton { public ZoomToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "Zoom", toolTipText, style, visible) { } }
+    public class PanToolBarButton : ToolBarButton { public PanToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "Pan", toolTipText, style, visible) { } }
+    public class RotateToolBarButton : ToolBarButton { public RotateToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "Rotate", toolTipText, style, visible) { } }
+    public class ZoomFitToolBarButton : ToolBarButton { public ZoomFitToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "ZoomFit", toolTipText, style, visible) { } }
+    public class CancelToolBarButton : ToolBarButton { public CancelToolBarButton(string toolTipText, styleType style, bool visible, bool enabled) : base(null, "Cancel", toolTipText, style, visible) { } }
+
+    public class OriginSymbol
+    {
+        public OriginSymbol(params object[] settings) { }
+        public bool Visible { get; set; } = true;
+    }
+
+    public class ProgressBar
+    {
+        public enum styleType { Automatic, Manual }
+        public ProgressBar(params object[] settings) { }
+    }
+
+    public class MouseButton { public MouseButton(mouseButtonsZPR button, modifierKeys modifier) { } }
+    public class DisplayModeSettingsRendered { public DisplayModeSettingsRendered(params object[] settings) { } }
+    public class DisplayModeSettingsShaded { public DisplayModeSettingsShaded(params object[] settings) { } }
+    public class ShortcutKeysSettings { public ShortcutKeysSettings(params object[] settings) { } }
+    public class Legend { public Legend(params object[] settings) { } }
+    public class Grid { public Grid(params object[] settings) { } }
+    public class RotateSettings { public RotateSettings(params object[] settings) { } }
+    public class ZoomSettings { public ZoomSettings(params object[] settings) { } }
+    public class PanSettings { public PanSettings(params object[] settings) { } }
+    public class NavigationSettings { public NavigationSettings(params object[] settings) { } }
+    public class CoordinateSystemIcon { public CoordinateSystemIcon(params object[] settings) { } }
+    public class ViewCubeIcon { public ViewCubeIcon(params object[] settings) { } }
+}
+
+namespace devDept.Geometry
+{
+    public class Quaternion
+    {
+        public Quaternion(double x, double y, double z, double w)
+        {
+            X = x; Y = y; Z = z; W = w;
+        }
+
+        public double X { get; set; }
+        public double Y { get; set; }
+        public double Z { get; set; }
+        public double W { get; set; }
+    }
+}
