@@ -42,7 +42,8 @@ Partial Class DrawGraph
         '
         'imlIcons
         '
-        Me.imlIcons.ImageStream = CType(resources.GetObject("imlIcons.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.imlIcons.ImageSize = New System.Drawing.Size(12, 8)
+        For i As Integer = 0 To 15 : Me.imlIcons.Images.Add(CType(resources.GetObject("imlIcons.Image" & i), System.Drawing.Image)) : Next
         Me.imlIcons.TransparentColor = System.Drawing.Color.Transparent
         Me.imlIcons.Images.SetKeyName(0, "")
         Me.imlIcons.Images.SetKeyName(1, "")

@@ -39,7 +39,7 @@ Partial Public Class PolarGraph
     ''' </summary>
     Private ReadOnly _pnlPrint As New Panel
     Private _modeSmoothing As SmoothingMode = Drawing2D.SmoothingMode.Default
-    Private _showIcons As GraphIcons = GraphIcons.Both
+    Private _showIcons As GraphIcons = GraphIcons.All
 
     ' Public properties used by the interface
     Public Property AntiAliasing() As SmoothingMode

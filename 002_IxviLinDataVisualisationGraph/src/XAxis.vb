@@ -190,10 +190,10 @@ Public Class XAxis
         ' NaN width means the axis fills the panel. A set width fixes the length, and the offset
         ' only shifts the start.
         If Single.IsNaN(_width) Then
-            ' When no width is set, the axis spans the panel less padding and offset. Example: 624
-            ' px wide, padding 1+1, offset 20, data 0..100 gives (624-2-20)/100 = 6.02 px per
-            ' unit.
-            _scaleFactor = (_pnlArea.Width - _pnlArea.DockPadding.Left - _pnlArea.DockPadding.Right - _offset) / (_dataMax - _dataMin)
+            ' When no width is set, the axis spans the panel less padding and the offset at both
+            ' ends. Example: 624 px wide, padding 1+1, offset 20, data 0..100 gives
+            ' (624-2-40)/100 = 5.82 px per unit.
+            _scaleFactor = (_pnlArea.Width - _pnlArea.DockPadding.Left - _pnlArea.DockPadding.Right - 2 * _offset) / (_dataMax - _dataMin)
         Else
             _scaleFactor = (_width - _pnlArea.DockPadding.Left - _pnlArea.DockPadding.Right) / (_dataMax - _dataMin)
             ' Equal min and max give 0/0 = NaN in Single arithmetic rather than an exception. Zero
@@ -278,9 +278,9 @@ Public Class XAxis
 
                     ' Calculate scaling factors
                     If _pntXAlt Is Nothing Then
-                        ' The usable width subtracts the offset at both ends, while
-                        ' DetermineScaleFactor subtracts it once. The null check after ReCalculate
-                        ' covers the case where no ticks were produced.
+                        ' The usable width subtracts the offset at both ends, as DetermineScaleFactor
+                        ' does. The null check after ReCalculate covers the case where no ticks were
+                        ' produced.
                         CalculateTiks(_tiksCoor, _dataMin, _dataMax, _
                                       _pnlArea.Width - _pnlArea.DockPadding.Left - _
                                       _pnlArea.DockPadding.Right - 2 * _offset, 75, _isInteger)
@@ -521,8 +521,8 @@ Public Class XAxis
         ReDim _scaledTiks(intTiks)
         ' Scale tiks
         For i As Integer = 0 To intTiks
-            ' Example: X 0, left padding 1, offset 20, factor 6.02, min 0 and tik 50 give 1 + 20 +
-            ' 301 = 322 px.
+            ' Example: X 0, left padding 1, offset 20, factor 5.82, min 0 and tik 50 give 1 + 20 +
+            ' 291 = 312 px.
             _scaledTiks(i) = _pnlArea.Location.X + _
                              _pnlArea.DockPadding.Left + _
                              _offset + _scaleFactor * (_tiksCoor(i) - _dataMin)

@@ -53,7 +53,7 @@ Public Class XYGraph
         _pntMouse = New Point(1) {}
         _modeSmoothing = Drawing2D.SmoothingMode.Default
         _bendMin = 0
-        _showIcons = Enums.GraphIcons.Both
+        _showIcons = Enums.GraphIcons.All
         _noPaint = False
 
         'This call is required by the Windows Form Designer.
@@ -277,7 +277,7 @@ Public Class XYGraph
                         ElseIf useLineStyle = Curve.Reduced Then
                             DrawReducedLine(_curves(intCurve), grpHandle)
                         ElseIf useLineStyle = Curve.Columns Then
-                            For i As Integer = 0 To .ScaledData.GetUpperBound(0) - 1
+                            For i As Integer = 0 To .ScaledData.GetUpperBound(0)
                                 ' The gap test uses raw CurveData because NaN points stay NaN in
                                 ' ScaledData as well.
                                 If Not PointFNaN(.CurveData(i)) Then
@@ -727,8 +727,9 @@ Public Class XYGraph
         If _pntMouse(0).X - _pntMouse(1).X = 0 Then Return False
         If _pntMouse(0).Y - _pntMouse(1).Y = 0 Then Return False
 
+        Dim zoomed() As GraphData = CType(_curves.Clone(), GraphData())
         For intCurve As Integer = 0 To _nrOfCurves - 1
-            With _curves(intCurve)
+            With zoomed(intCurve)
                 Dim scaleX, scaleY As Double
                 Dim curveMax As New PointF
                 Dim curveMin As New PointF
@@ -762,6 +763,7 @@ Public Class XYGraph
                 .CurveScale = Nothing
             End With
         Next
+        _curves = zoomed
         Return True
     End Function
 

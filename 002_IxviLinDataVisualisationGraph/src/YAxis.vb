@@ -378,7 +378,7 @@ Public Class YAxis
         If (Single.IsNaN(_dataMin)) Or (Single.IsNaN(_dataMax)) Then GetBoundaries()
         '
         If Single.IsNaN(_width) Then
-            _scaleFactor = (_pnlArea.Height - _pnlArea.DockPadding.Top - _pnlArea.DockPadding.Bottom - _offset) / (_dataMax - _dataMin)
+            _scaleFactor = (_pnlArea.Height - _pnlArea.DockPadding.Top - _pnlArea.DockPadding.Bottom - 2 * _offset) / (_dataMax - _dataMin)
         Else
             _scaleFactor = (_width - _pnlArea.DockPadding.Top - _pnlArea.DockPadding.Bottom) / (_dataMax - _dataMin)
             If Single.IsNaN(_scaleFactor) Then _scaleFactor = 0

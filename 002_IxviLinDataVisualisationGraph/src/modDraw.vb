@@ -339,11 +339,11 @@ Friend Module ModDraw
             End If
 
             If boolDisplaced Then
-                penElas = Pens.Displaced
-                penPipe = Pens.Displaced
+                penElas = [Global].Pens.Displaced
+                penPipe = [Global].Pens.Displaced
             Else
-                penElas = Pens.Elas
-                penPipe = Pens.Pipe
+                penElas = [Global].Pens.Elas
+                penPipe = [Global].Pens.Pipe
             End If
 
             If Options.Elas Then
@@ -352,7 +352,7 @@ Friend Module ModDraw
             .DrawPath(penPipe, eleSectionPipe)
 
             If Options.Weak Then
-                penWeak = Pens.Weak
+                penWeak = [Global].Pens.Weak
                 .DrawPath(penWeak, dig)
             End If
         End With
@@ -403,9 +403,9 @@ Friend Module ModDraw
             Next i
 
             If boolGround Then
-                .DrawPath(Pens.Ground, eleSectionPipe)
+                .DrawPath([Global].Pens.Ground, eleSectionPipe)
             Else
-                .DrawPath(Pens.Water, eleSectionPipe)
+                .DrawPath([Global].Pens.Water, eleSectionPipe)
             End If
         End With
 
@@ -548,7 +548,7 @@ Friend Module ModDraw
                 End With
             Next i
 
-            .DrawPath(Pens.Poly, pth)
+            .DrawPath([Global].Pens.Poly, pth)
 
             ' Vertex labels are drawn after the outline so their filled circles cover the line
             ' ends.
