@@ -1,5 +1,5 @@
 Public Class KeyParameter(Of T)
-    Implements IxviLin.App.Core.IParameter
+    Implements IParameter
 
     ''' <summary>
     ''' Set only by the constructor, so Key and Value always agree.
@@ -24,7 +24,7 @@ Public Class KeyParameter(Of T)
     ''' <value>
     ''' 	The data or object that is a parameter
     ''' </value>
-    Public ReadOnly Property Value() As Object Implements App.Core.IParameter.Value
+    Public ReadOnly Property Value() As Object Implements IParameter.Value
         Get
             ' A value-type T is boxed on every read; cast back to T.
             Return _value

@@ -196,6 +196,7 @@ Public Class PCLCompiler
             PclControlForm.Form.textVerboseValues.Text &= "Unable to continue the PCL process!" & vbCrLf & "Error: " & exc.Message
             PclControlForm.Form.userMessage.Text = "PCL Exception: " & exc.Message
             PclControlForm.Form.userMessage.ForeColor = System.Drawing.Color.Red
+            blnSyntax = False
         End Try
         reader.Close()
 
@@ -717,7 +718,7 @@ Public Class PCLCompiler
         errStr = pclLine.Substring(nkar).Trim()
         listParameters.Clear()
         pclLine = pclLine.Substring(nkar).Trim()
-        blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.rownumber)
+        blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.rownumber)
         lastInsertValue = GetParameter(pclLine, nkar)
         If IsNothing(lastInsertValue) OrElse Not TypeOf (lastInsertValue) Is PCLVariable Then
             msg = errStr & vbCrLf & ">>>       First parameter in ROWNUMBER command must be a PCL variable"
@@ -763,7 +764,7 @@ Public Class PCLCompiler
         lenStr = pclLine.Length
         listParameters.Clear()
         pclLine = pclLine.Substring(nkar).Trim()
-        blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.addtablerow)
+        blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.addtablerow)
         lastInsertValue = GetParameter(pclLine, nkar)
         If IsNothing(lastInsertValue) OrElse (Not TypeOf (lastInsertValue) Is TableName) And Not TypeOf (lastInsertValue) Is PCLVariable Then
             msg = pclLine & vbCrLf & ">>>       First parameter in ADDTABLEROW command must be a Ple table name or a valid PCL variable"
@@ -1236,7 +1237,7 @@ Public Class PCLCompiler
         errStr = pclLine.Substring(nkar).Trim()
         listParameters.Clear()
         pclLine = pclLine.Substring(nkar).Trim()
-        blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.xlexportvalue)
+        blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.xlexportvalue)
         lenStr = pclLine.Length
         lastInsertValue = GetParameter(pclLine, nkar)
         If TypeOf (lastInsertValue) Is PCLVariable Then
@@ -1294,7 +1295,7 @@ Public Class PCLCompiler
         errStr = pclLine.Substring(nkar).Trim()
         listParameters.Clear()
         pclLine = pclLine.Substring(nkar).Trim()
-        If Not OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.rownumber) Then Return Nothing
+        If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.rownumber) Then Return Nothing
         lastInsertValue = GetParameter(pclLine, nkar)
         If TypeOf (lastInsertValue) IsNot Constant AndAlso TypeOf (lastInsertValue) IsNot PCLVariable Then
             msg = errStr & vbCrLf & ">>>       First parameter in remove rows command must be a valid sheet name as string"
@@ -1447,7 +1448,7 @@ Public Class PCLCompiler
         nkar = SkipBlanks(pclLine, 1)           'first item must contain valid tablename
         lenstr = pclLine.Length
         pclLine = pclLine.Substring(nkar).Trim()
-        If Not OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.toggletable) Then Return Nothing
+        If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.toggletable) Then Return Nothing
         lenstr = pclLine.Length
         lastInsertValue = GetParameter(pclLine, nkar)
         If IsNothing(lastInsertValue) Or Not TypeOf (lastInsertValue) Is TableName Then
@@ -1516,7 +1517,7 @@ Public Class PCLCompiler
         lenstr = pclLine.Length
         While nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
-            blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.print)
+            blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.print)
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Then
@@ -1752,7 +1753,7 @@ Public Class PCLCompiler
         Dim lenStr As Integer = pclLine.Length
 
         pclLine = pclLine.Substring(nkar).Trim()
-        blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.saveas)
+        blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.saveas)
         lenStr = pclLine.Length
         ' Same extension rule as OPEN: 'C:\p\b' becomes 'C:\p\b.plex'.
         If pclLine.EndsWith(".plex'") = False Then
@@ -2174,38 +2175,38 @@ Public Class PCLCompiler
         ' Keywords are matched as substrings in this order and the first hit wins, so
         ' "datetime" selects the date, not the time.
         If pclLine.Contains("node") Then
-            strX = CStr(CInt(PleVariables.ts_prgpttype))
-            strY = CStr(CInt(PleTypeVariables.Integer))
+            strX = CStr(CInt(PleVariables.NNODES))
+            strY = CStr(CInt(PleTypeVariables.Int))
         ElseIf pclLine.Contains("element") Then
-            strX = CStr(CInt(PleVariables.ts_prgeltype))
-            strY = CStr(CInt(PleTypeVariables.Integer))
+            strX = CStr(CInt(PleVariables.NMEMBR))
+            strY = CStr(CInt(PleTypeVariables.Int))
         ElseIf pclLine.Contains("vers") Then
-            strX = CStr(CInt(PleVariables.ts_prgverno))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.PLVRSN))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("force") Then
-            strX = CStr(CInt(PleVariables.ts_prgforceunit))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.F_UNIT))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("length") Then
-            strX = CStr(CInt(PleVariables.ts_prglenunit))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.L_UNIT))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("locase") Then
-            strX = CStr(CInt(PleVariables.ts_prglocase))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.LOADNM))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("warn") Then
-            strX = CStr(CInt(PleVariables.ts_prgwarnings))
-            strY = CStr(CInt(PleTypeVariables.Integer))
+            strX = CStr(CInt(PleVariables.LWARNG))
+            strY = CStr(CInt(PleTypeVariables.Int))
         ElseIf pclLine.Contains("iter") Then
-            strX = CStr(CInt(PleVariables.ts_prgconvstp))
-            strY = CStr(CInt(PleTypeVariables.Integer))
+            strX = CStr(CInt(PleVariables.NDISPL))
+            strY = CStr(CInt(PleTypeVariables.Int))
         ElseIf pclLine.Contains("date") Then
-            strX = CStr(CInt(PleVariables.ts_prgdate))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.RUNDAT))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("time") Then
-            strX = CStr(CInt(PleVariables.ts_prgtime))
-            strY = CStr(CInt(PleTypeVariables.String))
+            strX = CStr(CInt(PleVariables.RUNTIM))
+            strY = CStr(CInt(PleTypeVariables.Txt))
         ElseIf pclLine.Contains("disp") Then
-            strX = CStr(CInt(PleVariables.ts_prgdispfmt))
-            strY = CStr(CInt(PleTypeVariables.Float))
+            strX = CStr(CInt(PleVariables.VPLMAX))
+            strY = CStr(CInt(PleTypeVariables.Val))
         Else
             ' Any other word is taken as a raw PLE variable name, but only when the "d#"
             ' module is licensed. The list is then [target, name], plus a string type marker
@@ -2217,7 +2218,7 @@ Public Class PCLCompiler
                 pclLine = pclLine.Substring(nkar).ToLower.Trim()
                 If pclLine.Length >= 3 Then
                     If pclLine.StartsWith("str") Then
-                        strY = CStr(CInt(PleTypeVariables.String))
+                        strY = CStr(CInt(PleTypeVariables.Txt))
                         strTypeVerboseValue = CStr(CInt([Enum].Parse(GetType(PleTypeVariables), strY)))
                         listParameters.Add(New KeyParameter(Of PleTypeVariables)(CType(strTypeVerboseValue, PleTypeVariables)))
                     End If

@@ -6,7 +6,7 @@ Imports IxviLin.Utils.Excel
 Public Class PCLExecutor
 	Implements IDisposable
 	''' <summary>
-	''' This is set only by the first constructor and is passed to PCL_WriteTable.
+	''' This is set only by the first constructor.
 	''' </summary>
 	Private ReadOnly _fileName As String = Nothing
 	''' <summary>
@@ -78,7 +78,7 @@ Public Class PCLExecutor
 		_phFileName = filename
 		' Wait mode and CDM extension are reset at the start of every run, so a script does not
 		' inherit these settings from a previous run.
-		PCL_WaitOn(WaitState.nowait)
+		PCL_WaitOn(WaitState.Nothing)
 		PCL_ExtendCDM(True)
 
 		PCLAbort = False
@@ -140,7 +140,7 @@ Public Class PCLExecutor
 		' something was printed.
 		If Not IsNothing(_resultLog) Then
 			_resultLog.Close()
-			MsgBox("Please refer to " & _phFileName & ".log for results")
+			IxviLin.Common.UI.Messages.InfoMsg("Please refer to " & _phFileName & ".log for results")
 		End If
 	End Sub
 
@@ -292,7 +292,7 @@ Public Class PCLExecutor
 			PclControlForm.Form.textVerbose.Text &= vbCrLf & "¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯¯"
 			PclControlForm.Form.textVerboseValues.Text &= vbCrLf
 			VerbosePrepareVerification("Do not wait ")
-			PCL_WaitOn(WaitState.nowait)
+			PCL_WaitOn(WaitState.Nothing)
 			' After each step, an abort request exits the application rather than just stopping
 			' the script.
 			If PCLAbort Then PCL_ExitPle()
@@ -318,7 +318,7 @@ Public Class PCLExecutor
 			If PCLAbort Then PCL_ExitPle()
 
 			VerbosePrepareVerification("Do not wait ")
-			PCL_WaitOn(WaitState.nowait)
+			PCL_WaitOn(WaitState.Nothing)
 			VerbosePrepareVerification("Open secondary  " & vbTab & fileOpened)
 			PCL_OpenSecondary(fileOpened)
 			If PCLAbort Then PCL_ExitPle()
@@ -503,7 +503,7 @@ Public Class PCLExecutor
 			VerboseValues = "Assign " & VerboseValues
 		ElseIf TypeOf what.Parameters(0) Is CellContent Then
 			Dim myCell As CellContent = what.Parameters(0)
-			PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, Value, _fileName)
+			PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, Value, _phFileName)
 		End If
 	End Sub
 
@@ -519,7 +519,7 @@ Public Class PCLExecutor
 			PCLVariables(CType(what.Parameters(0), PCLVariable).Name) = Value
 		ElseIf TypeOf what.Parameters(0) Is CellContent Then
 			Dim myCell As CellContent = what.Parameters(0)
-			PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, Value, _fileName)
+			PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, Value, _phFileName)
 		End If
 	End Sub
 
@@ -831,7 +831,7 @@ Public Class PCLExecutor
 				VerboseValues = "Assign " & VerboseValues
 			ElseIf TypeOf what.Parameters(0) Is CellContent Then
 				Dim myCell As CellContent = what.Parameters(0)
-				If PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, what.Parameters(1).Value, _fileName) Then
+				If PCL_WriteTable(myCell.TableName, myCell.ColumnName, myCell.RowNumber, what.Parameters(1).Value, _phFileName) Then
 					VerboseValues = "Assign " & PCL_VerboseFormat(what.Parameters(1).Value)
 				Else
 					VerboseValues = "FAILED!"

@@ -92,7 +92,7 @@ Public Class PclControlForm
         ' The run is synchronous on the UI thread, so the statements after ProcessCommands run
         ' only after it returns and restore the idle button state.
         Dim executor As PCLExecutor = New PCLExecutor(_compiler.CommandList, _compiler.PCLVariables, _compiler.StringsVerbose)
-        Dim x As Boolean = executor.ProcessCommands(FileName)
+        executor.ProcessCommands(FileName)
         SelectPCL.Enabled = True
         ProcessPCL.Enabled = False
         AbortPCL.Enabled = False
@@ -102,7 +102,7 @@ Public Class PclControlForm
     Private Sub ProcessPCLFile()
         ' run the PCL file
         _executor = New PCLExecutor(_compiler.CommandList, _compiler.PCLVariables, _compiler.StringsVerbose)
-        Dim x As Boolean = _executor.ProcessCommands(FileName)
+        _executor.ProcessCommands(FileName)
     End Sub
 
     Private Sub AbortPCL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AbortPCL.Click
@@ -150,6 +150,7 @@ Public Class PclControlForm
             ProcessPCL.Enabled = False
             AbortPCL.Enabled = True
             pclMessage.Text = Nothing
+            FileName = _pclFile
             Dim compileResult As Boolean = CompilePCLFile(_pclFile)
             If compileResult Then
                 'compile successful
@@ -181,7 +182,7 @@ Public Class PclControlForm
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         MsgBox("new PCLexecutor from Form1.vb BackgroundWorker1")
         _executor = New PCLExecutor(_compiler.CommandList, _compiler.PCLVariables, _compiler.StringsVerbose)
-        Dim x As Boolean = _executor.ProcessCommands(FileName)
+        _executor.ProcessCommands(FileName)
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted

@@ -82,7 +82,10 @@ Public Class PLEVariableReadOnly : Inherits Variable
 
   Public Overrides ReadOnly Property Value As Object
     Get
-      Return "43"
+      Dim number As Double
+      Dim text As String = Nothing
+      PCL_GetPleVariable(Name, number, text)
+      Return If(text, CObj(number))
     End Get
   End Property
 
