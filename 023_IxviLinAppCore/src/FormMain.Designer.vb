@@ -26,6 +26,9 @@ Partial Class FormMain
         Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsRunPcl = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsBatch = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
@@ -33,7 +36,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuTools, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -71,6 +74,16 @@ Partial Class FormMain
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
         '
+        'MenuTools
+        '
+        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuToolsRunPcl, Me.MenuToolsBatch})
+        Me.MenuTools.Name = "MenuTools"
+        Me.MenuTools.Text = "&Tools"
+        Me.MenuToolsRunPcl.Name = "MenuToolsRunPcl"
+        Me.MenuToolsRunPcl.Text = "Run &PCL file..."
+        Me.MenuToolsBatch.Name = "MenuToolsBatch"
+        Me.MenuToolsBatch.Text = "&Batch process..."
+        '
         'MenuHelp
         '
         Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
@@ -105,6 +118,9 @@ Partial Class FormMain
     Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsRunPcl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsBatch As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class

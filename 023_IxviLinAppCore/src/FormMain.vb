@@ -120,6 +120,26 @@ Public Class FormMain
         Close()
     End Sub
 
+    ''' <summary>Runs the PCL script on the open project (its path, or "" when none is open).</summary>
+    Public Sub RunPclFile(ByVal pclFile As String)
+        RaiseEvent RunPCL(pclFile, If(_project Is Nothing, "", _project.FullPath), "", "")
+    End Sub
+
+    ''' <summary>Batch-processes the open project.</summary>
+    Public Sub BatchProcess()
+        If _project IsNot Nothing Then RaiseEvent RunBatch(_project.FullPath)
+    End Sub
+
+    Private Sub MenuToolsRunPcl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuToolsRunPcl.Click
+        Using dialog As New OpenFileDialog With {.Filter = "PCL files (*.pcl)|*.pcl|All files (*.*)|*.*"}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then RunPclFile(dialog.FileName)
+        End Using
+    End Sub
+
+    Private Sub MenuToolsBatch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuToolsBatch.Click
+        BatchProcess()
+    End Sub
+
     Private Sub MenuHelpCheckVersion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuHelpCheckVersion.Click
         If ModApplication.CheckForNewVersion(False) Is Nothing Then Messages.InfoMsg("Internet access is not allowed in the settings.")
     End Sub

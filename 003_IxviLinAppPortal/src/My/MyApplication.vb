@@ -232,9 +232,6 @@ Partial Friend Class MyApplication
         Return True
     End Function
 
-    ' The PCL and batch handlers need PclControlForm (016), ModPCLCalls and FormBusy, which come
-    ' into the build with the PCL issue; until then PCL is not defined.
-#If PCL Then
     ''' <summary>
     ''' Handles PCL launch event.  Sets the necessary IsExecutingPcl
     ''' flag to true and then shows the PCL control form modally.
@@ -318,7 +315,6 @@ Partial Friend Class MyApplication
         ModPCLCalls.PCL_ExitPle()
     End Sub
 
-#End If
 #End Region
 
 End Class
