@@ -31,6 +31,9 @@ Partial Class FormMain
         Me.MenuImportPcfRoute = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuExport = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuExportPcf = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsRunPcl = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsBatch = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
@@ -38,7 +41,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuTools, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -102,6 +105,14 @@ Partial Class FormMain
         '
         Me.MenuExportPcf.Name = "MenuExportPcf"
         Me.MenuExportPcf.Text = "&PCF file..."
+        'MenuTools
+        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuToolsRunPcl, Me.MenuToolsBatch})
+        Me.MenuTools.Name = "MenuTools"
+        Me.MenuTools.Text = "&Tools"
+        Me.MenuToolsRunPcl.Name = "MenuToolsRunPcl"
+        Me.MenuToolsRunPcl.Text = "Run &PCL file..."
+        Me.MenuToolsBatch.Name = "MenuToolsBatch"
+        Me.MenuToolsBatch.Text = "&Batch process..."
         '
         'MenuHelp
         '
@@ -142,6 +153,9 @@ Partial Class FormMain
     Friend WithEvents MenuImportPcfRoute As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuExport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuExportPcf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsRunPcl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsBatch As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class
