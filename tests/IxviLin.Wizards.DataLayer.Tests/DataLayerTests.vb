@@ -69,19 +69,21 @@ Public Class DataLayerTests
         Dim layer As New DataLayer(connectionString)
         layer.LoadMeData("TableOfTables")
         Dim tables = layer.GetMeData("TableOfTables")
-        tables.Rows.Add("ELEMNTS", "Elements", "E", "", "I", "", "", "3200", "1", 0, 0, DBNull.Value)
-        tables.Rows.Add("NODES", "Nodes", "E", "", "I", "", "", "3200", "2", 0, 0, DBNull.Value)
+        Dim elements = tables.Rows.Add("ELEMNTS", "Elements", "E", "", "I", "", "", "3200", "1", 0, 0, DBNull.Value)
+        Dim nodes = tables.Rows.Add("NODES", "Nodes", "E", "", "I", "", "", "3200", "2", 0, 0, DBNull.Value)
         Assert.True(layer.SaveData("TableOfTables"))
-        tables.Rows(0)("Status") = "DL"
-        tables.Rows(0)("Occurence") += 1
-        tables.Rows(0)("LastChange") = New Date(2024, 5, 6, 7, 8, 9)
-        tables.Rows(1).Delete()
+        elements("Status") = "DL"
+        elements("Occurence") += 1
+        elements("LastChange") = New Date(2024, 5, 6, 7, 8, 9)
+        nodes.Delete()
         Assert.True(layer.SaveData("TableOfTables"))
         Assert.False(layer.SaveData("NoSuchTable"))
 
         Dim reread As New DataLayer(connectionString)
         reread.LoadMeData("TableOfTables")
-        Dim row = reread.GetMeData("TableOfTables").Rows.Cast(Of DataRow).Single()
+        Dim reTables = reread.GetMeData("TableOfTables").Rows.Cast(Of DataRow)
+        Assert.Empty(reTables.Where(Function(r) r("ShortName").Equals("NODES")))
+        Dim row = reTables.Single(Function(r) r("ShortName").Equals("ELEMNTS"))
         Assert.Equal({"ELEMNTS", "DL"}, {row("ShortName"), row("Status")})
         Assert.Equal(1, row("Occurence"))
         Assert.Equal(New Date(2024, 5, 6, 7, 8, 9), row("LastChange"))
