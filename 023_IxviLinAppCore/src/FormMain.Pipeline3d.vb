@@ -20,6 +20,7 @@ Partial Class FormMain
         End If
         view.DropDownItems.Add("3-D &pipeline", Nothing, Sub(s, a) If _project IsNot Nothing Then ShowPipeline3d(PipelineType.Regular))
         view.DropDownItems.Add("3-D &schematic", Nothing, Sub(s, a) If _project IsNot Nothing Then ShowPipeline3d(PipelineType.Schematic))
+        view.DropDownItems.Add("&Graphs...", Nothing, Sub(s, a) If _project IsNot Nothing Then ShowGraphs())
     End Sub
 
     ''' <summary>The open project's pipeline tables: each one's output table (do_), else its input table (di_).</summary>
@@ -52,6 +53,13 @@ Partial Class FormMain
                 view.DrawPipeline(ProjectName, view.Pipeline, colorData, _project.Info())
             End Sub
         view.DrawPipeline(ProjectName, tables, type, Nothing, _project.Info(), Nothing)
+        Return window
+    End Function
+
+    ''' <summary>View > Graphs: the plan, XY and polar graphs of the open project.</summary>
+    Public Function ShowGraphs() As FormGraphs
+        Dim window As New FormGraphs(_project)
+        window.Show(Me)
         Return window
     End Function
 

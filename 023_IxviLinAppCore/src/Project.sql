@@ -17,3 +17,26 @@ INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartO
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('POLYDIF', 'Polygon', 'E', 'I', '', '');
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('DIAM', 'Diameters', 'E', 'I', '', '');
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('SHAPEB', 'Bend shapes', 'E', 'O', '', '');
+
+-- The pipeline model (nodes, elements and their data), which the 3-D view and the graphs draw.
+CREATE TABLE [do_ORIGIN] ([IDENT] TEXT, [X-S] DOUBLE, [Y-S] DOUBLE, [Z-S] DOUBLE, [SNODE] INT);
+CREATE TABLE [do_NODES] ([NODE] INT, [X] DOUBLE, [Y] DOUBLE, [Z] DOUBLE, [Z-GROUND] DOUBLE, [Z-WATER] DOUBLE, PRIMARY KEY ([NODE]));
+CREATE TABLE [do_ELEMNTS] ([ELEM] INT, [TYPE] TEXT, [LENGTH] DOUBLE, [X] DOUBLE, [Y] DOUBLE, [Z] DOUBLE, [RADIUS] DOUBLE, [THETA] DOUBLE, PRIMARY KEY ([ELEM]));
+CREATE TABLE [do_PIPEDIM] ([ELEM] INT, [DOUT] DOUBLE, [T-NOM] DOUBLE, PRIMARY KEY ([ELEM]));
+CREATE TABLE [do_PIPEMAT] ([ELEM] INT, [MATREF] TEXT, PRIMARY KEY ([ELEM]));
+CREATE TABLE [do_IDENTS] ([NODE] INT, [IDENT] TEXT);
+CREATE TABLE [do_CONDI] ([NODE] INT, [SUPPORT] TEXT, [ENDCOND] TEXT, [STATE] TEXT);
+CREATE TABLE [do_CONDATA] ([NODE1] INT, [NODE2] INT, [CONTYPE] TEXT);
+CREATE TABLE [do_DISPLAC] ([NODE] INT, [U-X] DOUBLE, [U-Y] DOUBLE, [U-Z] DOUBLE, [PHI-X] DOUBLE, [PHI-Y] DOUBLE, [PHI-Z] DOUBLE);
+CREATE TABLE [do_SHAPEP] ([IDENT] TEXT, [X] DOUBLE, [Y] DOUBLE, [Z] DOUBLE, [BEND] DOUBLE, [H_BEND] DOUBLE, [V_BEND] DOUBLE, [RADIUS] DOUBLE);
+CREATE TABLE [do_SETTLEMENTS] ([SETLX*F] DOUBLE, [SETLY*F] DOUBLE, [SETLZ*F] DOUBLE);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('NODES', 'Nodes', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('ELEMNTS', 'Elements', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('PIPEDIM', 'Pipe dimensions', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('PIPEMAT', 'Pipe materials', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('IDENTS', 'Idents', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('CONDI', 'Conditions', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('CONDATA', 'Connections', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('DISPLAC', 'Displacements', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('SHAPEP', 'Shape points', 'E', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [IoType], [PartOf], [Rank]) VALUES ('SETTLEMENTS', 'Settlements', 'E', 'O', '', '');

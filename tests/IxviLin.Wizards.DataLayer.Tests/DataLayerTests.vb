@@ -69,8 +69,8 @@ Public Class DataLayerTests
         Dim layer As New DataLayer(connectionString)
         layer.LoadMeData("TableOfTables")
         Dim tables = layer.GetMeData("TableOfTables")
-        Dim elements = tables.Rows.Add("ELEMNTS", "Elements", "E", "", "I", "", "", "3200", "1", 0, 0, DBNull.Value)
-        Dim nodes = tables.Rows.Add("NODES", "Nodes", "E", "", "I", "", "", "3200", "2", 0, 0, DBNull.Value)
+        Dim elements = tables.Rows.Add("TESTA", "Test A", "E", "", "I", "", "", "3200", "1", 0, 0, DBNull.Value)
+        Dim nodes = tables.Rows.Add("TESTB", "Test B", "E", "", "I", "", "", "3200", "2", 0, 0, DBNull.Value)
         Assert.True(layer.SaveData("TableOfTables"))
         elements("Status") = "DL"
         elements("Occurence") += 1
@@ -82,9 +82,9 @@ Public Class DataLayerTests
         Dim reread As New DataLayer(connectionString)
         reread.LoadMeData("TableOfTables")
         Dim reTables = reread.GetMeData("TableOfTables").Rows.Cast(Of DataRow)
-        Assert.Empty(reTables.Where(Function(r) r("ShortName").Equals("NODES")))
-        Dim row = reTables.Single(Function(r) r("ShortName").Equals("ELEMNTS"))
-        Assert.Equal({"ELEMNTS", "DL"}, {row("ShortName"), row("Status")})
+        Assert.Empty(reTables.Where(Function(r) r("ShortName").Equals("TESTB")))
+        Dim row = reTables.Single(Function(r) r("ShortName").Equals("TESTA"))
+        Assert.Equal({"TESTA", "DL"}, {row("ShortName"), row("Status")})
         Assert.Equal(1, row("Occurence"))
         Assert.Equal(New Date(2024, 5, 6, 7, 8, 9), row("LastChange"))
     End Sub
