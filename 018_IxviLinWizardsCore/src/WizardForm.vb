@@ -388,7 +388,7 @@ Public Class WizardForm
                     ' Only the help meanings act; any other mapped shortcut falls through with
                     ' nothing done.
                     Select Case kmMeaning
-                        Case Settings.ShortcutMeaning.HelpClick, Settings.ShortcutMeaning.Help, Settings.ShortcutMeaning.HelpContents
+                        Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind, Settings.ShortcutMeaning.HelpToc
 
                             Dim tmpForm As New System.Windows.Forms.Form
 

@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum Alpha { Default, Opaque, Transparent, UseAlphaLevel }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum DropDownStyle { Default, DropDown, DropDownList }
+}

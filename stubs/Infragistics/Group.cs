@@ -1,0 +1,12 @@
+namespace Infragistics.Win.UltraWinListBar
+{
+    /// <summary>Stand-in: a group of list bar items.</summary>
+    public class Group
+    {
+        internal UltraListBar Bar;
+        public Group() { Items = new ItemsCollection(this); }
+        public Group(bool createDefaults) : this() { }
+        public ItemsCollection Items { get; }
+        public string Text { get; set; }
+    }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum HAlign { Default, Left, Center, Right }
+}

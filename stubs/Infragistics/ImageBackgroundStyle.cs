@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum ImageBackgroundStyle { Default, Centered, Stretched, Tiled }
+}

@@ -1,0 +1,12 @@
+namespace Infragistics.Win.UltraWinListBar
+{
+    /// <summary>Stand-in: an item of a list bar group.</summary>
+    public class Item
+    {
+        internal Group Group;
+        public string Text { get; set; }
+        public string Key { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
+        public int Index => Group?.Items.IndexOf(this) ?? -1;
+    }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinTree
+{
+    public enum NodePosition { First, Last, Previous, Next }
+}

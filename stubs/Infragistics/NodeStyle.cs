@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinTree
+{
+    public enum NodeStyle { Default, Standard, CheckBox, CheckBoxTriState, OptionButton, Synchronized }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinStatusBar
+{
+    public enum PanelSizingMode { Fixed, Adjustable, Automatic, Spring }
+}

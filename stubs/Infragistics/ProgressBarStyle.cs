@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinProgressBar
+{
+    public enum ProgressBarStyle { Default, Segmented, Continuous, GlossyChunk }
+}

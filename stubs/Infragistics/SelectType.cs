@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinTree
+{
+    public enum SelectType { Default, None, Single, SingleAutoDrag, Extended, ExtendedAutoDrag }
+}

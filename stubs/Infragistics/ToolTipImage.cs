@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum ToolTipImage { Default, None, Error, Info, Warning }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum UIElementButtonStyle { Default, Borderless, Button, Button3D, Flat, OfficeXPToolbar, WindowsVista, WindowsVistaButton, WindowsVistaToolbarButton }
+}

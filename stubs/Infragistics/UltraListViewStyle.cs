@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinListView
+{
+    public enum UltraListViewStyle { Details, List, Icons, Thumbnails, Tiles }
+}

@@ -1,0 +1,146 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace Infragistics.Win.UltraWinTree
+{
+    /// <summary>Stand-in: a WinForms TreeView showing a model of UltraTreeNodes. Hidden nodes are left out, check
+    /// boxes show where the node style asks for them, several nodes may be selected (Ctrl+click), a user's check or
+    /// selection goes to the model and raises this tree's events, and the DrawFilter draws over each node.</summary>
+    public class UltraTree : TreeView, System.ComponentModel.ISupportInitialize
+    {
+        private int _updating;
+        private bool _syncing;
+        private UltraTreeNode _top;
+        private readonly ControlUIElement _element;
+
+        public UltraTree()
+        {
+            Nodes = new TreeNodesCollection(this, null);
+            _element = new ControlUIElement(this);
+            DrawMode = TreeViewDrawMode.OwnerDrawText;
+        }
+
+        public new event EventHandler<BeforeCheckEventArgs> BeforeCheck;
+        public new event EventHandler<NodeEventArgs> AfterCheck;
+        public new event EventHandler<BeforeSelectEventArgs> BeforeSelect;
+        public new event EventHandler<SelectEventArgs> AfterSelect;
+
+        public new TreeNodesCollection Nodes { get; }
+        public SelectedNodesCollection SelectedNodes { get; } = new SelectedNodesCollection();
+        public Override Override { get; set; } = new Override();
+        public UltraTreeNode ActiveNode { get; set; }
+        public new UltraTreeNode TopNode { get => (base.TopNode?.Tag as UltraTreeNode) ?? _top; set { _top = value; if (value?.View != null) base.TopNode = value.View; } }
+        public SelectionBehavior SelectionBehavior { get; set; }
+        public NodeConnectorStyle NodeConnectorStyle { get; set; }
+        public UltraTreeDisplayStyle DisplayStyle { get; set; }
+        public IUIElementDrawFilter DrawFilter { get; set; }
+        public ControlUIElement UIElement => _element;
+        public bool UseAppStyling { get; set; }
+        public DefaultableBoolean UseFlatMode { get; set; }
+        public DefaultableBoolean UseOsThemes { get; set; }
+        public bool IsUpdating => _updating > 0;
+        public new void BeginUpdate() => _updating++;
+        public new void EndUpdate() { if (_updating > 0 && --_updating == 0) Changed(); }
+        public void BeginInit() { }
+        public void EndInit() { }
+        public void ExpandAll(ExpandAllType type) { foreach (var n in UltraTreeNode.Flatten(Nodes)) if (type == ExpandAllType.Always || n.HasNodes) n.Expanded = true; }
+        public UltraTreeNode GetNodeByKey(string key) => UltraTreeNode.Flatten(Nodes).Find(n => n.Key == key);
+        public UltraTreeNode GetNodeFromPoint(Point point) => GetNodeAt(point)?.Tag as UltraTreeNode;
+        public UltraTreeNode GetNodeFromPoint(int x, int y) => GetNodeFromPoint(new Point(x, y));
+
+        private bool MultiSelect => SelectionBehavior == SelectionBehavior.MultiSelect || Override.SelectionType == SelectType.Extended || Override.SelectionType == SelectType.ExtendedAutoDrag;
+
+        internal void RaiseBeforeCheck(BeforeCheckEventArgs e) => BeforeCheck?.Invoke(this, e);
+        internal void RaiseAfterCheck(UltraTreeNode node) => AfterCheck?.Invoke(this, new NodeEventArgs(node));
+        internal void RaiseAfterSelect() { if (!_syncing) AfterSelect?.Invoke(this, new SelectEventArgs(SelectedNodes)); }
+
+        /// <summary>Shows the model again (after each change outside BeginUpdate/EndUpdate).</summary>
+        internal void Changed()
+        {
+            if (_updating > 0 || _syncing) return;
+            _syncing = true;
+            base.BeginUpdate();
+            base.Nodes.Clear();
+            var all = UltraTreeNode.Flatten(Nodes);
+            CheckBoxes = Override.NodeStyle == NodeStyle.CheckBox || Override.NodeStyle == NodeStyle.CheckBoxTriState || all.Exists(n => n.NodeStyleResolved == NodeStyle.CheckBox || n.NodeStyleResolved == NodeStyle.CheckBoxTriState);
+            Show(base.Nodes, Nodes);
+            foreach (var n in all) if (n.View != null && n.Expanded) n.View.Expand();
+            if (_top?.View != null) base.TopNode = _top.View;
+            base.EndUpdate();
+            _syncing = false;
+        }
+
+        private static void Show(TreeNodeCollection views, TreeNodesCollection nodes)
+        {
+            foreach (var n in nodes.List)
+            {
+                n.View = null;
+                if (!n.Visible) continue;
+                var color = n.Override.NodeAppearance.ForeColor;
+                n.View = new TreeNode(n.Text) { Tag = n, Checked = n.CheckedState == CheckState.Checked, ForeColor = !n.Enabled ? SystemColors.GrayText : color.IsEmpty ? SystemColors.WindowText : color };
+                views.Add(n.View);
+                Show(n.View.Nodes, n.Nodes);
+            }
+        }
+
+        protected override void OnBeforeCheck(TreeViewCancelEventArgs e)
+        {
+            base.OnBeforeCheck(e);
+            if (!_syncing && e.Node.Tag is UltraTreeNode n && !n.Enabled) e.Cancel = true;
+        }
+
+        protected override void OnAfterCheck(TreeViewEventArgs e)
+        {
+            base.OnAfterCheck(e);
+            if (_syncing || !(e.Node.Tag is UltraTreeNode n)) return;
+            var state = e.Node.Checked ? CheckState.Checked : CheckState.Unchecked;
+            if (IsHandleCreated) BeginInvoke((Action)(() => n.CheckedState = state)); else n.CheckedState = state;
+        }
+
+        protected override void OnBeforeSelect(TreeViewCancelEventArgs e)
+        {
+            base.OnBeforeSelect(e);
+            if (_syncing || !(e.Node?.Tag is UltraTreeNode n)) return;
+            e.Cancel = true;
+            var next = new SelectedNodesCollection();
+            next.List.Add(n);
+            var args = new BeforeSelectEventArgs(next);
+            BeforeSelect?.Invoke(this, args);
+            if (args.Cancel) return;
+            BeginUpdate();
+            if (MultiSelect && (ModifierKeys & Keys.Control) != 0) n.Selected = !n.Selected;
+            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false; n.Selected = true; }
+            ActiveNode = n;
+            EndUpdate();
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e) { Track(e.Location); base.OnMouseMove(e); }
+        protected override void OnMouseDown(MouseEventArgs e) { Track(e.Location); base.OnMouseDown(e); }
+
+        private void Track(Point p)
+        {
+            var hit = HitTest(p);
+            var node = hit.Node?.Tag as UltraTreeNode;
+            var rect = hit.Node?.Bounds ?? Rectangle.Empty;
+            _element.LastElementEntered = node == null ? null
+                : hit.Location == TreeViewHitTestLocations.StateImage ? new CheckIndicatorUIElement(this, node, rect)
+                : hit.Location == TreeViewHitTestLocations.PlusMinus ? new ExpansionIndicatorUIElement(this, node, rect)
+                : new UIElement(this, node, rect) { Parent = _element };
+        }
+
+        protected override void OnDrawNode(DrawTreeNodeEventArgs e)
+        {
+            var n = e.Node.Tag as UltraTreeNode;
+            bool sel = n != null && n.Selected;
+            using (var back = new SolidBrush(sel ? SystemColors.Highlight : BackColor)) e.Graphics.FillRectangle(back, e.Bounds);
+            TextRenderer.DrawText(e.Graphics, e.Node.Text, Font, e.Bounds, sel ? SystemColors.HighlightText : e.Node.ForeColor, TextFormatFlags.VerticalCenter);
+            if (DrawFilter != null && n != null)
+            {
+                var p = new UIElementDrawParams(e.Graphics, new UIElement(this, n, new Rectangle(e.Bounds.X, e.Bounds.Y, ClientSize.Width - e.Bounds.X, e.Bounds.Height)));
+                if ((DrawFilter.GetPhasesToFilter(ref p) & DrawPhase.AfterDrawElement) != 0) DrawFilter.DrawElement(DrawPhase.AfterDrawElement, ref p);
+            }
+            base.OnDrawNode(e);
+        }
+    }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win.UltraWinTree
+{
+    public enum UltraTreeDisplayStyle { Standard, WindowsVista }
+}

@@ -1,0 +1,4 @@
+namespace Infragistics.Win
+{
+    public enum VAlign { Default, Top, Middle, Bottom }
+}
