@@ -88,15 +88,12 @@ Partial Public Class WizardPage
 
 #Region " Methods "
     ''' <summary>
-    ''' Each activation clears the data manager's data. A Nothing data manager is stored as is and
-    ''' the clear is skipped.
+    ''' The data manager keeps its data over activations, so going back to a page keeps what the
+    ''' pages did so far.
     ''' </summary>
     Protected Friend Overridable Sub ActivatePage(ByRef wizardForm As WizardForm, ByRef dataManager As DataLayer.DataLayer)
         _wizardForm = wizardForm
         _dataManager = dataManager
-        If Not _dataManager Is Nothing Then
-            _dataManager.Clear()
-        End If
     End Sub
     ''' <summary>
     ''' The base page always allows leaving.

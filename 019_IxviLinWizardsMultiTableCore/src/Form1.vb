@@ -40,7 +40,7 @@ Public Class Form1
             If report.Count > 0 Then
                 'Print error report:
                 For Each item As KeyValuePair(Of String, List(Of RequiredDataStatus)) In report
-                    If item.Value.Contains(RequiredDataStatus.missing) Then
+                    If item.Value.Contains(RequiredDataStatus.Empty) Then
                         MsgBox("Data missing for table " & item.Key & ". Cannot start Wizard.")
                     End If
                 Next
@@ -97,7 +97,7 @@ Public Class Form1
             If report.Count > 0 Then
                 'Print error report:
                 For Each item As KeyValuePair(Of String, List(Of RequiredDataStatus)) In report
-                    If item.Value.Contains(RequiredDataStatus.missing) Then
+                    If item.Value.Contains(RequiredDataStatus.Empty) Then
                         MsgBox("Data missing for table " & item.Key & ". Cannot start Wizard.")
                     End If
                 Next
@@ -193,7 +193,7 @@ Public Class Form1
             If report.Count > 0 Then
                 'Print error report:
                 For Each item As KeyValuePair(Of String, List(Of RequiredDataStatus)) In report
-                    If item.Value.Contains(RequiredDataStatus.missing) Then
+                    If item.Value.Contains(RequiredDataStatus.Empty) Then
                         MsgBox("Data missing for table " & item.Key & ". Cannot start Wizard.")
                     End If
                 Next

@@ -8,11 +8,11 @@ Imports IxviLin.Common.Core
 Public Class PRNSELLayoutPage
     Inherits IxviLin.Wizards.Core.WizardPage
 
-    Protected _tableOfTables As DataTable
-    Protected _infoTable As DataTable
-    Protected _functionTable As DataTable
+    Protected _tableOfTables As System.Data.DataTable
+    Protected _infoTable As System.Data.DataTable
+    Protected _functionTable As System.Data.DataTable
     Protected _definitionRow As DataRow
-    Protected _selectedTables As DataTable
+    Protected _selectedTables As System.Data.DataTable
     Protected _listOfFunctions As List(Of Integer)
     Protected _tableNodes As List(Of Infragistics.Win.UltraWinTree.UltraTreeNode)
     Protected _lastMouseDownPoint As System.Drawing.Point
@@ -117,7 +117,7 @@ Public Class PRNSELLayoutPage
         End If
 
 
-        PageMode = WizardPageMode.Viewing
+        PageMode = WizardPageMode.ShowNonItem
 
         ' Read TableNodes
         BuildListNewStyle()
@@ -135,7 +135,7 @@ Public Class PRNSELLayoutPage
     Protected Overrides Function DoActionsForPage(ByVal pageMode As WizardPageMode) As Boolean
         Select Case pageMode
             ' Editing and Actives unlock the layout options, and every other mode locks them.
-            Case WizardPageMode.Editing, WizardPageMode.Actives
+            Case WizardPageMode.EditItem, WizardPageMode.ShowEditableItem
                 DisableFields(False)
             Case Else
                 DisableFields(True)
@@ -334,7 +334,7 @@ Public Class PRNSELLayoutPage
                 SelectItems()
             Else
                 ClearFields()
-                PageMode = WizardPageMode.Viewing
+                PageMode = WizardPageMode.ShowNonItem
             End If
             trList.Focus()
         End If
@@ -415,7 +415,7 @@ Public Class PRNSELLayoutPage
 
         selectedRow = GetSelectedNodeRow()
         WriteFields(selectedRow)
-        PageMode = WizardPageMode.Actives
+        PageMode = WizardPageMode.ShowEditableItem
     End Sub
 
     Protected Overridable Sub SelectItems()
@@ -426,10 +426,10 @@ Public Class PRNSELLayoutPage
         With UltraCheckEditor1
             .BeginUpdate()
             For Each selectedRow In GetSelectedNodeRows()
-                ' start_on_new_page is read as 0 or 1, which cast directly to CheckState.Unchecked
+                ' start_on_new_page (Boolean) is read as 0 or 1, which cast directly to CheckState.Unchecked
                 ' and Checked. The loop stops at the first row that differs from the first one and
                 ' leaves the box indeterminate.
-                lastSelection = CInt(selectedRow("start_on_new_page"))
+                lastSelection = If(CBool(selectedRow("start_on_new_page")), 1, 0)
                 If newSelection < 0 Then
                     newSelection = lastSelection
                     .CheckState = CType(lastSelection, CheckState)
@@ -441,7 +441,7 @@ Public Class PRNSELLayoutPage
 
             .EndUpdate()
         End With
-        PageMode = WizardPageMode.Actives
+        PageMode = WizardPageMode.ShowEditableItem
     End Sub
 
     Protected Overridable Sub WriteFields(ByRef itemRow As DataRow)
@@ -449,7 +449,7 @@ Public Class PRNSELLayoutPage
         If Not IsNothing(itemRow) Then
             With UltraCheckEditor1
                 .BeginUpdate()
-                .CheckState = CType(itemRow("start_on_new_page"), CheckState)
+                .CheckState = If(CBool(itemRow("start_on_new_page")), CheckState.Checked, CheckState.Unchecked)
                 .EndUpdate()
             End With
         End If
@@ -507,16 +507,15 @@ Public Class PRNSELLayoutPage
             Dim node As Infragistics.Win.UltraWinTree.UltraTreeNode = .GetNodeByKey(CStr(itemRow.Item("table_name")))
             If Not IsNothing(node) Then
                 ' A third left image is taken to be the page marker from an earlier call. Removing
-                ' it first keeps repeated calls from stacking markers. A value other than 0 or 1
-                ' leaves the node with no marker.
+                ' it first keeps repeated calls from stacking markers.
                 If node.LeftImages.Count = 3 Then
                     node.LeftImages.RemoveAt(2)
                 End If
 
                 Select Case itemRow.Item("start_on_new_page")
-                    Case 0
+                    Case False
                         node.LeftImages.Add(My.Resources.Blank)
-                    Case 1
+                    Case True
                         node.LeftImages.Add(My.Resources.Page_New)
                 End Select
             End If

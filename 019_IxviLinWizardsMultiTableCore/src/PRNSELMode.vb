@@ -6,4 +6,5 @@ Public Enum PRNSELMode
  Export
  Import
  Generate
+ Unknown
 End Enum

@@ -78,7 +78,7 @@ Public Class PRNSELOptionsPage
         ' BuildListNewStyle.
         _listOfFunctions = IxviLinFunctions.GetListOfProjectFunctions(_infoTable)
 
-        PageMode = WizardPageMode.Initial
+        PageMode = WizardPageMode.ShowNonItem
 
         Call BuildListNewStyle()
     End Sub
@@ -86,7 +86,7 @@ Public Class PRNSELOptionsPage
     Protected Overrides Function DoActionsForPage(pageMode As WizardPageMode) As Boolean
         ' Only Changing and Idle unlock the row options. Every other mode locks them.
         Select Case pageMode
-            Case WizardPageMode.Changing, WizardPageMode.Idle
+            Case WizardPageMode.EditItem, WizardPageMode.ShowEditableItem
                 Call DisableFields(False)
             Case Else
                 Call DisableFields(True)
@@ -153,7 +153,7 @@ Public Class PRNSELOptionsPage
                             Else
                                 tnewNode = New TableNode(drTable, _listOfFunctions, drTable.Item("LongName"))
                             End If
-                            If tnewNode.AddNodes(True) Then
+                            If tnewNode.IsPrintable(True) Then
                                 _tableNodes.Add(tnewNode)
                             End If
                         End If
@@ -406,7 +406,7 @@ Public Class PRNSELOptionsPage
             Call SelectItems()
         Else
             Call ClearFields()
-            PageMode = WizardPageMode.Initial
+            PageMode = WizardPageMode.ShowNonItem
         End If
         trList.Focus()
     End Sub
@@ -468,7 +468,7 @@ Public Class PRNSELOptionsPage
     Protected Overridable Sub SelectItem()
         Dim drRow As DataRow = GetSelectedNodeRow()
         Call WriteFields(drRow)
-        PageMode = WizardPageMode.Idle
+        PageMode = WizardPageMode.ShowEditableItem
     End Sub
     ''' <summary>
     ''' The option set is cleared (-1) whenever the selected rows do not all share one
@@ -491,7 +491,7 @@ Public Class PRNSELOptionsPage
             Next
             .EndUpdate()
         End With
-        PageMode = WizardPageMode.Idle
+        PageMode = WizardPageMode.ShowEditableItem
     End Sub
 
     ''' <summary>

@@ -124,11 +124,11 @@ Public Class PRNSELSelectionsPage
             _infoTable = CType(_wizardForm.WizardCommunicator, PRNSELWizard).Tables(PRNSELWizard.TableCategories.InputTables)("Info")
             _functionTable = CType(_wizardForm.WizardCommunicator, PRNSELWizard).Tables(PRNSELWizard.TableCategories.InputTables)("Functions")
 
-            _listOfFunctions = GetListOfProjectFunctions(_infoTable)
+            _listOfFunctions = IxviLinFunctions.GetListOfProjectFunctions(_infoTable)
 
             ' A new definition row named by mode, e.g. "PrintMultiTableDefinition1", is added and
             ' its selection rows are loaded through the relation.
-            _dataManager.LoadMeData("t0_PRNSELDefinition", Nothing, Nothing)
+            _dataManager.LoadMeData("t0_PRNSELDefinition")
 
             _definitionRow = _dataManager.GetMeData("t0_PRNSELDefinition").NewRow
             _dataManager.GetMeData("t0_PRNSELDefinition").Rows.Add(_definitionRow)
@@ -289,12 +289,12 @@ Public Class PRNSELSelectionsPage
                 For Each rowInTable As DataRow In _tableOfTables.Select
 
                     If showShortNames Then
-                        curProjNode = New TableNode(rowInTable, _listOfFunctions, CType(rowInTable("ShortName"), String) & " - " & CorrectAmpersand(CType(rowInTable("LongName"), String)))
+                        curProjNode = New TableNode(rowInTable, _listOfFunctions, CType(rowInTable("ShortName"), String) & " - " & CType(rowInTable("LongName"), String).CorrectAmpersand())
                     Else
-                        curProjNode = New TableNode(rowInTable, _listOfFunctions, CorrectAmpersand(CType(rowInTable("LongName"), String)))
+                        curProjNode = New TableNode(rowInTable, _listOfFunctions, CType(rowInTable("LongName"), String).CorrectAmpersand())
                     End If
 
-                    If curProjNode(True) Then _tableNodes.Add(curProjNode)
+                    If curProjNode.IsPrintable(True) Then _tableNodes.Add(curProjNode)
 
                 Next
 

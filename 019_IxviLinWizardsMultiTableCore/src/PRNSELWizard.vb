@@ -235,6 +235,24 @@ Public Class PRNSELWizard
 #Region "Other Public Wizard methods"
 
     ''' <summary>
+    ''' The wizard reads the table of tables, the project's Info row and its Functions: each of
+    ''' them that was not given or holds no rows is reported as Empty.
+    ''' </summary>
+    Public Overrides Function WhatDataAreUnacceptable() As Dictionary(Of String, List(Of Common.Core.DataTable.RequiredDataStatus))
+        Dim result As New Dictionary(Of String, List(Of Common.Core.DataTable.RequiredDataStatus))
+        For Each tableName As String In {"TableOfTables", "Info", "Functions"}
+            Dim table As DataTable = Nothing
+            For Each category As Dictionary(Of String, DataTable) In _tableDictionaryPerCategory.Values
+                If category.ContainsKey(tableName) Then table = category(tableName)
+            Next
+            If table Is Nothing OrElse table.Rows.Count = 0 Then
+                result.Add(tableName, New List(Of Common.Core.DataTable.RequiredDataStatus) From {Common.Core.DataTable.RequiredDataStatus.Empty})
+            End If
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
     ''' Use this function to check if tables will be overwritten before opening the
     ''' wizard and deleting the data. This function returns the ShortNames of the tables
     ''' in the tableOfTables plus the rowindices which will be overwritten.
@@ -307,7 +325,7 @@ Public Class PRNSELWizard
 
         ' Every dialog result other than OK, closing the window included, counts as Cancelled.
         If wizardDialogResult = System.Windows.Forms.DialogResult.OK Then
-            result = WizardResult.OK
+            result = WizardResult.Success
         Else
             result = WizardResult.Cancelled
         End If
@@ -344,7 +362,7 @@ Public Class PRNSELWizard
             If IsNothing(selectedTables) Then
                 Call MsgBox("Error: Could not find SelectedTables table")
                 ' Exit Function returns WizardResult's zero value, not the result that was passed
-                ' in. The same holds when the end is reached after the save prompt.
+                ' in.
                 Exit Function
             Else
                 ' Retrieve the Definitions row (should be only one)
@@ -374,9 +392,8 @@ Public Class PRNSELWizard
 
             End If
 
-        Else
-            Return result
         End If
+        Return result
     End Function
 
     ''' <summary>

@@ -56,7 +56,7 @@ Public Class PRNSELWizardForm : Inherits IxviLin.Wizards.Core.WizardForm
  ''' with a new row, and the caller then holds that new row.
  ''' </summary>
  Friend Sub SaveDefinition(ByRef definitionRow As DataRow, ByRef selectedTables As DataTable)
-  Dim definitionDialog As New dialogPRNSELDefinition(dialogPRNSELDefinition.DialogType.Save,DataManager.GetMeData("t0_PRNSELDefinition"),Me)
+  Dim definitionDialog As New dialogPRNSELDefinition(dialogPRNSELDefinition.DialogType.SaveAs,DataManager.GetMeData("t0_PRNSELDefinition"),Me)
   definitionDialog.UltraComboEditor1.Text = definitionRow.Item("PRNSEL_name").ToString
   If definitionDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
    Dim newDefinitionName As String = definitionDialog.UltraComboEditor1.Text
@@ -144,7 +144,7 @@ Public Class PRNSELWizardForm : Inherits IxviLin.Wizards.Core.WizardForm
    ta2.Update(selectedTables)
 
    ' Reloading makes the definition list reflect the rows that were deleted and inserted.
-   DataManager.LoadMeData("t0_PRNSELDefinition", Nothing, Nothing)
+   DataManager.LoadMeData("t0_PRNSELDefinition")
    _currentDefinition = definitionRow
 
    Select Case DirectCast(WizardCommunicator, PRNSELWizard).PRNSELMode

@@ -411,11 +411,11 @@ Friend Class dialogPRNSELDefinition
             ' tighter than OrElse here.
             If (e.Control Or e.Alt) And e.KeyCode >= 32 OrElse (e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24) Then
                 'Known helpfile
-                Dim meaning As Settings.ShortcutMeaning = Settings.ShortcutMeaning.None
+                Dim meaning As Settings.ShortcutMeaning = Settings.ShortcutMeaning.Unknown
                 meaning = Settings.GetShortcutMeaning(Me._wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
 
                 Select Case meaning
-                    Case Settings.ShortcutMeaning.ContextLevelHelp, Settings.ShortcutMeaning.CustomerTopicHelp, Settings.ShortcutMeaning.FullHelp
+                    Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind, Settings.ShortcutMeaning.HelpToc
                         Dim iFrm As New Form
                         Dim topic As String = Nothing
                         Select Case CType(Me._wizardForm.WizardCommunicator, PRNSELWizard).PRNSELMode

@@ -1,4 +1,4 @@
 namespace Infragistics.Win.UltraWinTree
 {
-    public enum SelectionBehavior { Default, SingleSelect, MultiSelect }
+    public enum SelectionBehavior { Default, SingleSelect, MultiSelect, SelectNodeOnly }
 }

@@ -12,6 +12,9 @@ namespace Infragistics.Win.UltraWinListBar
         public Appearance Appearance { get; set; } = new Appearance();
         public new UIElementBorderStyle BorderStyle { get; set; }
         public bool GroupHeadersVisible { get; set; }
+        public DefaultableBoolean UseFlatMode { get; set; }
+        public bool UseAppStyling { get; set; }
+        public DefaultableBoolean UseOsThemes { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
         private readonly System.Collections.Generic.List<Item> _shown = new System.Collections.Generic.List<Item>();

@@ -22,6 +22,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTab ActiveTab => _active;
         public UltraTab SelectedTab { get => _active; set { if (value != null) Activate(value); } }
         public UltraTabSharedControlsPage SharedControlsPage { get; set; }
+        public Margins TabPageMargins { get; } = new Margins();
         public UltraWinTabs.TabOrientation TabOrientation { get; set; }
         public UltraTabControlStyle Style { get; set; }
         public bool UseAppStyling { get; set; }
