@@ -4,8 +4,7 @@ using System.Runtime.InteropServices;
 namespace IxviLin.Common.UI
 {
     /// <summary>
-    /// The screen device-context calls DpiHelper makes; where user32/gdi32 are missing they throw
-    /// and DpiHelper falls back to 1.0.
+    /// The user32/gdi32 calls DpiHelper makes to read the screen's DPI.
     /// </summary>
     internal static class SafeNativeMethods
     {

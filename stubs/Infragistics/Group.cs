@@ -6,7 +6,9 @@ namespace Infragistics.Win.UltraWinListBar
         internal UltraListBar Bar;
         public Group() { Items = new ItemsCollection(this); }
         public Group(bool createDefaults) : this() { }
+        public Appearance Appearance { get; set; } = new Appearance();
         public ItemsCollection Items { get; }
+        public string Key { get; set; }
         public string Text { get; set; }
     }
 }

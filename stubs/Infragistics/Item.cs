@@ -4,9 +4,10 @@ namespace Infragistics.Win.UltraWinListBar
     public class Item
     {
         internal Group Group;
-        public string Text { get; set; }
+        public string Text { get; set; } = string.Empty;
         public string Key { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public int Index => Group?.Items.IndexOf(this) ?? -1;
+        public override string ToString() => Text;
     }
 }

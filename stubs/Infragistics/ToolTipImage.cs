@@ -1,4 +1,4 @@
 namespace Infragistics.Win
 {
-    public enum ToolTipImage { Default, None, Error, Info, Warning }
+    public enum ToolTipImage { Default, None, Error, Info, Warning, Custom }
 }

@@ -11,6 +11,8 @@ namespace Infragistics.Win
         public object Context { get; }
         public Rectangle Rect { get; }
         public UIElement Parent { get; set; }
+        /// <summary>The object the user would select here (a node), as its context.</summary>
+        public object SelectableItem => Context;
         public object GetContext(Type type) => Context != null && type.IsInstanceOfType(Context) ? Context : null;
         public object GetContext() => Context;
         public UIElement GetAncestor(Type type) { for (var p = Parent; p != null; p = p.Parent) if (type.IsInstanceOfType(p)) return p; return null; }

@@ -3,7 +3,7 @@ using System;
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>Stand-in: a WinForms combo box over ValueListItems; ValueChanged fires on a new selection or text.</summary>
-    public class UltraComboEditor : System.Windows.Forms.ComboBox
+    public class UltraComboEditor : System.Windows.Forms.ComboBox, System.ComponentModel.ISupportInitialize
     {
         private int _updating;
         public UltraComboEditor() { Items = new ValueListItemsCollection(); Items.Changed += (s, e) => { base.Items.Clear(); foreach (var i in Items) base.Items.Add(i); }; }
@@ -15,7 +15,9 @@ namespace Infragistics.Win.UltraWinEditors
         public bool IsUpdating => _updating > 0;
         public new void BeginUpdate() { _updating++; base.BeginUpdate(); }
         public new void EndUpdate() { if (_updating > 0) _updating--; base.EndUpdate(); }
-        public void Clear() { SelectedIndex = -1; Text = ""; }
+        public void Clear() { Items.Clear(); Text = ""; }
+        public void BeginInit() { }
+        public void EndInit() { }
         public Appearance Appearance { get; set; } = new Appearance();
         public bool UseAppStyling { get; set; }
         public DefaultableBoolean UseFlatMode { get; set; }

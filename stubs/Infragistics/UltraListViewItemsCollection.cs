@@ -8,7 +8,8 @@ namespace Infragistics.Win.UltraWinListView
         private readonly UltraListView _owner;
         internal UltraListViewItemsCollection(UltraListView owner) { _owner = owner; }
         public UltraListViewItem this[string key] { get { foreach (var i in this) if (i.Key == key) return i; return null; } }
-        protected override void InsertItem(int index, UltraListViewItem item) { base.InsertItem(index, item); _owner.Changed(); }
+        public void AddRange(UltraListViewItem[] items) { foreach (var i in items) Add(i); }
+        protected override void InsertItem(int index, UltraListViewItem item) { item.Owner = _owner; base.InsertItem(index, item); _owner.Changed(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); _owner.Changed(); }
         protected override void ClearItems() { base.ClearItems(); _owner.Changed(); }
     }

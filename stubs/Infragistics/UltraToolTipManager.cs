@@ -8,6 +8,7 @@ namespace Infragistics.Win.UltraWinToolTip
     {
         private readonly Dictionary<Control, UltraToolTipInfo> _infos = new Dictionary<Control, UltraToolTipInfo>();
         private readonly ToolTip _tip = new ToolTip();
+        private Control _shownOn;
         public UltraToolTipManager() { }
         public UltraToolTipManager(System.ComponentModel.IContainer container) { container?.Add(this); }
         public Control ContainingControl { get; set; }
@@ -19,8 +20,24 @@ namespace Infragistics.Win.UltraWinToolTip
         {
             _infos[control] = info;
             control.MouseEnter -= Show; control.MouseEnter += Show;
+            Show(control, System.EventArgs.Empty);
         }
-        private void Show(object sender, System.EventArgs e) => _tip.SetToolTip((Control)sender, GetUltraToolTip((Control)sender)?.ToolTipText);
+        private void Show(object sender, System.EventArgs e)
+        {
+            var info = GetUltraToolTip((Control)sender);
+            _tip.SetToolTip((Control)sender, info?.Enabled == DefaultableBoolean.False ? null : info?.ToolTipText);
+        }
+        public void ShowToolTip(Control control)
+        {
+            if (!_infos.TryGetValue(control, out var info) || !control.IsHandleCreated) return;
+            _tip.Show(info.ToolTipText, control, control.PointToClient(Cursor.Position));
+            _shownOn = control;
+        }
+        public void HideToolTip()
+        {
+            if (_shownOn != null && _shownOn.IsHandleCreated) _tip.Hide(_shownOn);
+            _shownOn = null;
+        }
         protected override void Dispose(bool disposing) { if (disposing) _tip.Dispose(); base.Dispose(disposing); }
     }
 }

@@ -6,12 +6,13 @@ namespace Infragistics.Win.UltraWinTree
 {
     /// <summary>Stand-in: a WinForms TreeView showing a model of UltraTreeNodes. Hidden nodes are left out, check
     /// boxes show where the node style asks for them, several nodes may be selected (Ctrl+click), a user's check or
-    /// selection goes to the model and raises this tree's events, and the DrawFilter draws over each node.</summary>
+    /// selection goes to the model and raises this tree's events (BeforeSelect, which may refuse, also for a selection
+    /// in code; MouseEnterElement when the mouse moves onto another node), and the DrawFilter draws over each node.</summary>
     public class UltraTree : TreeView, System.ComponentModel.ISupportInitialize
     {
         private int _updating;
         private bool _syncing;
-        private UltraTreeNode _top;
+        private UltraTreeNode _top, _hovered;
         private readonly ControlUIElement _element;
 
         public UltraTree()
@@ -23,8 +24,9 @@ namespace Infragistics.Win.UltraWinTree
 
         public new event EventHandler<BeforeCheckEventArgs> BeforeCheck;
         public new event EventHandler<NodeEventArgs> AfterCheck;
-        public new event EventHandler<BeforeSelectEventArgs> BeforeSelect;
+        public new event BeforeSelectEventHandler BeforeSelect;
         public new event EventHandler<SelectEventArgs> AfterSelect;
+        public event UIElementEventHandler MouseEnterElement;
 
         public new TreeNodesCollection Nodes { get; }
         public SelectedNodesCollection SelectedNodes { get; } = new SelectedNodesCollection();
@@ -37,6 +39,11 @@ namespace Infragistics.Win.UltraWinTree
         public IUIElementDrawFilter DrawFilter { get; set; }
         public ControlUIElement UIElement => _element;
         public bool UseAppStyling { get; set; }
+        public DefaultableBoolean AutoScrollHorizontal { get; set; }
+        public Color ImageTransparentColor { get; set; }
+        public Color NodeConnectorColor { get => LineColor; set => LineColor = value; }
+        public Size LeftImagesSize { get; set; }
+        public Size RightImagesSize { get; set; }
         public DefaultableBoolean UseFlatMode { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
         public bool IsUpdating => _updating > 0;
@@ -53,6 +60,17 @@ namespace Infragistics.Win.UltraWinTree
 
         internal void RaiseBeforeCheck(BeforeCheckEventArgs e) => BeforeCheck?.Invoke(this, e);
         internal void RaiseAfterCheck(UltraTreeNode node) => AfterCheck?.Invoke(this, new NodeEventArgs(node));
+        /// <summary>Asks BeforeSelect whether the node may be selected; a single-selection tree then drops the others.</summary>
+        internal bool MaySelect(UltraTreeNode n)
+        {
+            var next = new SelectedNodesCollection();
+            next.List.Add(n);
+            var args = new BeforeSelectEventArgs(next);
+            BeforeSelect?.Invoke(this, args);
+            if (args.Cancel) return false;
+            if (!MultiSelect) foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false;
+            return true;
+        }
         internal void RaiseAfterSelect() { if (!_syncing) AfterSelect?.Invoke(this, new SelectEventArgs(SelectedNodes)); }
 
         /// <summary>Shows the model again (after each change outside BeginUpdate/EndUpdate).</summary>
@@ -103,14 +121,11 @@ namespace Infragistics.Win.UltraWinTree
             base.OnBeforeSelect(e);
             if (_syncing || !(e.Node?.Tag is UltraTreeNode n)) return;
             e.Cancel = true;
-            var next = new SelectedNodesCollection();
-            next.List.Add(n);
-            var args = new BeforeSelectEventArgs(next);
-            BeforeSelect?.Invoke(this, args);
-            if (args.Cancel) return;
+            bool toggle = MultiSelect && (ModifierKeys & Keys.Control) != 0;
+            if (!toggle && !MaySelect(n)) return;
             BeginUpdate();
-            if (MultiSelect && (ModifierKeys & Keys.Control) != 0) n.Selected = !n.Selected;
-            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false; n.Selected = true; }
+            if (toggle) n.Selected = !n.Selected;
+            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false; n.SetSelected(true, false); }
             ActiveNode = n;
             EndUpdate();
         }
@@ -123,10 +138,13 @@ namespace Infragistics.Win.UltraWinTree
             var hit = HitTest(p);
             var node = hit.Node?.Tag as UltraTreeNode;
             var rect = hit.Node?.Bounds ?? Rectangle.Empty;
-            _element.LastElementEntered = node == null ? null
+            _element.LastElementEntered = node == null ? new UIElement(this, null, Rectangle.Empty) { Parent = _element }
                 : hit.Location == TreeViewHitTestLocations.StateImage ? new CheckIndicatorUIElement(this, node, rect)
                 : hit.Location == TreeViewHitTestLocations.PlusMinus ? new ExpansionIndicatorUIElement(this, node, rect)
-                : new UIElement(this, node, rect) { Parent = _element };
+                : new NodeTextUIElement(this, node, rect) { Parent = _element };
+            if (node == _hovered) return;
+            _hovered = node;
+            MouseEnterElement?.Invoke(this, new UIElementEventArgs(_element.LastElementEntered));
         }
 
         protected override void OnDrawNode(DrawTreeNodeEventArgs e)

@@ -5,7 +5,7 @@ namespace Infragistics.Win.UltraWinTree
 {
     /// <summary>Stand-in: a node of an UltraTree (key, text, children, check state, visibility, selection).
     /// Setting CheckedState raises the tree's BeforeCheck/AfterCheck, as the user's click does.</summary>
-    public class UltraTreeNode
+    public class UltraTreeNode : System.IDisposable
     {
         private string _text;
         private bool _visible = true, _enabled = true, _expanded, _selected;
@@ -26,6 +26,9 @@ namespace Infragistics.Win.UltraWinTree
         public bool HasNodes => Nodes.Count > 0;
         public Override Override { get; } = new Override();
         public List<object> LeftImages { get; } = new List<object>();
+        public List<object> RightImages { get; } = new List<object>();
+        public int ItemHeightResolved => View?.TreeView?.ItemHeight ?? System.Math.Max(System.Windows.Forms.Control.DefaultFont.Height + 3, 16);
+        public bool IsInView => View?.IsVisible ?? false;
         public NodeStyle NodeStyleResolved => Override.NodeStyle != NodeStyle.Default ? Override.NodeStyle : Control?.Override.NodeStyle ?? NodeStyle.Standard;
         public bool Visible { get => _visible; set { _visible = value; Control?.Changed(); } }
         public bool Enabled { get => _enabled; set { _enabled = value; Control?.Changed(); } }
@@ -50,17 +53,17 @@ namespace Infragistics.Win.UltraWinTree
             }
         }
 
-        public bool Selected
+        /// <summary>Setting it to True asks the tree (BeforeSelect may refuse).</summary>
+        public bool Selected { get => _selected; set => SetSelected(value, true); }
+
+        internal void SetSelected(bool value, bool ask)
         {
-            get => _selected;
-            set
-            {
-                if (_selected == value) return;
-                _selected = value;
-                var sel = Control?.SelectedNodes.List;
-                if (sel != null) { if (value) sel.Add(this); else sel.Remove(this); Control.RaiseAfterSelect(); }
-                Control?.Changed();
-            }
+            if (_selected == value) return;
+            if (value && ask && Control != null && !Control.MaySelect(this)) return;
+            _selected = value;
+            var sel = Control?.SelectedNodes.List;
+            if (sel != null) { if (value) sel.Add(this); else sel.Remove(this); Control.RaiseAfterSelect(); }
+            Control?.Changed();
         }
 
         public UltraTreeNode NextVisibleNode
@@ -73,6 +76,8 @@ namespace Infragistics.Win.UltraWinTree
         public void BringIntoView() => View?.EnsureVisible();
         public void BringIntoView(bool makeNodeFirst) => View?.EnsureVisible();
         public void ExpandAll() { Expanded = true; foreach (var n in Nodes.List) n.ExpandAll(); }
+        public void Dispose() { }
+        public override string ToString() => Text;
         public void Remove() => ParentNodesCollection?.Remove(this);
         public void Reposition(TreeNodesCollection nodes) => nodes.Insert(nodes.Count, this);
         public void Reposition(TreeNodesCollection nodes, int index) => nodes.Insert(index, this);
