@@ -21,13 +21,19 @@ Partial Class FormMain
     Private Sub InitializeComponent()
         Me.MenuMain = New System.Windows.Forms.MenuStrip()
         Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileNew = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileOpen = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -35,14 +41,46 @@ Partial Class FormMain
         '
         'MenuFile
         '
-        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFileExit})
+        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFileNew, Me.MenuFileOpen, Me.MenuFileSave, Me.MenuFileClose, Me.MenuFileExit})
         Me.MenuFile.Name = "MenuFile"
         Me.MenuFile.Text = "&File"
+        '
+        'MenuFileNew
+        '
+        Me.MenuFileNew.Name = "MenuFileNew"
+        Me.MenuFileNew.Text = "&New project..."
+        '
+        'MenuFileOpen
+        '
+        Me.MenuFileOpen.Name = "MenuFileOpen"
+        Me.MenuFileOpen.Text = "&Open project..."
+        '
+        'MenuFileSave
+        '
+        Me.MenuFileSave.Name = "MenuFileSave"
+        Me.MenuFileSave.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.MenuFileSave.Text = "&Save"
+        '
+        'MenuFileClose
+        '
+        Me.MenuFileClose.Name = "MenuFileClose"
+        Me.MenuFileClose.Text = "&Close project"
         '
         'MenuFileExit
         '
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
+        '
+        'MenuHelp
+        '
+        Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
+        Me.MenuHelp.Name = "MenuHelp"
+        Me.MenuHelp.Text = "&Help"
+        '
+        'MenuHelpCheckVersion
+        '
+        Me.MenuHelpCheckVersion.Name = "MenuHelpCheckVersion"
+        Me.MenuHelpCheckVersion.Text = "Check for new &version"
         '
         'FormMain
         '
@@ -62,5 +100,11 @@ Partial Class FormMain
 
     Friend WithEvents MenuMain As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class
