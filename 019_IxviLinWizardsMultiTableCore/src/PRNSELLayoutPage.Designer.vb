@@ -4,6 +4,7 @@ Imports Infragistics.Win.UltraWinTree
 Imports IxviLin.Wizards.Core
 Imports Infragistics.Win
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PRNSELLayoutPage
     Inherits IxviLin.Wizards.Core.WizardPage
 

@@ -26,6 +26,11 @@ Partial Class FormMain
         Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelection = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionPrint = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionExport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionImport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionGenerate = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
@@ -33,7 +38,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuPrintSelection, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -71,6 +76,32 @@ Partial Class FormMain
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
         '
+        'MenuPrintSelection
+        '
+        Me.MenuPrintSelection.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuPrintSelectionPrint, Me.MenuPrintSelectionExport, Me.MenuPrintSelectionImport, Me.MenuPrintSelectionGenerate})
+        Me.MenuPrintSelection.Name = "MenuPrintSelection"
+        Me.MenuPrintSelection.Text = "&Print selection"
+        '
+        'MenuPrintSelectionPrint
+        '
+        Me.MenuPrintSelectionPrint.Name = "MenuPrintSelectionPrint"
+        Me.MenuPrintSelectionPrint.Text = "&Print..."
+        '
+        'MenuPrintSelectionExport
+        '
+        Me.MenuPrintSelectionExport.Name = "MenuPrintSelectionExport"
+        Me.MenuPrintSelectionExport.Text = "&Export..."
+        '
+        'MenuPrintSelectionImport
+        '
+        Me.MenuPrintSelectionImport.Name = "MenuPrintSelectionImport"
+        Me.MenuPrintSelectionImport.Text = "&Import..."
+        '
+        'MenuPrintSelectionGenerate
+        '
+        Me.MenuPrintSelectionGenerate.Name = "MenuPrintSelectionGenerate"
+        Me.MenuPrintSelectionGenerate.Text = "&Generate..."
+        '
         'MenuHelp
         '
         Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
@@ -105,6 +136,11 @@ Partial Class FormMain
     Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelection As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionGenerate As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -120,6 +120,31 @@ Public Class FormMain
         Close()
     End Sub
 
+    ''' <summary>
+    ''' Runs the print selection wizard in the mode on the open project and carries out its choice
+    ''' (see ModPrintSelection); fileName is the workbook read (Import) or written (Export, Generate).
+    ''' </summary>
+    ''' <returns>The tables chosen, or Nothing when the wizard did not finish.</returns>
+    Public Function RunPrintSelection(ByVal mode As PRNSELMode, Optional ByVal fileName As String = Nothing, Optional ByVal preview As Boolean = True) As TablePrintInfo()
+        Return ModPrintSelection.Run(mode, _project, fileName, preview)
+    End Function
+
+    Private Sub MenuPrintSelection_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuPrintSelectionPrint.Click, MenuPrintSelectionExport.Click, MenuPrintSelectionImport.Click, MenuPrintSelectionGenerate.Click
+        If _project Is Nothing Then
+            Messages.InfoMsg("Please open a project first.")
+            Return
+        End If
+        Dim mode As PRNSELMode = If(sender Is MenuPrintSelectionExport, PRNSELMode.Export, If(sender Is MenuPrintSelectionImport, PRNSELMode.Import, If(sender Is MenuPrintSelectionGenerate, PRNSELMode.Generate, PRNSELMode.Print)))
+        Dim fileName As String = Nothing
+        If mode <> PRNSELMode.Print Then
+            Dim dialog As FileDialog = If(mode = PRNSELMode.Import, CType(New OpenFileDialog(), FileDialog), New SaveFileDialog())
+            dialog.Filter = "Excel workbooks (*.xlsx)|*.xlsx"
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
+            fileName = dialog.FileName
+        End If
+        RunPrintSelection(mode, fileName)
+    End Sub
+
     Private Sub MenuHelpCheckVersion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuHelpCheckVersion.Click
         If ModApplication.CheckForNewVersion(False) Is Nothing Then Messages.InfoMsg("Internet access is not allowed in the settings.")
     End Sub

@@ -121,6 +121,7 @@ namespace Infragistics.Win.UltraWinTree
             base.OnBeforeSelect(e);
             if (_syncing || !(e.Node?.Tag is UltraTreeNode n)) return;
             e.Cancel = true;
+            if (e.Action == TreeViewAction.Unknown) return; // the TreeView's own choice (on focus), not the user's
             bool toggle = MultiSelect && (ModifierKeys & Keys.Control) != 0;
             if (!toggle && !MaySelect(n)) return;
             BeginUpdate();

@@ -1,0 +1,108 @@
+Imports Infragistics.Win.UltraWinTree
+
+''' <summary>The print selection wizard run from the main window on a project file; its modal
+''' dialogs are worked by a timer, each step once its condition holds for the form on top.</summary>
+Public Class PrintSelectionTests
+
+    ''' <summary>A new project with its functions and two input tables (NODES, PIPES) in its TableOfTables.</summary>
+    Private Shared Function NewProject(main As FormMain) As String
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "prnsel-" & Guid.NewGuid().ToString("N") & ".plex")
+        main.NewProject(file)
+        Using connection As New OleDbConnection(main.Project.ConnectionString)
+            connection.Open()
+            Dim command = connection.CreateCommand()
+            command.CommandText = "CREATE TABLE NODES (ID INT PRIMARY KEY, X DOUBLE); INSERT INTO NODES VALUES (1, 5), (2, -3), (3, 8);" &
+                "CREATE TABLE PIPES (ID INT PRIMARY KEY, D DOUBLE); INSERT INTO PIPES VALUES (1, 100), (2, 50);" &
+                String.Concat(From code In [Enum].GetValues(GetType(IxviLin.Wizards.MultiTable.DataLayer.W_FunctIDs)).Cast(Of Integer)().Skip(1)
+                              Select "INSERT INTO Functions VALUES (" & code & ", 'F" & code & "', 'Function " & code & "', 0);") &
+                "INSERT INTO TableOfTables (ShortName, LongName, Status, RcoType, IoType, RcoActual, PartOf, Rank) VALUES ('NODES', 'Nodes', 'D', '', 'I', '', '11', '1'), ('PIPES', 'Pipes', 'D', '', 'I', '', '11', '2');"
+            command.ExecuteNonQuery()
+        End Using
+        main.OpenProject(file)
+        Return file
+    End Function
+
+    Private Shared Sub Drive(ParamArray steps As Tuple(Of Func(Of Form, Boolean), Action(Of Form))())
+        Dim i As Integer = 0
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                If i >= steps.Length Then timer.Stop() : Return
+                Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault()
+                If top Is Nothing OrElse Not steps(i).Item1.Invoke(top) Then Return
+                i += 1
+                top.BeginInvoke(steps(i - 1).Item2, top) ' after this tick, so that a dialog it opens still sees ticks
+            End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function [When](condition As Func(Of Form, Boolean), action As Action(Of Form)) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
+        Return Tuple.Create(condition, action)
+    End Function
+
+    Private Shared Function IsMessage(form As Form) As Boolean
+        Return form.GetType().Name = "MessageBoxForm"
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        If parent.Name = name OrElse parent.GetType().Name = name Then Return CType(parent, T)
+        For Each child As Control In parent.Controls
+            Dim found As T = Find(Of T)(child, name)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Tree(wizard As Form, page As String) As UltraTree
+        Return Find(Of UltraTree)(Find(Of Control)(wizard, page), "trList")
+    End Function
+
+    Private Shared Sub Click(parent As Control, name As String)
+        Find(Of Button)(parent, name).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Print_TwoTablesInCustomOrderWithMinima_GivesThatList()
+        Using main As New FormMain()
+            Dim file = NewProject(main)
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
+                         Sub(f)
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("NODES").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("PIPES").CheckedState = CheckState.Checked
+                             Click(f, "btnNext")
+                             Tree(f, "PRNSELOptionsPage").GetNodeByKey("PIPES").Selected = True
+                             Find(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(Find(Of Control)(f, "PRNSELOptionsPage"), "UltraOptionSet1").CheckedIndex = RowSelection.MinimaOnly
+                             Click(f, "btnNext")
+                             Tree(f, "PRNSELLayoutPage").SelectedNodes.Clear()
+                             Tree(f, "PRNSELLayoutPage").GetNodeByKey("PIPES").Selected = True
+                             Click(Find(Of Control)(f, "PRNSELLayoutPage"), "btnUp")
+                             Click(f, "btnFinish")
+                         End Sub),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
+            Dim tables = main.RunPrintSelection(PRNSELMode.Print, preview:=False)
+            Assert.Equal({"PIPES MinimaOnly", "NODES All"}, tables.Select(Function(t) t.TableName & " " & t.RowSelection.ToString()))
+            Assert.Equal({"PIPES (MinimaOnly)", "ID" & vbTab & "D", "2" & vbTab & "50", "", "NODES"}, ModPrintSelection.PrintLines(main.Project.Tables, tables).Take(5))
+            main.CloseProject(False)
+            IO.File.Delete(file)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Finish_WithNothingSelected_IsRefused()
+        Using main As New FormMain()
+            Dim file = NewProject(main)
+            Dim refused As Boolean = False
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
+                  [When](AddressOf IsMessage, Sub(f)
+                                                 refused = True
+                                                 f.Close()
+                                             End Sub),
+                  [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnCancel")))
+            Assert.Null(main.RunPrintSelection(PRNSELMode.Print, preview:=False))
+            Assert.True(refused)
+            main.CloseProject(False)
+            IO.File.Delete(file)
+        End Using
+    End Sub
+
+End Class
