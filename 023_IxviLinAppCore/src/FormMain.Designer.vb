@@ -26,6 +26,14 @@ Partial Class FormMain
         Me.MenuFileSave = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileClose = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuFileExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImportPcf = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuImportPcfRoute = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuExport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuExportPcf = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsRunPcl = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuToolsBatch = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuPrintSelection = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuPrintSelectionPrint = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuPrintSelectionExport = New System.Windows.Forms.ToolStripMenuItem()
@@ -38,7 +46,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuPrintSelection, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuTools, Me.MenuPrintSelection, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -75,6 +83,41 @@ Partial Class FormMain
         '
         Me.MenuFileExit.Name = "MenuFileExit"
         Me.MenuFileExit.Text = "E&xit"
+        '
+        'MenuImport
+        '
+        Me.MenuImport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuImportPcf, Me.MenuImportPcfRoute})
+        Me.MenuImport.Name = "MenuImport"
+        Me.MenuImport.Text = "&Import"
+        '
+        'MenuImportPcf
+        '
+        Me.MenuImportPcf.Name = "MenuImportPcf"
+        Me.MenuImportPcf.Text = "&PCF file..."
+        '
+        'MenuImportPcfRoute
+        '
+        Me.MenuImportPcfRoute.Name = "MenuImportPcfRoute"
+        Me.MenuImportPcfRoute.Text = "PCF &route to CSV/PLT..."
+        '
+        'MenuExport
+        '
+        Me.MenuExport.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExportPcf})
+        Me.MenuExport.Name = "MenuExport"
+        Me.MenuExport.Text = "&Export"
+        '
+        'MenuExportPcf
+        '
+        Me.MenuExportPcf.Name = "MenuExportPcf"
+        Me.MenuExportPcf.Text = "&PCF file..."
+        'MenuTools
+        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuToolsRunPcl, Me.MenuToolsBatch})
+        Me.MenuTools.Name = "MenuTools"
+        Me.MenuTools.Text = "&Tools"
+        Me.MenuToolsRunPcl.Name = "MenuToolsRunPcl"
+        Me.MenuToolsRunPcl.Text = "Run &PCL file..."
+        Me.MenuToolsBatch.Name = "MenuToolsBatch"
+        Me.MenuToolsBatch.Text = "&Batch process..."
         '
         'MenuPrintSelection
         '
@@ -136,6 +179,14 @@ Partial Class FormMain
     Friend WithEvents MenuFileSave As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileClose As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImportPcf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuImportPcfRoute As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExportPcf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsRunPcl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuToolsBatch As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuPrintSelection As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuPrintSelectionPrint As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuPrintSelectionExport As System.Windows.Forms.ToolStripMenuItem

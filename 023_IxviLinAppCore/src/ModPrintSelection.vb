@@ -1,5 +1,6 @@
 Imports System.Drawing.Printing
 Imports IxviLin.Wizards.Core
+Imports IxviLin.Utils.Excel
 
 ''' <summary>
 ''' The print selection job: runs the PRNSEL wizard on a project through the wizard host, then
@@ -14,6 +15,10 @@ Public Module ModPrintSelection
     Public Function Run(mode As PRNSELMode, project As Project, Optional fileName As String = Nothing, Optional preview As Boolean = True) As TablePrintInfo()
         Dim wizard As New PRNSELWizard()
         wizard.SetPRNSELMode(mode)
+        If mode = PRNSELMode.Import Then
+            wizard.SetPotentialImportedTableNames(SheetNames(fileName))
+            wizard.ImportFileName = fileName
+        End If
         If WizardHost.RunWizard(wizard, project.ConnectionString, project.Name, project.Tables) <> WizardResult.Success Then Return Nothing
         Dim tables As TablePrintInfo() = wizard.GetTablesToPrint()
         Select Case mode
@@ -23,9 +28,75 @@ Public Module ModPrintSelection
                         dialog.ShowDialog()
                     End Using
                 End If
+            Case PRNSELMode.Export
+                ExportTables(project.Tables, tables, fileName, False)
+            Case PRNSELMode.Generate
+                ExportTables(project.Tables, tables, fileName, True)
+            Case PRNSELMode.Import
+                ImportTables(project.Tables, tables, fileName)
         End Select
         Return tables
     End Function
+
+    ''' <summary>The sheet names of the workbook, which name the tables it holds.</summary>
+    Public Function SheetNames(fileName As String) As List(Of String)
+        Using package As New OfficeOpenXml.ExcelPackage(New IO.FileInfo(fileName))
+            Return package.Workbook.Worksheets.Select(Function(s) s.Name).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A new workbook with a sheet per table under its name: its column names in the first row and
+    ''' (unless only the columns are asked for) its selected rows below.
+    ''' </summary>
+    Public Sub ExportTables(project As DataSet, tables As TablePrintInfo(), fileName As String, columnsOnly As Boolean)
+        PCL_OpenExcel(Nothing)
+        For Each info As TablePrintInfo In tables
+            Dim sheet As DataTable = project.Tables(info.TableName).Clone()
+            If Not columnsOnly Then
+                For Each row As DataRow In SelectRows(project.Tables(info.TableName), info.RowSelection)
+                    sheet.ImportRow(row)
+                Next
+            End If
+            PCL_ExportRow(sheet, info.TableName, 0, 0)
+        Next
+        PCL_CloseExcel(fileName)
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the rows of each table by the rows of its sheet (columns found by the names in the
+    ''' first row, read down to the first empty row); saving the project stores them.
+    ''' </summary>
+    Public Sub ImportTables(project As DataSet, tables As TablePrintInfo(), fileName As String)
+        PCL_OpenExcel(fileName)
+        Try
+            For Each info As TablePrintInfo In tables
+                Dim table As DataTable = project.Tables(info.TableName)
+                Dim columns As New List(Of String)
+                Dim value As Object = Nothing
+                Do
+                    PCL_ImportValue(value, info.TableName, columns.Count + 1, 1)
+                    If value Is Nothing Then Exit Do
+                    columns.Add(value.ToString())
+                Loop
+                For Each row As DataRow In table.Select()
+                    row.Delete()
+                Next
+                For sheetRow As Integer = 2 To Integer.MaxValue
+                    Dim row As DataRow = table.NewRow()
+                    Dim empty As Boolean = True
+                    For c As Integer = 0 To columns.Count - 1
+                        PCL_ImportValue(value, info.TableName, c + 1, sheetRow)
+                        If value IsNot Nothing AndAlso table.Columns.Contains(columns(c)) Then row(columns(c)) = value : empty = False
+                    Next
+                    If empty Then Exit For
+                    table.Rows.Add(row)
+                Next
+            Next
+        Finally
+            PCL_CloseExcel(Nothing)
+        End Try
+    End Sub
 
     ''' <summary>
     ''' The rows the row selection keeps: all, or those holding the least (MinimaOnly), the greatest

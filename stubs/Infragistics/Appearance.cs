@@ -8,6 +8,7 @@ namespace Infragistics.Win
         public Color BackColor { get; set; }
         public Color ForeColor { get; set; }
         public Color BorderColor { get; set; }
+        public FontData FontData { get; } = new FontData();
         public object Image { get; set; }
         public Image ImageBackground { get; set; }
         public ImageBackgroundStyle ImageBackgroundStyle { get; set; }
@@ -20,5 +21,10 @@ namespace Infragistics.Win
         public object Tag { get; set; }
         public Alpha ThemedElementAlpha { get; set; }
         public Appearance Clone() => (Appearance)MemberwiseClone();
+    }
+
+    public class FontData
+    {
+        public DefaultableBoolean Bold { get; set; }
     }
 }

@@ -105,4 +105,44 @@ Public Class PrintSelectionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExportSavedAsADefinition_ThenImportAndReload()
+        Using main As New FormMain()
+            Dim file = NewProject(main)
+            Dim workbook As String = IO.Path.ChangeExtension(file, ".xlsx")
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
+                         Sub(f)
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("NODES").CheckedState = CheckState.Checked
+                             Click(f, "btnFinish")
+                         End Sub),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.Yes),
+                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
+                         Sub(f)
+                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
+                             Click(f, "btnOK")
+                         End Sub))
+            Assert.Equal({"NODES"}, main.RunPrintSelection(PRNSELMode.Export, workbook).Select(Function(t) t.TableName))
+            Assert.Equal({"NODES"}, ModPrintSelection.SheetNames(workbook))
+
+            main.Project.Tables.Tables("NODES").Rows(0).Delete()
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
+            main.RunPrintSelection(PRNSELMode.Import, workbook)
+            Assert.Equal({5.0, -3.0, 8.0}, main.Project.Tables.Tables("NODES").Select().Select(Function(r) CDbl(r("X"))))
+
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(Find(Of Control)(f, "PRNSELSelectionsPage"), "btnLoadDefinition")),
+                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
+                         Sub(f)
+                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
+                             Click(f, "btnOK")
+                         End Sub),
+                  [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
+            Assert.Equal({"NODES"}, main.RunPrintSelection(PRNSELMode.Print, preview:=False).Select(Function(t) t.TableName))
+            main.CloseProject(False)
+            IO.File.Delete(file)
+            IO.File.Delete(workbook)
+        End Using
+    End Sub
+
 End Class
