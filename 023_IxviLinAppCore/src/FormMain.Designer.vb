@@ -34,6 +34,11 @@ Partial Class FormMain
         Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuToolsRunPcl = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuToolsBatch = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelection = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionPrint = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionExport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionImport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPrintSelectionGenerate = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuHelpCheckVersion = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuMain.SuspendLayout()
@@ -41,7 +46,7 @@ Partial Class FormMain
         '
         'MenuMain
         '
-        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuTools, Me.MenuHelp})
+        Me.MenuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuImport, Me.MenuExport, Me.MenuTools, Me.MenuPrintSelection, Me.MenuHelp})
         Me.MenuMain.Location = New System.Drawing.Point(0, 0)
         Me.MenuMain.Name = "MenuMain"
         Me.MenuMain.Size = New System.Drawing.Size(800, 24)
@@ -114,6 +119,32 @@ Partial Class FormMain
         Me.MenuToolsBatch.Name = "MenuToolsBatch"
         Me.MenuToolsBatch.Text = "&Batch process..."
         '
+        'MenuPrintSelection
+        '
+        Me.MenuPrintSelection.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuPrintSelectionPrint, Me.MenuPrintSelectionExport, Me.MenuPrintSelectionImport, Me.MenuPrintSelectionGenerate})
+        Me.MenuPrintSelection.Name = "MenuPrintSelection"
+        Me.MenuPrintSelection.Text = "&Print selection"
+        '
+        'MenuPrintSelectionPrint
+        '
+        Me.MenuPrintSelectionPrint.Name = "MenuPrintSelectionPrint"
+        Me.MenuPrintSelectionPrint.Text = "&Print..."
+        '
+        'MenuPrintSelectionExport
+        '
+        Me.MenuPrintSelectionExport.Name = "MenuPrintSelectionExport"
+        Me.MenuPrintSelectionExport.Text = "&Export..."
+        '
+        'MenuPrintSelectionImport
+        '
+        Me.MenuPrintSelectionImport.Name = "MenuPrintSelectionImport"
+        Me.MenuPrintSelectionImport.Text = "&Import..."
+        '
+        'MenuPrintSelectionGenerate
+        '
+        Me.MenuPrintSelectionGenerate.Name = "MenuPrintSelectionGenerate"
+        Me.MenuPrintSelectionGenerate.Text = "&Generate..."
+        '
         'MenuHelp
         '
         Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuHelpCheckVersion})
@@ -156,6 +187,11 @@ Partial Class FormMain
     Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuToolsRunPcl As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuToolsBatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelection As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintSelectionGenerate As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuHelpCheckVersion As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -3,5 +3,6 @@ namespace Infragistics.Win.UltraWinTree
 {
     public class NodeTextUIElement : UIElement
     {
+        public NodeTextUIElement(System.Windows.Forms.Control control, object context, System.Drawing.Rectangle rect) : base(control, context, rect) { }
     }
 }

@@ -1,5 +1,4 @@
-// Stand-in for Infragistics.Win.ToolTipDisplayStyle (see README).
 namespace Infragistics.Win
 {
-    public enum ToolTipDisplayStyle { Default = 0, Standard, BalloonTip, Office2007 }
+    public enum ToolTipDisplayStyle { Default, Standard, BalloonTip, Office2007, WindowsVista }
 }

@@ -1,5 +1,4 @@
-// Stand-in for Infragistics.Win.ToolTipImage (see README).
 namespace Infragistics.Win
 {
-    public enum ToolTipImage { Default = 0, None, Error, Info, Warning, Custom }
+    public enum ToolTipImage { Default, None, Error, Info, Warning, Custom }
 }

@@ -1,45 +1,35 @@
-// Stand-in for Infragistics.Win.UltraWinTree.TreeNodesCollection (see README): child nodes; a node
-// added here leaves the collection it was in before.
-using System.Collections;
 using System.Collections.Generic;
-using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTree
 {
-    public class TreeNodesCollection : IEnumerable<UltraTreeNode>
+    /// <summary>Stand-in: the child nodes of a tree or node, by index or key.</summary>
+    public class TreeNodesCollection : System.Collections.IEnumerable
     {
-        private readonly TreeNodeCollection _nodes;
-        private readonly List<UltraTreeNode> _list = new List<UltraTreeNode>();
-
-        internal TreeNodesCollection(TreeNodeCollection nodes) { _nodes = nodes; }
-
-        public int Count => _list.Count;
-        public UltraTreeNode this[int index] => _list[index];
-
-        public UltraTreeNode Add(UltraTreeNode node)
+        internal readonly List<UltraTreeNode> List = new List<UltraTreeNode>();
+        internal TreeNodesCollection(UltraTree tree, UltraTreeNode parent) { Tree = tree; ParentNode = parent; }
+        internal UltraTree Tree;
+        public UltraTreeNode ParentNode { get; }
+        public int Count => List.Count;
+        public UltraTreeNode this[int index] => List[index];
+        public UltraTreeNode this[string key] => List.Find(n => n.Key == key);
+        public UltraTreeNode Add() => Add(new UltraTreeNode());
+        public UltraTreeNode Add(string key) => Add(key, key);
+        public UltraTreeNode Add(string key, string text) => Add(new UltraTreeNode(key, text));
+        public UltraTreeNode Add(UltraTreeNode node) { Insert(List.Count, node); return node; }
+        public void AddRange(UltraTreeNode[] nodes) { foreach (var n in nodes) Add(n); }
+        public void Insert(int index, UltraTreeNode node)
         {
-            node.Owner?.Remove(node);
-            _nodes.Add(node.TreeNode);
-            _list.Add(node);
-            node.Owner = this;
-            return node;
+            node.ParentNodesCollection?.List.Remove(node);
+            List.Insert(System.Math.Min(index, List.Count), node);
+            node.Attach(this);
+            Tree?.Changed();
         }
-
-        public void Remove(UltraTreeNode node)
-        {
-            if (!_list.Remove(node)) return;
-            node.TreeNode.Remove();
-            node.Owner = null;
-        }
-
-        public void Clear()
-        {
-            foreach (var node in _list) node.Owner = null;
-            _list.Clear();
-            _nodes.Clear();
-        }
-
-        public IEnumerator<UltraTreeNode> GetEnumerator() => _list.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+        public void Remove(UltraTreeNode node) { if (List.Remove(node)) { node.Attach(null); Tree?.Changed(); } }
+        public void RemoveAt(int index) => Remove(List[index]);
+        public void Clear() { foreach (var n in List.ToArray()) n.Attach(null); List.Clear(); Tree?.Changed(); }
+        public int IndexOf(UltraTreeNode node) => List.IndexOf(node);
+        public bool Contains(UltraTreeNode node) => List.Contains(node);
+        public NodeEnumerator GetEnumerator() => new NodeEnumerator(List);
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => new List<UltraTreeNode>(List).GetEnumerator();
     }
 }

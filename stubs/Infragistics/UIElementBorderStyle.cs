@@ -1,5 +1,4 @@
-// Stand-in for Infragistics.Win.UIElementBorderStyle (see README).
 namespace Infragistics.Win
 {
-    public enum UIElementBorderStyle { Default = 0, None, Solid, Dotted, Dashed, Inset, Raised, InsetSoft }
+    public enum UIElementBorderStyle { Default, None, Solid, Dotted, Dashed, Rounded1, Rounded4, Inset, Raised, InsetSoft, RaisedSoft, Etched, TwoColor, WindowsVista }
 }

@@ -1,19 +1,13 @@
-// Stand-in for Infragistics.Win.UltraWinListView.UltraListViewItem (see README): a WinForms list
-// view item holding its value.
 namespace Infragistics.Win.UltraWinListView
 {
-    public class UltraListViewItem : System.Windows.Forms.ListViewItem
+    /// <summary>Stand-in: an item of an UltraListView.</summary>
+    public class UltraListViewItem : UltraListViewItemBase
     {
-        private object _value;
-
-        public UltraListViewItem(object value) : base(value?.ToString() ?? string.Empty) { _value = value; }
-
-        public object Value
-        {
-            get => _value;
-            set { _value = value; Text = value?.ToString() ?? string.Empty; }
-        }
-
-        public Appearance Appearance { get; set; } = new Appearance();
+        internal UltraListView Owner;
+        public UltraListViewItem() { }
+        public UltraListViewItem(string key) { Key = key; }
+        public UltraListViewItem(string key, object value) { Key = key; Value = value; }
+        /// <summary>The item's position in its list view.</summary>
+        public int Index => Owner?.Items.IndexOf(this) ?? -1;
     }
 }

@@ -1,11 +1,9 @@
-// Stand-in for Infragistics.Win.UltraWinEditors.UltraPictureBox (see README): a WinForms picture box.
-using System.Drawing;
-
 namespace Infragistics.Win.UltraWinEditors
 {
+    /// <summary>Stand-in: a WinForms picture box showing its image zoomed unless ScaleImage says Never.</summary>
     public class UltraPictureBox : System.Windows.Forms.PictureBox
     {
-        public Color BorderShadowColor { get; set; }
+        public UltraPictureBox() { SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom; }
         public new UIElementBorderStyle BorderStyle
         {
             get => base.BorderStyle == System.Windows.Forms.BorderStyle.None ? UIElementBorderStyle.None : UIElementBorderStyle.Solid;
@@ -17,5 +15,8 @@ namespace Infragistics.Win.UltraWinEditors
             get => SizeMode == System.Windows.Forms.PictureBoxSizeMode.Zoom ? ScaleImage.Always : ScaleImage.Never;
             set => SizeMode = value == ScaleImage.Never ? System.Windows.Forms.PictureBoxSizeMode.Normal : System.Windows.Forms.PictureBoxSizeMode.Zoom;
         }
+        public System.Drawing.Color BorderShadowColor { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
+        public bool UseAppStyling { get; set; }
     }
 }

@@ -1,48 +1,43 @@
-// Stand-in for Infragistics.Win.UltraWinToolTip.UltraToolTipManager (see README): keeps one
-// tooltip per control and shows it through a WinForms ToolTip.
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinToolTip
 {
-    public class UltraToolTipManager : Component
+    /// <summary>Stand-in: keeps a tooltip info per control and shows its text through a WinForms ToolTip.</summary>
+    public class UltraToolTipManager : System.ComponentModel.Component
     {
-        private readonly ToolTip _toolTip = new ToolTip();
         private readonly Dictionary<Control, UltraToolTipInfo> _infos = new Dictionary<Control, UltraToolTipInfo>();
+        private readonly ToolTip _tip = new ToolTip();
         private Control _shownOn;
-
         public UltraToolTipManager() { }
-        public UltraToolTipManager(IContainer container) { container?.Add(this); }
-
+        public UltraToolTipManager(System.ComponentModel.IContainer container) { container?.Add(this); }
         public Control ContainingControl { get; set; }
+        public int AutoPopDelay { get; set; }
+        public int InitialDelay { get; set; }
         public ToolTipDisplayStyle DisplayStyle { get; set; }
-
+        public UltraToolTipInfo GetUltraToolTip(Control control) => control != null && _infos.TryGetValue(control, out var i) ? i : null;
         public void SetUltraToolTip(Control control, UltraToolTipInfo info)
         {
             _infos[control] = info;
-            _toolTip.SetToolTip(control, info?.Enabled == DefaultableBoolean.False ? null : info?.ToolTipText);
+            control.MouseEnter -= Show; control.MouseEnter += Show;
+            Show(control, System.EventArgs.Empty);
         }
-
-        public UltraToolTipInfo GetUltraToolTip(Control control) => _infos.TryGetValue(control, out var info) ? info : null;
-
+        private void Show(object sender, System.EventArgs e)
+        {
+            var info = GetUltraToolTip((Control)sender);
+            _tip.SetToolTip((Control)sender, info?.Enabled == DefaultableBoolean.False ? null : info?.ToolTipText);
+        }
         public void ShowToolTip(Control control)
         {
             if (!_infos.TryGetValue(control, out var info) || !control.IsHandleCreated) return;
-            _toolTip.Show(info.ToolTipText, control, control.PointToClient(Cursor.Position));
+            _tip.Show(info.ToolTipText, control, control.PointToClient(Cursor.Position));
             _shownOn = control;
         }
-
         public void HideToolTip()
         {
-            if (_shownOn != null && _shownOn.IsHandleCreated) _toolTip.Hide(_shownOn);
+            if (_shownOn != null && _shownOn.IsHandleCreated) _tip.Hide(_shownOn);
             _shownOn = null;
         }
-
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing) _toolTip.Dispose();
-            base.Dispose(disposing);
-        }
+        protected override void Dispose(bool disposing) { if (disposing) _tip.Dispose(); base.Dispose(disposing); }
     }
 }

@@ -1,11 +1,15 @@
-// Stand-in for Infragistics.Win.ValueListItem (see README): an entry of a combo editor.
 namespace Infragistics.Win
 {
+    /// <summary>Stand-in: an item of a combo editor or option set (value and shown text).</summary>
     public class ValueListItem
     {
-        public ValueListItem(object dataValue) { DataValue = dataValue; }
+        public ValueListItem() { }
+        public ValueListItem(object dataValue) : this(dataValue, dataValue?.ToString()) { }
+        public ValueListItem(object dataValue, string displayText) { DataValue = dataValue; DisplayText = displayText; }
         public object DataValue { get; set; }
+        public string DisplayText { get; set; }
+        public object Tag { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
-        public override string ToString() => DataValue?.ToString() ?? string.Empty;
+        public override string ToString() => DisplayText ?? DataValue?.ToString() ?? "";
     }
 }

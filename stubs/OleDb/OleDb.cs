@@ -75,6 +75,7 @@ public class OleDbDataAdapter : System.IDisposable
     public int Fill(DataSet dataSet, string srcTable) => Inner.Fill(dataSet, srcTable);
     public int Fill(DataTable dataTable) => Inner.Fill(dataTable);
     public int Update(DataTable dataTable) => Inner.Update(dataTable);
+    public int Update(DataRow[] dataRows) => Inner.Update(dataRows);
     public void Dispose() => Inner.Dispose();
 }
 
