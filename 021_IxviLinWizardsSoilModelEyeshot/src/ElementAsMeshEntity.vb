@@ -12,6 +12,10 @@ Friend Class ElementAsMeshEntity : Inherits ElementBase
     Private ReadOnly _currentPlaneBegin As Plane
     Private ReadOnly _currentPlaneEnd As Plane
 
+    Friend Sub New(ByRef elementRow As DataRow, ByRef pipedimRow As DataRow, startPoint As Point3D, endPoint As Point3D, pointsPerCircle As Integer)
+        MyBase.New(elementRow, pipedimRow, startPoint, endPoint, pointsPerCircle)
+    End Sub
+
 
     Protected Overrides Sub Define()
 

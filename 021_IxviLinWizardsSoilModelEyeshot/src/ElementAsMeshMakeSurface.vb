@@ -8,6 +8,11 @@ Imports IxviLin.Common.UI
 ''' </summary>
 Friend Class ElementAsMeshMakeSurface : Inherits ElementBase
 
+    ''' <summary>The ring is drawn with fixed circles, so no points per circle are given.</summary>
+    Friend Sub New(ByRef elementRow As DataRow, ByRef pipedimRow As DataRow, startPoint As Point3D, endPoint As Point3D)
+        MyBase.New(elementRow, pipedimRow, startPoint, endPoint, 0)
+    End Sub
+
     Protected Overrides Sub Define()
 
         Dim eD As ElementData = ElementData

@@ -61,8 +61,8 @@ Imports IxviLin.Wizards.SoilModel.Core
     Public Sub New(ByVal identName As String, ByRef elementRow As DataRow, ByRef pipedimRow As DataRow, ByRef levelRow As DataRow,
                    ByRef firstNodeRow As DataRow, ByRef secondNodeRow As DataRow,
                    Optional ByVal useEndPoint As Boolean = False,
-                   Optional ByRef continuedBendAssignment As PipePoint.VerticalAssignment = PipePoint.VerticalAssignment.Down,
-                   Optional ByRef jointIdents As List(Of String) = Nothing, Optional ByVal innerPipeSISEndIndicator As PipePoint.InnerPipeSISEnd = PipePoint.InnerPipeSISEnd.notIdentified)
+                   Optional ByRef continuedBendAssignment As PipePoint.VerticalAssignment = PipePoint.VerticalAssignment.Horizontal,
+                   Optional ByRef jointIdents As List(Of String) = Nothing, Optional ByVal innerPipeSISEndIndicator As PipePoint.InnerPipeSISEnd = PipePoint.InnerPipeSISEnd.None)
 
         ' firstNodeRow and elementRow must not be Nothing, because their tables are read below
         ' even when the base constructor exits early.

@@ -100,11 +100,11 @@ Friend Class PageProfile
         ' Any count other than two falls back to a single full-width profile from the first
         ' row.
         If profileRows.Count = 2 Then
-            soilPointTypes.Add(EnumSoilPointType.Point2)
-            soilPointTypes.Add(EnumSoilPointType.Point3)
+            soilPointTypes.Add(EnumSoilPointType.ToPipePoint)
+            soilPointTypes.Add(EnumSoilPointType.FromPipePoint)
         Else
             ' only one profile => always full width
-            soilPointTypes.Add(EnumSoilPointType.Point1)
+            soilPointTypes.Add(EnumSoilPointType.AtPipePoint)
         End If
 
         Dim dr As DataRow
@@ -116,15 +116,15 @@ Friend Class PageProfile
             dr = Nothing
             profileHeight = 0
             Select Case soilPointType
-                Case EnumSoilPointType.Point1
+                Case EnumSoilPointType.AtPipePoint
                     If profileRows.Count >= 1 Then
                         dr = profileRows(0)
                     End If
-                Case EnumSoilPointType.Point2
+                Case EnumSoilPointType.ToPipePoint
                     If profileRows.Count >= 1 Then
                         dr = profileRows(0)
                     End If
-                Case EnumSoilPointType.Point3
+                Case EnumSoilPointType.FromPipePoint
                     If profileRows.Count = 2 Then
                         dr = profileRows(1)
                     ElseIf profileRows.Count = 1 Then
@@ -253,14 +253,14 @@ Friend Class PageProfile
         Dim labelPosition As New Point3D((spanningPoints(0).X + spanningPoints(3).X) / 2, (spanningPoints(0).Y + spanningPoints(3).Y) / 2, spanningPoints(1).Z)
 
         Select Case soilPointType
-            Case EnumSoilPointType.Point3
+            Case EnumSoilPointType.FromPipePoint
                 ' Full profile + empty profile
                 profileName = "After this node: " & profileName
-            Case EnumSoilPointType.Point2
+            Case EnumSoilPointType.ToPipePoint
                 ' Empty Profile + Full Profile
                 profileName = "Before this node: " & profileName
                 labelOffset = 65
-            Case EnumSoilPointType.Point1
+            Case EnumSoilPointType.AtPipePoint
                 ' Label already ok
         End Select
 
@@ -332,7 +332,7 @@ Friend Class PageProfile
         Dim planeOrigin As New Vector3D(_nodeInfo.Point.X, _nodeInfo.Point.Y, _nodeInfo.Point.Z)
 
         Select Case soilPointType
-            Case EnumSoilPointType.Point1
+            Case EnumSoilPointType.AtPipePoint
                 ' The full box
                 localSpanningPoints(0) = -widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + bottomLevel * yVector
                 localSpanningPoints(1) = -widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + localProfileHeight * yVector
@@ -340,13 +340,13 @@ Friend Class PageProfile
                 localSpanningPoints(3) = +widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + bottomLevel * yVector
             ' Point2 spans from the node axis to +XVector and Point3 from -XVector to the
             ' axis, so together the two halves cover the same width as Point1.
-            Case EnumSoilPointType.Point2
+            Case EnumSoilPointType.ToPipePoint
                 ' The box is positioned on the left
                 localSpanningPoints(3) = bottomLevel * yVector
                 localSpanningPoints(2) = localProfileHeight * yVector
                 localSpanningPoints(1) = +widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + localProfileHeight * yVector
                 localSpanningPoints(0) = +widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + bottomLevel * yVector
-            Case EnumSoilPointType.Point3
+            Case EnumSoilPointType.FromPipePoint
                 ' The box is positioned on the right
                 localSpanningPoints(0) = -widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + bottomLevel * yVector
                 localSpanningPoints(1) = -widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * xVector + localProfileHeight * yVector
@@ -371,20 +371,20 @@ Friend Class PageProfile
         ' which leaves out edge 2-3 on the node axis shared by both halves. Any other type
         ' returns Nothing.
         Select Case soilPointType
-            Case EnumSoilPointType.Point1
+            Case EnumSoilPointType.AtPipePoint
                 lp = New LinearPath(5)
                 lp.Vertices(0) = spanningPoints(0).Clone
                 lp.Vertices(1) = spanningPoints(1).Clone
                 lp.Vertices(2) = spanningPoints(2).Clone
                 lp.Vertices(3) = spanningPoints(3).Clone
                 lp.Vertices(4) = spanningPoints(0).Clone
-            Case EnumSoilPointType.Point2
+            Case EnumSoilPointType.ToPipePoint
                 lp = New LinearPath(4)
                 lp.Vertices(0) = spanningPoints(3).Clone
                 lp.Vertices(1) = spanningPoints(0).Clone
                 lp.Vertices(2) = spanningPoints(1).Clone
                 lp.Vertices(3) = spanningPoints(2).Clone
-            Case EnumSoilPointType.Point3
+            Case EnumSoilPointType.FromPipePoint
                 lp = New LinearPath(4)
                 lp.Vertices(0) = spanningPoints(3).Clone
                 lp.Vertices(1) = spanningPoints(0).Clone
@@ -435,7 +435,7 @@ Friend Class PageProfile
         Select Case profileID
             Case EnumSoilProfileDataType.EmptyProfileAfterThisNode, EnumSoilProfileDataType.EmptyProfileBeforeThisNode
                 Select Case soilPointType
-                    Case EnumSoilPointType.Point1
+                    Case EnumSoilPointType.AtPipePoint
                         ' The full box
                         newMesh = lineTemp.ExtrudeAsMesh((_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
                                                         , _nodeInfo.Diameter / 100)
@@ -445,12 +445,12 @@ Friend Class PageProfile
                         newMesh2 = CType(newMesh.Clone, Mesh)
                         newMesh2.FlipNormal()
                         newMesh.MergeWith(newMesh2, True, True)
-                    Case EnumSoilPointType.Point2
+                    Case EnumSoilPointType.ToPipePoint
                         ' The box is positioned on the left
 
                         newMesh = lineTemp.ExtrudeAsMesh(-widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
                                                          , _nodeInfo.Diameter / 100)
-                    Case EnumSoilPointType.Point3
+                    Case EnumSoilPointType.FromPipePoint
                         ' The box is positioned on the right
                         newMesh = lineTemp.ExtrudeAsMesh(+widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
                                                          , _nodeInfo.Diameter / 100)
@@ -514,10 +514,10 @@ Friend Class PageProfile
         End If
 
         Select Case soilPointType
-            Case EnumSoilPointType.Point1
+            Case EnumSoilPointType.AtPipePoint
                 'Do not Add a mesh since we have a normal profile
                 Return Nothing
-            Case EnumSoilPointType.Point2
+            Case EnumSoilPointType.ToPipePoint
                 ' The box is positioned on the left
                 lineTemp = New Line(spanningPoints(0).Clone, spanningPoints(1).Clone)
                 newMesh = lineTemp.ExtrudeAsMesh(-widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
@@ -526,7 +526,7 @@ Friend Class PageProfile
                 ' Translating by -w moves it to the other side, from -w to the axis; Point3
                 ' mirrors this.
                 newMesh.Translate(-widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector)
-            Case EnumSoilPointType.Point3
+            Case EnumSoilPointType.FromPipePoint
                 ' The box is positioned on the right
                 lineTemp = New Line(spanningPoints(0).Clone, spanningPoints(1).Clone)
                 newMesh = lineTemp.ExtrudeAsMesh(+widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _

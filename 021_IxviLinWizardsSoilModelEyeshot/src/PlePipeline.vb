@@ -324,7 +324,7 @@ Public Class PlePipeline
         Dim innerPipeSISInfo As PipePoint.InnerPipeSISEnd
         Dim pipeThicknessProcessed As Boolean = False
 
-        verticalIndicator = PipePoint.VerticalAssignment.pipelineGoesFromHorizontalToHorizontal
+        verticalIndicator = PipePoint.VerticalAssignment.Horizontal
 
         Try
             ' A first node number below 1 or unreadable aborts construction with
@@ -446,11 +446,11 @@ Public Class PlePipeline
                 identList = CType(_nodeIdentCollection.Item((_firstNodeNr + iNode).ToString), List(Of String))
                 identListItem = identList.Item(0)
 
-                innerPipeSISInfo = PipePoint.InnerPipeSISEnd.notDefined
+                innerPipeSISInfo = PipePoint.InnerPipeSISEnd.None
 
                 ' An inner-pipe end clears the skip flag so that this node is processed.
                 If leftInnerPipeInfo.ContainsValue(iNode) Then
-                    innerPipeSISInfo = innerPipeSISInfo Or PipePoint.InnerPipeSISEnd.rightInnerPipeSIS
+                    innerPipeSISInfo = innerPipeSISInfo Or PipePoint.InnerPipeSISEnd.Finish
                     pipeThicknessProcessed = False
                 End If
 
@@ -463,19 +463,19 @@ Public Class PlePipeline
                 ' Assignment rather than Or, so at a node that both ends and starts inner
                 ' pipes only the start flag is kept.
                 If rightSingleInformation.ContainsValue(iNode) Then
-                    innerPipeSISInfo = PipePoint.InnerPipeSISEnd.leftInnerPipeSIS
+                    innerPipeSISInfo = PipePoint.InnerPipeSISEnd.Start
                     pipeThicknessProcessed = True
                 End If
 
                 'put in info...
-                If isBend Xor prevIsBend Then verticalIndicator = PipePoint.VerticalAssignment.pipelineGoesFromHorizontalToHorizontal
+                If isBend Xor prevIsBend Then verticalIndicator = PipePoint.VerticalAssignment.Horizontal
 
                 ' For WEAK or JOINT elements the info is built from the incoming element and
                 ' its node pair, while the profile row stays the node's own.
                 If (Trim(CType(elementRow.Item("TYPE"), String)) = "WEAK" Or Trim(CType(elementRow.Item("TYPE"), String)) = "JOINT") And iNode > 0 Then
                     newIdentInfo = New IdentInfo(identListItem, _tableElements.Rows(iNode - 1), _tablePipedims.Rows(iNode - 1), _
                         _tableProfiles.Rows(iNode), _tableNodes.Rows(iNode - 1), nodeFromRow, True, _
-                        PipePoint.VerticalAssignment.pipelineGoesFromHorizontalToHorizontal, identList, innerPipeSISInfo)
+                        PipePoint.VerticalAssignment.Horizontal, identList, innerPipeSISInfo)
                 Else
                     newIdentInfo = New IdentInfo(identListItem, elementRow, dimRow, _tableProfiles.Rows(iNode), nodeFromRow, nodeToRow, inputModified, verticalIndicator, identList, innerPipeSISInfo)
                 End If
@@ -502,8 +502,8 @@ Public Class PlePipeline
                     identName = CType(_nodeIdentCollection(commonNodeNr.ToString()), List(Of String))(0)
                     If _identInfoCollection.Contains(identName) Then
                         Select Case CType(_identInfoCollection(identName), IdentInfo).VerticalIndicator
-                            Case PipePoint.VerticalAssignment.pipelineGoesFromVerticalToHorizontal, _
-                                PipePoint.VerticalAssignment.pipelineGoesFromHorizontalToVertical
+                            Case PipePoint.VerticalAssignment.VerticalJumpHorizontal, _
+                                PipePoint.VerticalAssignment.HorizontalJumpVertical
                                 elementIsInVerticalPart = True
                             Case Else
                                 elementIsInVerticalPart = False

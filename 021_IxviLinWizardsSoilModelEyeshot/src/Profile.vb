@@ -319,7 +319,7 @@ Friend Class ProfileLayerAsRichMesh
 
 #Region "   Initialization"
     Friend Sub New(ByRef layerRow As DataRow, ByRef profileLayerRow As DataRow, ByVal bottom As Single, ByVal top As Single,
-                   ByVal width As Single, ByVal textureID As Integer, ByVal textureTileCount As Integer, Optional ByVal soilPointType As EnumSoilPointType = EnumSoilPointType.Left)
+                   ByVal width As Single, ByVal textureID As Integer, ByVal textureTileCount As Integer, Optional ByVal soilPointType As EnumSoilPointType = EnumSoilPointType.AtPipePoint)
         MyBase.New(layerRow, profileLayerRow, bottom, top, width, textureID, textureTileCount)
         _soilPointType = soilPointType
         Define()
@@ -339,7 +339,7 @@ Friend Class ProfileLayerAsRichMesh
         ' zero height makes it infinite, since Single division does not throw.
         Dim xf As Single = _layerWidth / _layerHeight
         Select Case _soilPointType
-            Case EnumSoilPointType.Left
+            Case EnumSoilPointType.AtPipePoint
                 entity = New Line(-_layerWidth / 2, 0.0, _layerBottom, _layerWidth / 2, 0, _layerBottom).ExtrudeAsMesh(0.0, 0.0, _layerHeight, 1.0, Mesh.natureType.RichPlain)
                 entity.Rotate(Math.PI / 2, Vector3D.AxisX)
                 entity.ApplyMaterial(_layerMaterial.Description, textureMappingType.Cubic, xf, xf)
@@ -352,14 +352,14 @@ Friend Class ProfileLayerAsRichMesh
                 entity.MergeWith(e2, True, True)
                 e2.Dispose()
 
-            Case EnumSoilPointType.Right
+            Case EnumSoilPointType.FromPipePoint
                 entity = New Line(0.0, 0.0, _layerBottom, _layerWidth / 2, 0, _layerBottom).ExtrudeAsMesh(0.0, 0.0, _layerHeight, 1.0, Mesh.natureType.RichPlain)
                 entity.Rotate(Math.PI / 2, Vector3D.AxisX)
                 entity.ApplyMaterial(_layerMaterial.Description, textureMappingType.Cubic, xf, xf)
                 entity.Rotate(-Math.PI / 2, Vector3D.AxisX)
                 entity.RegenMode = regenType.RegenAndCompile
 
-            Case EnumSoilPointType.Middle
+            Case EnumSoilPointType.ToPipePoint
                 entity = New Line(0.0, 0.0, _layerBottom, _layerWidth / 2, 0, _layerBottom).ExtrudeAsMesh(0.0, 0.0, _layerHeight, 1.0, Mesh.natureType.RichPlain)
                 entity.Rotate(Math.PI / 2, Vector3D.AxisX)
                 entity.ApplyMaterial(_layerMaterial.Description, textureMappingType.Cubic, xf, xf)

@@ -37,7 +37,7 @@ Partial Friend Class FormLocationsEditor
         If _isReadOnly = False Then
             ' x0_PleInput is loaded before the check because each ident shown comes from the
             ' parent x0_PleInput row of a matching soil point.
-            _dataManager.LoadMeData("x0_PleInput", Nothing, Nothing)
+            _dataManager.LoadMeData("x0_PleInput")
             'find locations for which a dummy profile is assigned. Those could easily be forgotten...
             Dim dummyProfileAssignedSection =
                     _dataManager.GetMeData("x0_SoilPoints").

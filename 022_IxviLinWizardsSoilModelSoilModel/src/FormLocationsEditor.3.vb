@@ -432,7 +432,7 @@ Partial Friend Class FormLocationsEditor
     ''' <summary>
     ''' Both viewports are disposed before the form itself.
     ''' </summary>
-    Friend Sub Dispose()
+    Friend Overloads Sub Dispose()
         ctr_PipeConfig.Dispose()
         ctr_DetailView.Dispose()
         ctr_DetailView = Nothing

@@ -690,7 +690,7 @@ Partial Friend Class FormLocationsEditor
 
 				If Not IsNothing(CObj(soilSection)) Then
 					If soilSection.Equals(_currentSection) Then
-						Me.SelectedSection = soilSection
+						Me.SectionSelected(soilSection) = True
 					Else
 						' The combo index is the section's list index plus one.
 						UltraComboEditor1.SelectedIndex = _soilSections.IndexOf(soilSection) + 1

@@ -280,9 +280,9 @@ Partial Friend Class FormLocationsEditor
             Exit Sub
         ElseIf (e.Control Or e.Alt) And e.KeyCode >= 32 Or e.KeyCode >= 112 And e.KeyCode <= 135 Then
             Select Case Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, System.Windows.Forms.Shortcut))
-                Case Settings.ShortcutMeaning.GetHelp,
-                     Settings.ShortcutMeaning.UseHelpIndex,
-                     Settings.ShortcutMeaning.UseHelpContents
+                Case Settings.ShortcutMeaning.HelpItem,
+                     Settings.ShortcutMeaning.HelpFind,
+                     Settings.ShortcutMeaning.HelpToc
                     item = New System.Windows.Forms.Form
                     Dim path As String = My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile
                     System.Windows.Forms.Help.ShowHelp(

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports IxviLin.Common.Core
+Imports DataTable = System.Data.DataTable
 Imports IxviLin.Wizards.Core
 Imports IxviLin.Wizards.SoilModel.Eyeshot
 Imports IxviLin.Wizards.SoilModel.DataLayer

@@ -74,7 +74,7 @@ Friend Class FormSoilProfileLayersEditor
         With ctrSoilProfile
             _profile = New Eyeshot.Profile(_profileRow, _unitsLength)
             If .Viewports.Count > 0 Then
-                .DrawingBegin()
+                .DrawingBegin(Eyeshot.AllowedActions.NoneAllowed)
                 .Draw(_profile.GetProfileAsBox(2))
                 .DrawingEnd()
                 ' Pans by a quarter of the view width. A 261-pixel view pans by -65 pixels.
@@ -702,7 +702,7 @@ Friend Class FormSoilProfileLayersEditor
             ' wizard's key mappings. Only the help meanings open help.
             If (e.Control Or e.Alt) And e.KeyCode >= Keys.Space OrElse (e.KeyCode >= System.Windows.Forms.Keys.F1 And e.KeyCode <= System.Windows.Forms.Keys.F24) Then
                 Select Case Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
-                    Case Settings.ShortcutMeaning.HelpContext, Settings.ShortcutMeaning.HelpForm, Settings.ShortcutMeaning.HelpIndex
+                    Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind
                         Dim _helpDummyForm As New System.Windows.Forms.Form
                         Dim _helpTopic As String = "SoilProfileEditor"
                         _helpTopic = _helpTopic & ".htm"

@@ -606,7 +606,7 @@ Friend Class PleImporter
         For Each identsRowMain As DataRow In identsTable.Select
 
             nodeNr = CInt(identsRowMain("NODE"))
-            sisPipeEnd = InnerPipeSISEnd.NoSISPipe
+            sisPipeEnd = InnerPipeSISEnd.None
             noWeaks = False
             twoWeaks = False
 
@@ -626,7 +626,7 @@ Friend Class PleImporter
                     ' When only one of the two elements is found, a PIPEIN group counts as a Pipe2
                     ' end with twoWeaks set.
                     If Trim(grelemRows(0)("NAME1").ToString).ToUpper.StartsWith("PIPEIN") Then
-                        sisPipeEnd = InnerPipeSISEnd.Pipe2
+                        sisPipeEnd = InnerPipeSISEnd.Finish
                         twoWeaks = True
                     End If
                 Else
@@ -635,16 +635,16 @@ Friend Class PleImporter
                     ' Pipe1 and Pipe2 are combined with Or and tested with And, so a node between
                     ' two different inner pipes can carry both ends.
                     If name2.ToUpper.StartsWith("PIPEIN") And name1 <> name2 Then
-                        sisPipeEnd = InnerPipeSISEnd.Pipe1
+                        sisPipeEnd = InnerPipeSISEnd.Start
                         ' When the first row's group is WEAK, the end is recorded as Pipe2 instead
                         ' of Pipe1.
                         If name1.ToUpper = "WEAK" Then
-                            sisPipeEnd = InnerPipeSISEnd.Pipe2
+                            sisPipeEnd = InnerPipeSISEnd.Finish
                             twoWeaks = True
                         End If
                     End If
                     If name1.ToUpper.StartsWith("PIPEIN") And name1 <> name2 Then
-                        sisPipeEnd = sisPipeEnd Or InnerPipeSISEnd.Pipe2
+                        sisPipeEnd = sisPipeEnd Or InnerPipeSISEnd.Finish
                         If name2.ToUpper = "WEAK" Then twoWeaks = True
                     End If
                     ' When both elements belong to the same PIPEIN group, the node lies inside the
@@ -666,7 +666,7 @@ Friend Class PleImporter
 
             ' A soil point row is created only when an inner-pipe end needs one.
             If soilPointsRowChildren.GetUpperBound(0) < 0 And
-                    sisPipeEnd = InnerPipeSISEnd.NoSISPipe Then
+                    sisPipeEnd = InnerPipeSISEnd.None Then
                 Continue For
             ElseIf soilPointsRowChildren.GetUpperBound(0) < 0 Then
                 'Construcion of row for x0_soilpoints
@@ -676,19 +676,19 @@ Friend Class PleImporter
                 soilPointsRow = soilPointsRowChildren(0)
             End If
 
-            If sisPipeEnd = InnerPipeSISEnd.NoSISPipe Then
+            If sisPipeEnd = InnerPipeSISEnd.None Then
                 ' The ToString comparison also covers DBNull, whose string is empty, so only a
                 ' stored -12 is cleared.
                 If soilPointsRow("profile_id1").ToString = (-12).ToString Then soilPointsRow("profile_id1") = DBNull.Value
                 If soilPointsRow("profile_id2").ToString = (-12).ToString Then soilPointsRow("profile_id2") = DBNull.Value
             Else
-                If (sisPipeEnd And InnerPipeSISEnd.Pipe1) = InnerPipeSISEnd.Pipe1 Then
+                If (sisPipeEnd And InnerPipeSISEnd.Start) = InnerPipeSISEnd.Start Then
                     If soilPointsRow.RowState = DataRowState.Detached OrElse
                             soilPointsRow("profile_id2").ToString <> (-12).ToString Then
                         soilPointsRow("profile_id2") = -12
                     End If
                 End If
-                If (sisPipeEnd And InnerPipeSISEnd.Pipe2) = InnerPipeSISEnd.Pipe2 Then
+                If (sisPipeEnd And InnerPipeSISEnd.Finish) = InnerPipeSISEnd.Finish Then
                     If soilPointsRow.RowState = DataRowState.Detached OrElse
                             soilPointsRow("profile_id1").ToString <> (-12).ToString Then
                         soilPointsRow("profile_id1") = -12
@@ -696,7 +696,7 @@ Friend Class PleImporter
                 End If
                 If noWeaks Then
                     soilPointsRow.Delete()
-                ElseIf (sisPipeEnd And InnerPipeSISEnd.Pipe1) <> InnerPipeSISEnd.Pipe1 Then
+                ElseIf (sisPipeEnd And InnerPipeSISEnd.Start) <> InnerPipeSISEnd.Start Then
                     If IsDBNull(soilPointsRow("profile_id2")) OrElse
                         soilPointsRow("profile_id2").ToString = (-12).ToString OrElse
                         soilPointsRow("profile_id2").ToString = (-1).ToString Then
@@ -706,7 +706,7 @@ Friend Class PleImporter
                             soilPointsRow("profile_id2") = -1
                         End If
                     End If
-                ElseIf (sisPipeEnd And InnerPipeSISEnd.Pipe2) <> InnerPipeSISEnd.Pipe2 Then
+                ElseIf (sisPipeEnd And InnerPipeSISEnd.Finish) <> InnerPipeSISEnd.Finish Then
                     If IsDBNull(soilPointsRow("profile_id1")) OrElse
                        soilPointsRow("profile_id1").ToString = (-12).ToString Then
                         soilPointsRow("profile_id1") = -1
@@ -778,17 +778,17 @@ Friend Class PleImporter
         Dim nodesTable As DataTable = inputTables.Item("do_NODES")
         Dim elementsTable As DataTable = inputTables.Item("do_ELEMNTS")
 
-        Dim verticalNode As VerticalAssignment = VerticalAssignment.Empty
+        Dim verticalNode As VerticalAssignment = VerticalAssignment.Horizontal
 
         For Each identsRow As DataRow In identsTable.Select
             Select Case IxviLin.Wizards.SoilModel.Core.PipePoint.IsVerticalNode(CInt(identsRow("NODE")), nodesTable, elementsTable, verticalNode)
-                Case VerticalAssignment.Empty
+                Case VerticalAssignment.Horizontal
                     SetVerticalInputProperties(identsRow("IDENT").ToString, False, False, dataLayer)
-                Case VerticalAssignment.VerticalAfter
+                Case VerticalAssignment.HorizontalJumpVertical
                     SetVerticalInputProperties(identsRow("IDENT").ToString, False, True, dataLayer)
-                Case VerticalAssignment.VerticalBefore
+                Case VerticalAssignment.Vertical
                     SetVerticalInputProperties(identsRow("IDENT").ToString, True, True, dataLayer)
-                Case VerticalAssignment.VerticalEmpty
+                Case VerticalAssignment.VerticalJumpHorizontal
                     SetVerticalInputProperties(identsRow("IDENT").ToString, True, False, dataLayer)
                 Case Else
                     Continue For

@@ -1,5 +1,6 @@
 Imports System.Data.OleDb
 Imports IxviLin.Common.Core
+Imports DataTable = System.Data.DataTable
 Imports IxviLin.Common.Core.Extensions
 Imports IxviLin.Common.Utils
 Imports IxviLin.Common.Utils.Extensions

@@ -544,6 +544,13 @@ Public Class SoilAdvancedNENOptions2
 
     End Sub
 
+    ''' <summary>
+    ''' The second value may stay empty: a click on the set beside its options clears it.
+    ''' </summary>
+    Private Sub optAdvanced2_MouseClick(sender As Object, e As MouseEventArgs)
+        optAdvanced2.CheckedIndex = -1
+    End Sub
+
     Private Sub optAdvanced2_ValueChanged(sender As Object, e As EventArgs) Handles optAdvanced2.ValueChanged
         Dim uso As UltraOptionSet = optAdvanced2
         ' Same guard as optAdvanced1, so that filling or clearing the set from code never writes a

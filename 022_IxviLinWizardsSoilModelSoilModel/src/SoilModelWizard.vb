@@ -86,6 +86,20 @@ Public Class SoilModelWizard
         Return tablesThatAreNeeded.ToArray
     End Function
 
+    ''' <summary>
+    ''' Each input table that was not given or holds no rows is reported as Empty.
+    ''' </summary>
+    Public Overrides Function WhatDataAreUnacceptable() As Dictionary(Of String, List(Of Common.Core.DataTable.RequiredDataStatus))
+        Dim result As New Dictionary(Of String, List(Of Common.Core.DataTable.RequiredDataStatus))
+        For Each tableName As String In TableNamesPerCategory(TableCategories.InputTables)
+            Dim given = _tableDictionaryPerCategory(TableCategories.InputTables)
+            If Not given.ContainsKey(tableName) OrElse given(tableName).Rows.Count = 0 Then
+                result.Add(tableName, New List(Of Common.Core.DataTable.RequiredDataStatus) From {Common.Core.DataTable.RequiredDataStatus.Empty})
+            End If
+        Next
+        Return result
+    End Function
+
     Public Overrides Function WhatInternalTablesAreUsed() As String()
         Dim tableList As Generic.List(Of String) = New List(Of String) _
             (New String() _

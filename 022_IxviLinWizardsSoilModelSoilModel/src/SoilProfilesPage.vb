@@ -629,7 +629,7 @@ Public Class SoilProfilesPage
         ItemsAreEditedInSeparateForm = True
 
         ' Rotation stops whenever the viewport loses focus.
-        AddHandler ViewPortSoilProfile1.LostFocus, AddressOf ViewPortSoilProfile1.StopRotation
+        AddHandler ViewPortSoilProfile1.LostFocus, Sub(s, e) ViewPortSoilProfile1.StopRotation()
 
     End Sub
 

@@ -38,7 +38,7 @@ Friend Class SoilSection
         End Get
     End Property
 
-    Friend ReadOnly Property IsChangingSoilConfiguration(ByVal configuration As SoilConfiguration) As Boolean
+    Friend Default ReadOnly Property IsChangingSoilConfiguration(ByVal configuration As SoilConfiguration) As Boolean
         Get
             Return _listOfConfigurations.Contains(configuration)
         End Get

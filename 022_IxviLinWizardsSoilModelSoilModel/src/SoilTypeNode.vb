@@ -40,7 +40,7 @@ Friend Class SoilTypeNode
     End Property
 
     Friend Sub New(ByRef oRow As DataRow, description As String, Optional isCheckable As Boolean = True)
-        MyBase.New(DataLayer.DataLayer.GetKey(oRow), description)
+        MyBase.New(Wizards.DataLayer.DataLayer.GetKey(oRow), description)
 
         _row = oRow
         _isCheckable = isCheckable

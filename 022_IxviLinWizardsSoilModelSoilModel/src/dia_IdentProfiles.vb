@@ -147,7 +147,7 @@ Class dia_IdentProfiles
     ' And binds tighter than Or, so this is a Ctrl/Alt key from Space upward, or any F1 to F24
     ' key, with or without modifiers.
     If (e.Control Or e.Alt) And (e.KeyCode >= Keys.Space) Or (e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24) Then
-      Dim sMeaning As IxviLin.Common.Utils.Settings.ShortcutMeaning = IxviLin.Common.Utils.Settings.ShortcutMeaning.None
+      Dim sMeaning As IxviLin.Common.Utils.Settings.ShortcutMeaning = IxviLin.Common.Utils.Settings.ShortcutMeaning.Unknown
       sMeaning = IxviLin.Common.Utils.Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
       Select Case sMeaning
         Case 18, 19, 20

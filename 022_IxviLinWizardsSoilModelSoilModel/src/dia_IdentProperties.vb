@@ -52,13 +52,13 @@ Friend Class dia_IdentProperties
 
         'Vertical indicator
         Select Case idInfo.VerticalIndicator
-            Case PipePoint.VerticalAssignment.B_Vertical
+            Case PipePoint.VerticalAssignment.Horizontal
                 lbl_IsVertical.Text = "No"
-            Case PipePoint.VerticalAssignment.I_Vertical
+            Case PipePoint.VerticalAssignment.HorizontalJumpVertical
                 lbl_IsVertical.Text = "Just after this Ident"
-            Case PipePoint.VerticalAssignment.R_Vertical
+            Case PipePoint.VerticalAssignment.Vertical
                 lbl_IsVertical.Text = "Yes"
-            Case PipePoint.VerticalAssignment.Y_Vertical
+            Case PipePoint.VerticalAssignment.VerticalJumpHorizontal
                 lbl_IsVertical.Text = "Just before this Ident"
             Case Else
                 ' An unknown indicator only asserts in debug builds; in release the label keeps
@@ -189,7 +189,7 @@ Friend Class dia_IdentProperties
             ' Only the Help, ContextHelp and HelpIndex meanings are acted on. Other mapped
             ' shortcuts pass through without being marked handled.
             Select Case shortcut
-                Case Settings.ShortcutMeaning.Help, Settings.ShortcutMeaning.ContextHelp, Settings.ShortcutMeaning.HelpIndex
+                Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind
                     'Build the html-helpfile
                     Dim dummy As New Form
                     helpFile = "ProfileLocationEditor"

@@ -90,11 +90,11 @@ Friend Class dia_SectionProperties
             ' Ctrl or Alt with any key code from 32 up, or codes 112 to 135 (F1 through F24), are
             ' checked against the shortcut mappings; all other keys pass on unhandled.
             If ((e.Control Or e.Alt) And CInt(e.KeyCode) >= 32) OrElse (CInt(e.KeyCode) >= 112 And CInt(e.KeyCode) <= 135) Then 'F1 to F12
-                Dim keySettingsKey As Settings.ShortcutMeaning = Settings.ShortcutMeaning.WizardTempFileFolder
+                Dim keySettingsKey As Settings.ShortcutMeaning = Settings.ShortcutMeaning.Unknown
 
                 keySettingsKey = Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, e.KeyData)
 
-                If keySettingsKey = Settings.ShortcutMeaning.HelpIndex OrElse keySettingsKey = Settings.ShortcutMeaning.HelpTableOfContents OrElse keySettingsKey = Settings.ShortcutMeaning.WhatIsThis Then
+                If keySettingsKey = Settings.ShortcutMeaning.HelpFind OrElse keySettingsKey = Settings.ShortcutMeaning.HelpToc OrElse keySettingsKey = Settings.ShortcutMeaning.HelpItem Then
                     Dim dummyForm As New Form()
                     Dim helpContext As String = "ProfileLocationEditor"
                     helpContext += ".htm"

@@ -8,6 +8,8 @@ namespace Infragistics.Win
         public Color BackColor { get; set; }
         public Color ForeColor { get; set; }
         public Color BorderColor { get; set; }
+        public Color ForeColorDisabled { get; set; }
+        public Color BackColorDisabled { get; set; }
         public FontData FontData { get; } = new FontData();
         public object Image { get; set; }
         public Image ImageBackground { get; set; }
@@ -26,5 +28,6 @@ namespace Infragistics.Win
     public class FontData
     {
         public DefaultableBoolean Bold { get; set; }
+        public string BoldAsString { get => Bold.ToString(); set => Bold = (DefaultableBoolean)System.Enum.Parse(typeof(DefaultableBoolean), value); }
     }
 }

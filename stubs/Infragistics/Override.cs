@@ -10,5 +10,9 @@ namespace Infragistics.Win.UltraWinTree
         public Appearance SelectedNodeAppearance { get; set; } = new Appearance();
         public int NodeSpacingAfter { get; set; }
         public int NodeSpacingBefore { get; set; }
+        public UltraTreeColumnSet ColumnSet { get; set; }
+        public CellClickAction CellClickAction { get; set; }
+        public DefaultableBoolean ReserveCheckBoxSpace { get; set; }
+        public System.Drawing.Size ImageSize { get; set; }
     }
 }

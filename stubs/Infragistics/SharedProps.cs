@@ -7,5 +7,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
         public bool Enabled { get; set; } = true;
+        public System.Windows.Forms.Shortcut Shortcut { get; set; }
+        public AppearancesSmall AppearancesSmall { get; } = new AppearancesSmall();
     }
 }

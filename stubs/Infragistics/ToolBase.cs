@@ -15,5 +15,15 @@ namespace Infragistics.Win.UltraWinToolbars
             Manager != null && Manager.Tools.Exists(Key) && Manager.Tools[Key] != this ? Manager.Tools[Key].SharedProps : _own;
 
         public SharedProps SharedPropsInternal => SharedProps;
+
+        /// <summary>The manager's tool of this key (this one when it has none).</summary>
+        internal ToolBase Root => Manager != null && Manager.Tools.Exists(Key) ? Manager.Tools[Key] : this;
+
+        public event ToolClickEventHandler ToolClick;
+
+        /// <summary>What a click does to the tool's own state, before ToolClick.</summary>
+        internal virtual void OnClick() { }
+
+        internal void RaiseToolClick() => ToolClick?.Invoke(this, new ToolClickEventArgs(this));
     }
 }

@@ -29,6 +29,8 @@ namespace Infragistics.Win.UltraWinTree
         public void Clear() { foreach (var n in List.ToArray()) n.Attach(null); List.Clear(); Tree?.Changed(); }
         public int IndexOf(UltraTreeNode node) => List.IndexOf(node);
         public bool Contains(UltraTreeNode node) => List.Contains(node);
+        public bool Exists(string key) => List.Exists(n => n.Key == key);
+        public object[] All => List.ToArray();
         public NodeEnumerator GetEnumerator() => new NodeEnumerator(List);
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => new List<UltraTreeNode>(List).GetEnumerator();
     }

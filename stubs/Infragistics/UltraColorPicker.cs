@@ -5,6 +5,7 @@ namespace Infragistics.Win.UltraWinEditors
     {
         public System.Drawing.Color Color { get => BackColor; set => BackColor = value; }
         public bool UseAppStyling { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
         public DefaultableBoolean UseFlatMode { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
         public EmbeddableElementDisplayStyle DisplayStyle { get; set; }

@@ -8,6 +8,8 @@ namespace Infragistics.Win.UltraWinEditors
         private int _updating;
         public UltraComboEditor() { Items = new ValueListItemsCollection(); Items.Changed += (s, e) => { base.Items.Clear(); foreach (var i in Items) base.Items.Add(i); }; }
         public event EventHandler ValueChanged;
+        public event System.ComponentModel.CancelEventHandler BeforeDropDown;
+        protected override void OnDropDown(EventArgs e) { BeforeDropDown?.Invoke(this, new System.ComponentModel.CancelEventArgs()); base.OnDropDown(e); }
         public new ValueListItemsCollection Items { get; }
         public new ValueListItem SelectedItem { get => SelectedIndex >= 0 && SelectedIndex < Items.Count ? Items[SelectedIndex] : null; set => SelectedIndex = value == null ? -1 : Items.IndexOf(value); }
         public object Value { get => SelectedItem?.DataValue ?? Text; set { int i = Items.IndexOf(value); if (i >= 0) SelectedIndex = i; else Text = value?.ToString(); } }
@@ -20,6 +22,7 @@ namespace Infragistics.Win.UltraWinEditors
         public void EndInit() { }
         public Appearance Appearance { get; set; } = new Appearance();
         public bool UseAppStyling { get; set; }
+        public bool LimitToList { get => base.DropDownStyle == System.Windows.Forms.ComboBoxStyle.DropDownList; set => base.DropDownStyle = value ? System.Windows.Forms.ComboBoxStyle.DropDownList : System.Windows.Forms.ComboBoxStyle.DropDown; }
         public DefaultableBoolean UseFlatMode { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
         public EmbeddableElementDisplayStyle DisplayStyle { get; set; }

@@ -7,6 +7,7 @@ namespace Infragistics.Win.Misc
     {
         private bool _expanded = true;
         public Size ExpandedSize { get; set; }
+        public GroupBoxViewStyle ViewStyle { get; set; }
         public bool Expanded
         {
             get => _expanded;

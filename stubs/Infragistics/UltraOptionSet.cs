@@ -10,6 +10,8 @@ namespace Infragistics.Win.UltraWinEditors
         public UltraOptionSet() { FlowDirection = FlowDirection.TopDown; Items.Changed += (s, e) => Rebuild(); }
         public event EventHandler ValueChanged;
         public ValueListItemsCollection Items { get; } = new ValueListItemsCollection();
+        public ValueList ValueList => new ValueList(Items);
+        public int ItemSpacingHorizontal { get; set; }
         public int CheckedIndex
         {
             get => _checked;

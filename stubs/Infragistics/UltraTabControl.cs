@@ -7,7 +7,7 @@ namespace Infragistics.Win.UltraWinTabControl
     /// ActiveTabChanging while ActiveTab is still the old tab; disabled tabs cannot be chosen.</summary>
     public class UltraTabControl : Panel, System.ComponentModel.ISupportInitialize
     {
-        private readonly TabControl _tabs = new TabControl { Dock = DockStyle.Fill };
+        private protected readonly TabControl _tabs = new TabControl { Dock = DockStyle.Fill };
         private UltraTab _active;
         private bool _switching;
         public UltraTabControl()

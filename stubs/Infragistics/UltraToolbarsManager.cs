@@ -12,14 +12,35 @@ namespace Infragistics.Win.UltraWinToolbars
     {
         private readonly Dictionary<Control, string> _menuKeys = new Dictionary<Control, string>();
 
-        public UltraToolbarsManager() { Tools = new ToolsCollection(this); }
+        public UltraToolbarsManager() { Tools = new ToolsCollection(this); Toolbars = new ToolbarsCollection(this); }
+
+        public ToolbarsCollection Toolbars { get; }
+        public OptionSetsCollection OptionSets { get; } = new OptionSetsCollection();
+        public RuntimeCustomizationOptions RuntimeCustomizationOptions { get; set; }
+
+        /// <summary>A click on a toolbar button: the tool's state, then its ToolClick and the manager's.</summary>
+        internal void Click(ToolBase tool)
+        {
+            tool.OnClick();
+            tool.RaiseToolClick();
+            ToolClick?.Invoke(this, new ToolClickEventArgs(tool));
+        }
+
+        /// <summary>Shows the state buttons' checks on the strips.</summary>
+        internal void Refresh()
+        {
+            foreach (var toolbar in Toolbars)
+                if (toolbar.Strip != null)
+                    foreach (ToolStripItem item in toolbar.Strip.Items)
+                        if (item is ToolStripButton b && Tools.Exists(b.Name)) b.Checked = Tools[b.Name] is StateButtonTool s && s.Checked;
+        }
         public UltraToolbarsManager(IContainer container) : this() { container?.Add(this); }
 
         public event ToolClickEventHandler ToolClick;
 
         public ToolsCollection Tools { get; }
         public int DesignerFlags { get; set; }
-        public ContainerControl DockWithinContainer { get; set; }
+        public Control DockWithinContainer { get; set; }
         public Type DockWithinContainerBaseType { get; set; }
         public bool HideToolbars { get; set; }
         public int ShowFullMenusDelay { get; set; }

@@ -27,8 +27,15 @@ namespace Infragistics.Win.UltraWinTree
         public new event BeforeSelectEventHandler BeforeSelect;
         public new event EventHandler<SelectEventArgs> AfterSelect;
         public event UIElementEventHandler MouseEnterElement;
+        public event EventHandler<AfterCellExitEditModeEventArgs> AfterCellExitEditMode;
+        public event EventHandler<CellValueChangedEventArgs> CellValueChanged;
+        internal void OnCellValueChanged(UltraTreeNodeCell cell) => CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(cell));
+        internal void OnAfterCellExitEditMode(UltraTreeNodeCell cell) => AfterCellExitEditMode?.Invoke(this, new AfterCellExitEditModeEventArgs(cell));
 
         public new TreeNodesCollection Nodes { get; }
+        public UltraTreeColumnSettings ColumnSettings { get; } = new UltraTreeColumnSettings();
+        public bool AllowAutoDragScrolling { get; set; }
+        public ViewStyle ViewStyle { get; set; }
         public SelectedNodesCollection SelectedNodes { get; } = new SelectedNodesCollection();
         public Override Override { get; set; } = new Override();
         public UltraTreeNode ActiveNode { get; set; }

@@ -24,7 +24,9 @@ namespace Infragistics.Win.UltraWinTree
         public int Index => ParentNodesCollection?.IndexOf(this) ?? -1;
         public int Level => Parent == null ? 0 : Parent.Level + 1;
         public bool HasNodes => Nodes.Count > 0;
-        public Override Override { get; } = new Override();
+        public Override Override { get; set; } = new Override();
+        private UltraTreeNodeCellsCollection _cells;
+        public UltraTreeNodeCellsCollection Cells => _cells ??= new UltraTreeNodeCellsCollection(this);
         public List<object> LeftImages { get; } = new List<object>();
         public List<object> RightImages { get; } = new List<object>();
         public int ItemHeightResolved => View?.TreeView?.ItemHeight ?? System.Math.Max(System.Windows.Forms.Control.DefaultFont.Height + 3, 16);

@@ -8,6 +8,7 @@ namespace Infragistics.Win
         public ValueListItem(object dataValue, string displayText) { DataValue = dataValue; DisplayText = displayText; }
         public object DataValue { get; set; }
         public string DisplayText { get; set; }
+        public System.Windows.Forms.CheckState CheckState { get; set; }
         public object Tag { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public override string ToString() => DisplayText ?? DataValue?.ToString() ?? "";

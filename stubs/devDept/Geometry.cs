@@ -29,6 +29,7 @@ namespace devDept.Geometry
         public override int GetHashCode() => (X.GetHashCode() * 397 ^ Y.GetHashCode()) * 397 ^ Z.GetHashCode();
 
         public static Point3D operator +(Point3D p, Vector3D v) => new Point3D(p.X + v.X, p.Y + v.Y, p.Z + v.Z);
+        public static Point3D operator *(double f, Point3D p) => new Point3D(f * p.X, f * p.Y, f * p.Z);
 
         public static bool operator ==(Point3D a, Point3D b) => ReferenceEquals(a, b) || (a is object && a.Equals(b));
 
@@ -68,6 +69,16 @@ namespace devDept.Geometry
 
         public void Normalize() => Length = 1;
 
+        public bool IsZero => X == 0 && Y == 0 && Z == 0;
+
+        public bool IsValid() => !(double.IsNaN(X) || double.IsNaN(Y) || double.IsNaN(Z) || double.IsInfinity(X) || double.IsInfinity(Y) || double.IsInfinity(Z));
+
+        /// <summary>The angle (radians) of the vector's projection on the XY plane from the X axis.</summary>
+        public double AngleInXY => Math.Atan2(Y, X);
+
+        /// <summary>The sum of two points taken as vectors.</summary>
+        public static Vector3D Add(Point3D a, Point3D b) => new Vector3D(a.X + b.X, a.Y + b.Y, a.Z + b.Z);
+
         public static Vector3D Subtract(Point3D a, Point3D b) => new Vector3D(b, a);
 
         public static Vector3D Cross(Vector3D a, Vector3D b) => new Vector3D(a.Y * b.Z - a.Z * b.Y, a.Z * b.X - a.X * b.Z, a.X * b.Y - a.Y * b.X);
@@ -102,10 +113,24 @@ namespace devDept.Geometry
     /// <summary>An origin with an orthonormal frame: X along the first direction, Z normal to both.</summary>
     public class Plane
     {
-        public Point3D Origin { get; }
-        public Vector3D AxisX { get; }
-        public Vector3D AxisY { get; }
-        public Vector3D AxisZ { get; }
+        public Point3D Origin { get; private set; }
+        public Vector3D AxisX { get; private set; }
+        public Vector3D AxisY { get; private set; }
+        public Vector3D AxisZ { get; private set; }
+
+        public void TransformBy(Transformation t)
+        {
+            Origin = t.Apply(Origin); AxisX = t.Apply(AxisX); AxisY = t.Apply(AxisY); AxisZ = t.Apply(AxisZ);
+        }
+
+        public void Rotate(double angle, Vector3D axis) => Rotate(angle, axis, Point3D.Origin);
+
+        public void Rotate(double angle, Vector3D axis, Point3D center)
+        {
+            var t = new Transformation();
+            t.Rotation(angle, axis, center);
+            TransformBy(t);
+        }
 
         public Plane(Point3D origin, Vector3D xDirection, Vector3D yDirection)
         {
@@ -163,7 +188,9 @@ namespace devDept.Geometry
         }
 
         /// <summary>Rotation by an angle (radians) about an axis through a centre.</summary>
-        internal void Rotation(double angle, Vector3D axis, Point3D center)
+        public void Rotation(double angle, Vector3D axis) => Rotation(angle, axis, Point3D.Origin);
+
+        public void Rotation(double angle, Vector3D axis, Point3D center)
         {
             var u = new Vector3D(axis.X, axis.Y, axis.Z);
             u.Normalize();

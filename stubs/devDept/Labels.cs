@@ -7,7 +7,14 @@ using devDept.Geometry;
 
 namespace devDept.Graphics
 {
-    public abstract class RenderContextBase { }
+    public enum textureMappingType { Cubic, Planar, Cylindrical, Spherical }
+    public enum colorThemeType { Auto, Light, Dark }
+
+    public abstract class RenderContextBase
+    {
+        /// <summary>The renderer would multiply its model-view matrix here.</summary>
+        public void MultMatrixModelView(devDept.Geometry.Transformation transformation) { }
+    }
 }
 
 namespace devDept.Eyeshot.Labels
@@ -32,6 +39,7 @@ namespace devDept.Eyeshot.Labels
         public bool Selected { get; set; }
         public bool Visible { get; set; } = true;
         public System.Drawing.Point OnScreenPosition { get; set; }
+        public devDept.Eyeshot.Entities.regenType RegenMode { get; set; }
 
         public virtual void GetObjectData(SerializationInfo info, StreamingContext context) => info.AddValue(nameof(AnchorPoint), AnchorPoint);
 
@@ -66,6 +74,7 @@ namespace devDept.Eyeshot.Labels
         public Color TextColor { get; set; }
         public Color FillColor { get; set; }
         public Vector2D Offset { get; set; }
+        public ContentAlignment Alignment { get; set; } = ContentAlignment.MiddleCenter;
 
         public override void GetObjectData(SerializationInfo info, StreamingContext context)
         {

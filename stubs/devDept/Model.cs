@@ -15,13 +15,23 @@ using Label = devDept.Eyeshot.Labels.Label;
 
 namespace devDept.Eyeshot
 {
-    public enum actionType { None, SelectByPick, SelectVisibleByPick, ZoomWindow, Zoom, Pan, Rotate }
+    public enum actionType { None, SelectByPick, SelectVisibleByPick, ZoomWindow, Zoom, Pan, Rotate, Select, SelectBox, SelectByBox, SelectPolygon, SelectEdgePolyline, SelectVertexPolyline, SelectVisibleByPickDynamic, RubberBandZoom }
+
 
     public enum backfaceColorMethodType { Cull, SingleColor, MaterialBackColor }
 
     public class Layer
     {
         public Layer(string name) : this(name, Color.Black, null, 1, true) { }
+
+        public Layer(string name, Color color, bool visible) : this(name, color, null, 1, visible) { }
+
+        public Layer(string name, Color color, string lineTypeName, float lineWeight, bool visible, bool locked) : this(name, color, lineTypeName, lineWeight, visible)
+        {
+            Locked = locked;
+        }
+
+        public bool Locked { get; set; }
 
         public Layer(string name, Color color, string lineTypeName, float lineWeight, bool visible)
         {
@@ -60,6 +70,11 @@ namespace devDept.Eyeshot
         /// <summary>The renderer would rebuild its graphics data here.</summary>
         public void Regen() { }
 
+        public void Regen(object options) { }
+
+        /// <summary>The renderer would take entities added since the last regeneration into its scene here.</summary>
+        public void Paste() { }
+
         public Point3D BoxMin { get; private set; }
         public Point3D BoxMax { get; private set; }
 
@@ -74,6 +89,9 @@ namespace devDept.Eyeshot
     public class LabelList : List<Label>
     {
         public void ClearSelection() => ForEach(l => l.Selected = false);
+
+        /// <summary>The renderer would rebuild the labels' graphics here.</summary>
+        public void Regen() { }
     }
 
     public class Material
@@ -82,6 +100,15 @@ namespace devDept.Eyeshot
         {
             Name = name; Ambient = ambient; Diffuse = diffuse; Specular = specular; Shininess = shininess;
         }
+
+        /// <summary>A textured material.</summary>
+        public Material(string name, Bitmap texture) : this(name, Color.White, Color.White, Color.White, 0)
+        {
+            Texture = texture;
+        }
+
+        public Bitmap Texture { get; }
+        public string Description { get; set; }
 
         public string Name { get; }
         public Color Ambient { get; }
@@ -92,7 +119,14 @@ namespace devDept.Eyeshot
 
     public class MaterialKeyedCollection : List<Material>
     {
+        public bool Contains(string name) => this.Any(m => m.Name == name);
+
         public void Add(string name, Color ambient, Color diffuse, Color specular, float shininess) => Add(new Material(name, ambient, diffuse, specular, shininess));
+    }
+
+    public class BoundingBoxSettings
+    {
+        public bool OverrideSceneExtents { get; set; }
     }
 
     public class BackfaceSettings
@@ -143,6 +177,7 @@ namespace devDept.Eyeshot
         public EntityList Entities { get; } = new EntityList();
         public LayerKeyedCollection Layers { get; } = new LayerKeyedCollection();
         public LabelList Labels { get; } = new LabelList();
+        public BlockKeyedCollection Blocks { get; } = new BlockKeyedCollection();
         public MaterialKeyedCollection Materials { get; } = new MaterialKeyedCollection();
         public bool IsBusy => _worker != null;
 
@@ -178,7 +213,16 @@ namespace devDept.Eyeshot
             Entities.Clear();
             Layers.Clear();
             Labels.Clear();
+            Blocks.Clear();
         }
+
+        /// <summary>What the renderer hands DrawOverlay for a frame.</summary>
+        public class DrawSceneParams { }
+
+        /// <summary>The renderer would draw overlay texts here; the stand-in draws nothing.</summary>
+        protected virtual void DrawOverlay(DrawSceneParams data) { }
+
+        protected void DrawText(int x, int y, string text, Font font, Color color, ContentAlignment alignment) { }
 
         public void BeginInit() { }
 
@@ -208,12 +252,22 @@ namespace devDept.Eyeshot
         public bool AskForHardwareAcceleration { get; set; }
         public rendererType Renderer { get; set; }
         public bool UseShaders { get; set; }
-        public string RendererVersion => "";
+        public Version RendererVersion => new Version(0, 0);
         public string RendererName => "stand-in (nothing is drawn)";
         public string RendererVendor => "";
         public int FramesPerSecond => 0;
         public LightSettings Light1 { get; set; }
+        public LightSettings Light2 { get; set; } = new LightSettings();
+        public LightSettings Light3 { get; set; } = new LightSettings();
         public LightSettings Light4 { get; set; }
+        public displayType DisplayMode { get; set; }
+        public Grid Grid { get; } = new Grid();
+        public HiddenLinesSettings HiddenLines { get; set; }
+        public BoundingBoxSettings BoundingBox { get; } = new BoundingBoxSettings();
+        public ViewCubeIcon ViewCubeIcon => ActiveViewport?.ViewCubeIcon ?? new ViewCubeIcon();
+        public bool ShowVertices { get; set; }
+        public bool IsAntiAliasingAvailable => false;
+        private bool _animating;
         public ProgressBar ProgressBar { get; set; }
         public DisplayModeSettingsRendered Rendered { get; set; }
         public DisplayModeSettingsShaded Shaded { get; set; }
@@ -233,6 +287,32 @@ namespace devDept.Eyeshot
         public int GetLabelUnderMouseCursor(System.Drawing.Point mousePosition, bool selectableOnly) => -1;
 
         public void ZoomFit() { }
+
+        /// <summary>Nothing is drawn, so no entity lies under the cursor.</summary>
+        public int GetEntityUnderMouseCursor(System.Drawing.Point mousePosition, bool selectableOnly) => -1;
+
+        public void PanCamera(System.Drawing.Point from, System.Drawing.Point to) { }
+
+        public void ZoomCamera(System.Drawing.Point at, int amount) => Camera.ZoomFactor *= 1 + amount / 100.0;
+
+        public void AdjustNearAndFarPlanes() { }
+
+        public void SaveView(Camera camera)
+        {
+            camera.Target = Camera.Target; camera.Distance = Camera.Distance; camera.Rotation = Camera.Rotation;
+            camera.ProjectionMode = Camera.ProjectionMode; camera.ZoomFactor = Camera.ZoomFactor;
+        }
+
+        public void RestoreView(Camera camera)
+        {
+            if (camera == null) return;
+            Camera.Target = camera.Target; Camera.Distance = camera.Distance; Camera.Rotation = camera.Rotation;
+            Camera.ProjectionMode = camera.ProjectionMode; Camera.ZoomFactor = camera.ZoomFactor;
+        }
+
+        public void StartAnimation(int interval) => _animating = true;
+
+        public void StopAnimation() => _animating = false;
 
         public void SetView(viewType view) => ActiveViewport.ViewType = view;
 

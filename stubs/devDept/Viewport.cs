@@ -18,6 +18,8 @@ namespace devDept.Graphics
     public class LightSettings
     {
         public LightSettings(params object[] settings) { }
+        public System.Drawing.Color Color { get; set; }
+        public System.Drawing.Color Specular { get; set; }
         public double LinearAttenuation { get; set; }
     }
 
@@ -29,22 +31,29 @@ namespace devDept.Graphics
 
 namespace devDept.Eyeshot
 {
-    public enum viewType { Top, Bottom, Front, Back, Left, Right, Isometric, Other }
+    public enum viewType { Top, Bottom, Front, Back, Left, Right, Isometric, Trimetric, Other }
     public enum displayType { Wireframe, Shaded, Rendered }
     public enum edgeColorMethodType { SingleColor, EntityColor }
+    public enum hiddenLinesColorMethodType { SingleColor, EntityColor }
+    public class HiddenLinesSettings { public HiddenLinesSettings(params object[] settings) { } }
     public enum silhouettesDrawingType { Never, LastFrame, Always }
     public enum originSymbolStyleType { Ball, CoordinateSystem }
     public enum mouseButtonsZPR { None, Left, Middle, Right }
-    public enum modifierKeys { None, Shift, Ctrl, Alt }
+    public enum modifierKeys { None, Shift, Ctrl, Alt, Control = Ctrl }
     public enum rotationType { Trackball, Turntable }
-    public enum rotationCenterType { ModelCenter, Point }
-    public enum zoomStyleType { Incremental, AtCursorLocation }
+    public enum rotationCenterType { ModelCenter, Point, ViewCenter }
+    public enum zoomStyleType { Incremental, AtCursorLocation, Dolly }
     public enum coordinateSystemPositionType { TopLeft, TopRight, BottomLeft, BottomRight }
 
     public class Camera
     {
-        public enum perspectiveFitType { FieldOfView, Accurate }
-        public enum navigationType { Examine, Walk, Fly }
+        public enum perspectiveFitType { FieldOfView, Accurate, Diagonal }
+        public enum navigationType { Examine, Walk, Fly, Disabled }
+
+        public Camera() : this(Point3D.Origin, 0, new Quaternion(0, 0, 0, 1), projectionType.Perspective, 50, 1, false) { }
+
+        public Camera(Point3D target, double distance, Quaternion rotation, projectionType projectionMode, double fieldOfView, double zoomFactor, bool moveTargetWithZoom, double minimumDistance)
+            : this(target, distance, rotation, projectionMode, fieldOfView, zoomFactor, moveTargetWithZoom) { }
 
         public Camera(Point3D target, double distance, Quaternion rotation, projectionType projectionMode, double fieldOfView, double zoomFactor, bool moveTargetWithZoom)
         {
@@ -65,6 +74,10 @@ namespace devDept.Eyeshot
             public SavedViewsManager(int count) { }
         }
 
+        /// <summary>An older form: toolbars as a list (the first is kept) and no legends.</summary>
+        public Viewport(System.Drawing.Point location, Size size, BackgroundSettings background, Camera camera, ToolBar[] toolBars, displayType displayMode, params object[] settings)
+            : this(location, size, background, camera, toolBars.Length > 0 ? toolBars[0] : null, new Legend[0], displayMode, settings) { }
+
         public Viewport(System.Drawing.Point location, Size size, BackgroundSettings background, Camera camera, ToolBar toolBar, Legend[] legends, displayType displayMode, params object[] settings)
         {
             Camera = camera; ToolBar = toolBar; Legends = legends; DisplayMode = displayMode;
@@ -76,7 +89,8 @@ namespace devDept.Eyeshot
         public ToolBar ToolBar { get; set; }
         public Legend[] Legends { get; set; }
         public displayType DisplayMode { get; set; }
-        public OriginSymbol OriginSymbol { get; }
+        public OriginSymbol OriginSymbol { get; set; }
+        public CoordinateSystemIcon CoordinateSystemIcon { get; set; }
         public ViewCubeIcon ViewCubeIcon { get; set; }
         public viewType ViewType { get; set; }
     }
@@ -87,11 +101,13 @@ namespace devDept.Eyeshot
 
         public ToolBar(positionType position, bool visible, ToolBarButton[] buttons)
         {
+            Visible = visible;
             Buttons = new ToolBarButtonList(this);
             Buttons.AddRange(buttons);
         }
 
         public ToolBarButtonList Buttons { get; set; }
+        public bool Visible { get; set; }
     }
 
     public class ToolBarButtonList : List<ToolBarButton>
@@ -144,6 +160,7 @@ namespace devDept.Eyeshot
     public class OriginSymbol
     {
         public OriginSymbol(params object[] settings) { }
+        public Font LabelFont { get; set; }
         public bool Visible { get; set; } = true;
     }
 
@@ -157,14 +174,22 @@ namespace devDept.Eyeshot
     public class DisplayModeSettingsRendered { public DisplayModeSettingsRendered(params object[] settings) { } }
     public class DisplayModeSettingsShaded { public DisplayModeSettingsShaded(params object[] settings) { } }
     public class ShortcutKeysSettings { public ShortcutKeysSettings(params object[] settings) { } }
-    public class Legend { public Legend(params object[] settings) { } }
-    public class Grid { public Grid(params object[] settings) { } }
+    public class Legend { public Legend(params object[] settings) { } public Font TitleFont { get; set; } public Font TextFont { get; set; } }
+    public class Grid { public Grid(params object[] settings) { } public bool Visible { get; set; } = true; }
     public class RotateSettings { public RotateSettings(params object[] settings) { } }
     public class ZoomSettings { public ZoomSettings(params object[] settings) { } }
     public class PanSettings { public PanSettings(params object[] settings) { } }
     public class NavigationSettings { public NavigationSettings(params object[] settings) { } }
-    public class CoordinateSystemIcon { public CoordinateSystemIcon(params object[] settings) { } }
-    public class ViewCubeIcon { public ViewCubeIcon(params object[] settings) { } }
+    public class CoordinateSystemIcon { public CoordinateSystemIcon(params object[] settings) { } public Font LabelFont { get; set; } }
+    public class ViewCubeIcon
+    {
+        public ViewCubeIcon(params object[] settings) { }
+        public Quaternion InitialRotation { get; set; }
+        public Font Font { get; set; }
+
+        /// <summary>Nothing is drawn, so no point lies on the cube.</summary>
+        public bool Contains(System.Drawing.Point p) => false;
+    }
 }
 
 namespace devDept.Geometry
@@ -174,6 +199,29 @@ namespace devDept.Geometry
         public Quaternion(double x, double y, double z, double w)
         {
             X = x; Y = y; Z = z; W = w;
+        }
+
+        /// <summary>A rotation by an angle in degrees about an axis.</summary>
+        public Quaternion(Vector3D axis, double angle)
+        {
+            var u = new Vector3D(axis.X, axis.Y, axis.Z);
+            u.Normalize();
+            var h = Utility.DegToRad(angle) / 2;
+            X = u.X * Math.Sin(h); Y = u.Y * Math.Sin(h); Z = u.Z * Math.Sin(h); W = Math.Cos(h);
+        }
+
+        public static Quaternion operator *(Quaternion a, Quaternion b) => new Quaternion(
+            a.W * b.X + a.X * b.W + a.Y * b.Z - a.Z * b.Y,
+            a.W * b.Y - a.X * b.Z + a.Y * b.W + a.Z * b.X,
+            a.W * b.Z + a.X * b.Y - a.Y * b.X + a.Z * b.W,
+            a.W * b.W - a.X * b.X - a.Y * b.Y - a.Z * b.Z);
+
+        /// <summary>The axis and the angle in degrees; the axis is not valid (NaN) for no rotation.</summary>
+        public void ToAxisAngle(out Vector3D axis, out double angle)
+        {
+            var s = Math.Sqrt(1 - W * W);
+            axis = new Vector3D(X / s, Y / s, Z / s);
+            angle = 2 * Math.Acos(Math.Max(-1, Math.Min(1, W))) * 180 / Math.PI;
         }
 
         public double X { get; set; }
