@@ -3,10 +3,12 @@ using System;
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>Stand-in: base of the text editors, a WinForms text box raising ValueChanged.</summary>
-    public class TextEditorControlBase : System.Windows.Forms.TextBox
+    public class TextEditorControlBase : System.Windows.Forms.TextBox, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public event EventHandler ValueChanged;
-        public object Value { get => Text; set => Text = value?.ToString(); }
+        public object Value { get => Text.Length == 0 ? null : Text; set => Text = value?.ToString(); } // an empty editor has no value
         public bool IsInEditMode => Focused;
         public Appearance Appearance { get; set; } = new Appearance();
         public bool UseAppStyling { get; set; }

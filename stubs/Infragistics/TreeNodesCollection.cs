@@ -19,7 +19,7 @@ namespace Infragistics.Win.UltraWinTree
         public void AddRange(UltraTreeNode[] nodes) { foreach (var n in nodes) Add(n); }
         public void Insert(int index, UltraTreeNode node)
         {
-            node.ParentNodesCollection?.List.Remove(node);
+            if (node.ParentNodesCollection?.List.Remove(node) == true) node.Attach(null); // a moved node loses its selection
             List.Insert(System.Math.Min(index, List.Count), node);
             node.Attach(this);
             Tree?.Changed();

@@ -1,9 +1,14 @@
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>Stand-in: a colour box that opens the WinForms colour dialog when clicked.</summary>
-    public class UltraColorPicker : System.Windows.Forms.Panel
+    public class UltraColorPicker : System.Windows.Forms.Panel, System.ComponentModel.ISupportInitialize
     {
-        public System.Drawing.Color Color { get => BackColor; set => BackColor = value; }
+        public void BeginInit() { }
+        public void EndInit() { }
+        private System.Drawing.Color color;
+        public System.Drawing.Color Color { get => color; set { color = value; BackColor = value.IsEmpty ? System.Drawing.SystemColors.Window : value; } }
+        /// <summary>The colour's name, empty when no colour is chosen.</summary>
+        public override string Text { get => color.IsEmpty ? "" : color.Name; set { } }
         public bool UseAppStyling { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public DefaultableBoolean UseFlatMode { get; set; }

@@ -1,0 +1,120 @@
+
+''' <summary>The soil model wizard opened as the host opens it on a project file with a short
+''' straight pipeline; its pages are worked by a timer, each step once its form is on top.</summary>
+Public Class SoilPagesTests
+
+    ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels, and a gravel type.</summary>
+    Private Shared Function NewProject() As Project
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex")
+        Dim project = IxviLin.App.Core.Project.Create(file)
+        Using connection As New OleDbConnection(project.ConnectionString)
+            connection.Open()
+            Dim command = connection.CreateCommand()
+            command.CommandText = String.Concat(From n In Enumerable.Range(1, 5) Select
+                $"INSERT INTO do_NODES VALUES ({n}, {(n - 1) * 10000}, 0, -1000, 0, -500); INSERT INTO do_PROFILE VALUES ({n}, 0, -500);" &
+                If(n < 5, $"INSERT INTO do_ELEMNTS (ELEM, TYPE, LENGTH) VALUES ({n}, 'PIPE', 10000); INSERT INTO do_PIPEDIM VALUES ({n}, 500, 10, NULL);" &
+                          $"INSERT INTO do_PIPEMAT VALUES ({n}, 'STEEL', 207000); INSERT INTO do_GRELEM VALUES ({n}, 'Pipe');", "")) &
+                "INSERT INTO x0_Layer VALUES (1, 8, 'Gravel', 4, -1, 0, 1, 0.000018, 0.00002, 32.5, 21.7, 0, NULL, NULL, 0.002, 0, 0, 10, 2, 20, 0, 'Gravel');" &
+                "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');"
+            command.ExecuteNonQuery()
+        End Using
+        Return IxviLin.App.Core.Project.Open(file)
+    End Function
+
+    ''' <summary>The texts of the message boxes shown during the last run.</summary>
+    Private Shared ReadOnly Shown As New List(Of String)
+
+    Private Shared Function Run(project As Project, ParamArray steps As Tuple(Of Func(Of Form, Boolean), Action(Of Form))()) As WizardResult
+        Dim i As Integer = 0, failure As Exception = Nothing
+        Shown.Clear()
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault()
+                If top IsNot Nothing AndAlso top.GetType().Name = "MessageBoxForm" Then
+                    Shown.Add(CStr(top.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(top)))
+                    top.DialogResult = DialogResult.Yes ' every question answered Yes, every message OK
+                    Return
+                End If
+                If i >= steps.Length Then Return
+                If top Is Nothing OrElse Not steps(i).Item1.Invoke(top) Then Return
+                i += 1
+                Dim action = steps(i - 1).Item2
+                top.BeginInvoke(Sub()
+                                    Try
+                                        action(top)
+                                    Catch ex As Exception ' the step failed: end the wizard and fail the test
+                                        failure = ex
+                                        top.Close()
+                                    End Try
+                                End Sub)
+            End Sub
+        timer.Start()
+        Dim result = WizardHost.RunWizard(New SoilModelWizard(), project.ConnectionString, project.Name, project.Tables)
+        timer.Dispose()
+        If failure IsNot Nothing Then Throw New Exception("A step failed", failure)
+        Return result
+    End Function
+
+    Private Shared Function [When](condition As Func(Of Form, Boolean), action As Action(Of Form)) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
+        Return Tuple.Create(condition, action)
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        If parent.Name = name OrElse parent.GetType().Name = name Then Return CType(parent, T)
+        For Each child As Control In parent.Controls
+            Dim found As T = Find(Of T)(child, name)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Rows(project As Project, table As String) As DataRow()
+        Dim result As New DataTable
+        Call New OleDbDataAdapter("SELECT * FROM " & table, project.ConnectionString).Fill(result)
+        Return result.Select()
+    End Function
+
+    Private Shared Function IsWizard(form As Form) As Boolean
+        Return TypeOf form Is SoilWizard
+    End Function
+
+    Private Shared Sub Click(parent As Control, name As String)
+        Find(Of Button)(parent, name).PerformClick()
+    End Sub
+
+    Private Shared Function Page(wizard As Form, name As String) As Control
+        Return Find(Of Control)(wizard, name)
+    End Function
+
+    <Fact>
+    Public Sub SoilType_CopiedRenamedAndSaved_IsInLayers()
+        Dim project = NewProject()
+        Run(project, [When](AddressOf IsWizard,
+                            Sub(f)
+                                Dim types = Page(f, "SoilLayersPage")
+                                Click(types, "btnCopy")
+                                Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
+                                Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
+                                Click(types, "btnNew")
+                                Click(f, "btnCancel")
+                            End Sub))
+        Assert.Equal({"Gravel", "Dense gravel"}, Rows(project, "x0_Layer").Select(Function(r) CStr(r("layer_name"))))
+    End Sub
+
+    <Fact>
+    Public Sub SoilType_WithoutName_IsRefused()
+        Dim project = NewProject()
+        Run(project, [When](AddressOf IsWizard,
+                            Sub(f)
+                                Dim types = Page(f, "SoilLayersPage")
+                                Click(types, "btnNew")
+                                Click(types, "btnNew")
+                                Click(types, "btnDelete")
+                                Click(f, "btnCancel")
+                            End Sub))
+        Assert.Equal({"Please provide a soil layer name."}, Shown)
+        Assert.Single(Rows(project, "x0_Layer"))
+    End Sub
+
+End Class
