@@ -79,6 +79,10 @@ Public Class SoilPagesTests
         Return TypeOf form Is SoilWizard
     End Function
 
+    Private Shared Function IsEditor(form As Form) As Boolean
+        Return form.GetType().Name = "FormSoilProfileLayersEditor"
+    End Function
+
     Private Shared Sub Click(parent As Control, name As String)
         Find(Of Button)(parent, name).PerformClick()
     End Sub
@@ -115,6 +119,44 @@ Public Class SoilPagesTests
                             End Sub))
         Assert.Equal({"Please provide a soil layer name."}, Shown)
         Assert.Single(Rows(project, "x0_Layer"))
+    End Sub
+
+    ''' <summary>Drags the first available soil type onto the profile, as the mouse does.</summary>
+    Private Shared Sub DropFirstSoilType(editor As Form)
+        Dim types = Find(Of UltraTree)(editor, "trAvailableSoilTypes")
+        types.Nodes(0).Selected = True
+        Raise(types, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Raise(Find(Of Control)(editor, "ctrSoilProfile"), "OnDragDrop", New DragEventArgs(New DataObject(types.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+    End Sub
+
+    Private Shared Sub Raise(control As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
+    End Sub
+
+    Private Shared Function LayerHeight(height As String) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
+        Return [When](Function(f) f.Name = "dia_LayerHeight",
+                      Sub(f)
+                          Find(Of Control)(f, "txx0_LayerHeight").Text = height
+                          Click(f, "OK_Button")
+                      End Sub)
+    End Function
+
+    <Fact>
+    Public Sub Profile_OfTwoLayers_IsInProfiles()
+        Dim project = NewProject()
+        Run(project, [When](AddressOf IsWizard, Sub(f) Click(f, "btnNext")), ' no profile yet: the page offers to create one (Yes)
+                     [When](AddressOf IsEditor,
+                            Sub(f)
+                                Find(Of Control)(f, "txtProfileName").Text = "Dike"
+                                DropFirstSoilType(f)
+                            End Sub),
+                     LayerHeight("2000"),
+                     [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
+                     LayerHeight("3000"),
+                     [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
+                     [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+        Assert.Equal({"Dike"}, Rows(project, "x0_Profile").Select(Function(r) CStr(r("profile_name"))))
+        Assert.Equal({2000.0, 3000.0}, Rows(project, "x0_ProfileLayers").Select(Function(r) CDbl(r("layer_height"))))
     End Sub
 
 End Class
