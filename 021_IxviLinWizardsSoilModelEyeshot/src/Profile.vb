@@ -669,7 +669,8 @@ Friend MustInherit Class ProfileBase
         Next
 
         'get all profile layers in correct order, use Comparer
-        _layerRows = profileRow.GetChildRows("x0_Profile_x0_ProfileLayers")
+        ' A plain DataRow array: Define passes its elements ByRef, which a typed row array refuses.
+        _layerRows = profileRow.GetChildRows("x0_Profile_x0_ProfileLayers").Cast(Of DataRow).ToArray()
         ' Compare puts the smallest absolute layer_order first, and Define draws that layer at
         ' the top. The array still holds deleted rows, which Define skips.
         Array.Sort(_layerRows, Me)

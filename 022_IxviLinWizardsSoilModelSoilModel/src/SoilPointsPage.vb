@@ -32,7 +32,8 @@ Public Class SoilPointsPage
     End Sub
 
     ''' <summary>
-    ''' The profile rows assigned at each ident, keyed by the ident's name.
+    ''' The profile rows assigned at each ident (none yet: an empty list), keyed by the ident's name;
+    ''' the editor shows the idents this collection names.
     ''' </summary>
     Private Function GetProfileCollection() As Collection
         Dim profiles As New Collection
@@ -44,7 +45,7 @@ Public Class SoilPointsPage
                 Dim profileRow As DataRow = soilPointRow.GetParentRow(relation)
                 If Not IsNothing(profileRow) Then profileRows.Add(profileRow)
             Next
-            If profileRows.Count > 0 AndAlso Not profiles.Contains(identRow("ID_string").ToString) Then profiles.Add(profileRows, identRow("ID_string").ToString)
+            If Not profiles.Contains(identRow("ID_string").ToString) Then profiles.Add(profileRows, identRow("ID_string").ToString)
         Next
         Return profiles
     End Function

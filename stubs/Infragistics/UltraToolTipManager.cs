@@ -15,7 +15,13 @@ namespace Infragistics.Win.UltraWinToolTip
         public int AutoPopDelay { get; set; }
         public int InitialDelay { get; set; }
         public ToolTipDisplayStyle DisplayStyle { get; set; }
-        public UltraToolTipInfo GetUltraToolTip(Control control) => control != null && _infos.TryGetValue(control, out var i) ? i : null;
+        /// <summary>A control without a tooltip yet gets an empty one.</summary>
+        public UltraToolTipInfo GetUltraToolTip(Control control)
+        {
+            if (control == null) return null;
+            if (!_infos.ContainsKey(control)) SetUltraToolTip(control, new UltraToolTipInfo());
+            return _infos[control];
+        }
         public void SetUltraToolTip(Control control, UltraToolTipInfo info)
         {
             _infos[control] = info;

@@ -237,7 +237,13 @@ namespace devDept.Eyeshot
         }
 
         public List<Viewport> Viewports { get; } = new List<Viewport>();
-        public Viewport ActiveViewport => Viewports.FirstOrDefault();
+        /// <summary>A model built without a viewport gets a default one, with its camera and toolbar.</summary>
+        public Viewport ActiveViewport => Viewports.FirstOrDefault() ?? AddDefaultViewport();
+        private Viewport AddDefaultViewport()
+        {
+            Viewports.Add(new Viewport(System.Drawing.Point.Empty, Size, null, new Camera(), new ToolBar(ToolBar.positionType.HorizontalTopCenter, true, new ToolBarButton[0]), new Legend[0], displayType.Rendered));
+            return Viewports[0];
+        }
         public Camera Camera => ActiveViewport?.Camera;
         public ToolBar ToolBar => ActiveViewport?.ToolBar;
         public OriginSymbol OriginSymbol => ActiveViewport?.OriginSymbol;

@@ -4,7 +4,8 @@
 Public Class SoilPagesTests
 
     ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels, and a gravel type.</summary>
-    Private Shared Function NewProject() As Project
+    ''' <param name="profile">Also a profile "Dike" of 5 m gravel.</param>
+    Private Shared Function NewProject(Optional profile As Boolean = False) As Project
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex")
         Dim project = IxviLin.App.Core.Project.Create(file)
         Using connection As New OleDbConnection(project.ConnectionString)
@@ -12,9 +13,10 @@ Public Class SoilPagesTests
             Dim command = connection.CreateCommand()
             command.CommandText = String.Concat(From n In Enumerable.Range(1, 5) Select
                 $"INSERT INTO do_NODES VALUES ({n}, {(n - 1) * 10000}, 0, -1000, 0, -500); INSERT INTO do_PROFILE VALUES ({n}, 0, -500);" &
-                If(n < 5, $"INSERT INTO do_ELEMNTS (ELEM, TYPE, LENGTH) VALUES ({n}, 'PIPE', 10000); INSERT INTO do_PIPEDIM VALUES ({n}, 500, 10, NULL);" &
+                If(n < 5, $"INSERT INTO do_ELEMNTS VALUES ({n}, 'PIPE', 10000, 10000, 0, 0, 0, 0); INSERT INTO do_PIPEDIM VALUES ({n}, 500, 10, NULL);" &
                           $"INSERT INTO do_PIPEMAT VALUES ({n}, 'STEEL', 207000); INSERT INTO do_GRELEM VALUES ({n}, 'Pipe');", "")) &
                 "INSERT INTO x0_Layer VALUES (1, 8, 'Gravel', 4, -1, 0, 1, 0.000018, 0.00002, 32.5, 21.7, 0, NULL, NULL, 0.002, 0, 0, 10, 2, 20, 0, 'Gravel');" &
+                If(profile, "INSERT INTO x0_Profile VALUES (1, 'Dike', '', NULL); INSERT INTO x0_ProfileLayers VALUES (1, 1, 1, -1, 5000);", "") &
                 "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');"
             command.ExecuteNonQuery()
         End Using
@@ -67,6 +69,11 @@ Public Class SoilPagesTests
             If found IsNot Nothing Then Return found
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>A control the form holds as a Friend member (the location editor names none of its controls).</summary>
+    Private Shared Function Member(Of T)(form As Form, name As String) As T
+        Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), T)
     End Function
 
     Private Shared Function Rows(project As Project, table As String) As DataRow()
@@ -157,6 +164,28 @@ Public Class SoilPagesTests
                      [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
         Assert.Equal({"Dike"}, Rows(project, "x0_Profile").Select(Function(r) CStr(r("profile_name"))))
         Assert.Equal({2000.0, 3000.0}, Rows(project, "x0_ProfileLayers").Select(Function(r) CDbl(r("layer_height"))))
+    End Sub
+
+    <Fact>
+    Public Sub Location_GivenAProfile_IsInSoilPoints()
+        Dim project = NewProject(profile:=True)
+        Run(project, [When](AddressOf IsWizard,
+                            Sub(f)
+                                Click(f, "btnNext")
+                                Click(f, "btnNext")
+                                Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
+                            End Sub),
+                     [When](Function(f) f.Name = "FormLocationsEditor",
+                            Sub(f)
+                                Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
+                                Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
+                                profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
+                                Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+                                Member(Of Button)(f, "OK_Button").PerformClick()
+                            End Sub),
+                     [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+        Assert.Contains(Rows(project, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
     End Sub
 
 End Class
