@@ -3,8 +3,9 @@ Imports System.Data.OleDb
 ''' <summary>
 ''' Runs any wizard on an open project in the order of its interface: the tables it needs, the
 ''' units, the connection and name when asked, the unacceptable data (abort), the data it will
-''' overwrite (confirm), MemorizeTableStates, RunWizard, AfterWizardHasRun; then its result and
-''' wizard tables are written back to the project and its internal tables cleared there.
+''' overwrite (confirm), RunWizard, AfterWizardHasRun; after a finished run MemorizeTableStates, its result and
+''' wizard tables are written back to the project, and its internal tables (which the wizard keeps in
+''' the project file itself) are dropped from the tables in memory.
 ''' </summary>
 Public Module WizardHost
 
@@ -30,27 +31,30 @@ Public Module WizardHost
             Return WizardResult.Cancelled
         End If
 
-        wizard.MemorizeTableStates()
         Dim result As WizardResult = wizard.AfterWizardHasRun(wizard.RunWizard())
 
         If result >= 0 Then
+            wizard.MemorizeTableStates()
             For Each name As String In If(wizard.WhatResultTablesAreUsed(), {}).Concat(If(wizard.WhatWizardTablesAreUsed(), {}))
                 If project.Tables.Contains(name) Then WriteBack(project.Tables(name), connectionString)
             Next
         End If
         For Each name As String In If(wizard.WhatInternalTablesAreUsed(), {})
-            If Not project.Tables.Contains(name) Then Call New OleDbDataAdapter("SELECT * FROM " & name, connectionString).Fill(project, name)
-            If project.Tables.Contains(name) Then
-                For Each row As DataRow In project.Tables(name).Select()
-                    row.Delete()
-                Next
-                WriteBack(project.Tables(name), connectionString)
-            End If
+            If project.Tables.Contains(name) Then project.Tables.Remove(name)
         Next
         Return result
     End Function
 
+    ''' <summary>The table's rows replace the stored ones (result and wizard tables have no key).</summary>
     Private Sub WriteBack(table As DataTable, connectionString As String)
+        Using connection As New OleDbConnection(connectionString)
+            connection.Open()
+            Call New OleDbCommand("DELETE FROM [" & table.TableName & "]", connection).ExecuteNonQuery()
+        End Using
+        table.AcceptChanges()
+        For Each row As DataRow In table.Rows
+            row.SetAdded()
+        Next
         Dim adapter As New OleDbDataAdapter("SELECT * FROM " & table.TableName, connectionString)
         Dim builder As New OleDbCommandBuilder(adapter)
         adapter.Update(table)

@@ -620,7 +620,7 @@ Public Class SoilLayersPage
         txtSoilKlinkPercent.Value = Nothing
         txtSoilShearMod.Value = Nothing
         txtSoilUltimateFriction.Value = Nothing
-        rtbSoilDescription.Rtf = Nothing
+        rtbSoilDescription.Clear()
         txtSoilElasticityModulus.Value = Nothing
         txtSoilKlinkPercentCompressed.Value = Nothing
     End Sub 'ClearFields
@@ -879,7 +879,7 @@ Public Class SoilLayersPage
      & "{\f1\fswiss\fprq2\fcharset0 Arial;}}" & _
      "\viewkind4\uc1\pard\cf1\f0\fs" & fontSize13 & " \f1 " _
      & forceUnit & "/" & lengthUnit & "\super 2\par}"
-        RichTextBox17.Rtf = Nothing
+        RichTextBox17.Clear()
         RichTextBox18.Rtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1033{\fonttbl{\f0\froman\fprq2\fcharset2 Symbol;}" _
      & "{\f1\fswiss\fprq2\fcharset0 Arial;}}" _
      & "\viewkind4\uc1\pard\cf1\f0\fs" & fontSize13 & " \f1 " _

@@ -3,8 +3,10 @@ using System;
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>Stand-in: base of the text editors, a WinForms text box raising ValueChanged.</summary>
-    public class TextEditorControlBase : System.Windows.Forms.TextBox
+    public class TextEditorControlBase : System.Windows.Forms.TextBox, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public event EventHandler ValueChanged;
         public object Value { get => Text; set => Text = value?.ToString(); }
         public bool IsInEditMode => Focused;

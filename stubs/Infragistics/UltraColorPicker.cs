@@ -1,8 +1,10 @@
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>Stand-in: a colour box that opens the WinForms colour dialog when clicked.</summary>
-    public class UltraColorPicker : System.Windows.Forms.Panel
+    public class UltraColorPicker : System.Windows.Forms.Panel, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public System.Drawing.Color Color { get => BackColor; set => BackColor = value; }
         public bool UseAppStyling { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
