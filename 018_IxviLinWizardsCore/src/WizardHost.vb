@@ -45,7 +45,16 @@ Public Module WizardHost
         Return result
     End Function
 
+    ''' <summary>The table's rows replace the stored ones (result and wizard tables have no key).</summary>
     Private Sub WriteBack(table As DataTable, connectionString As String)
+        Using connection As New OleDbConnection(connectionString)
+            connection.Open()
+            Call New OleDbCommand("DELETE FROM [" & table.TableName & "]", connection).ExecuteNonQuery()
+        End Using
+        table.AcceptChanges()
+        For Each row As DataRow In table.Rows
+            row.SetAdded()
+        Next
         Dim adapter As New OleDbDataAdapter("SELECT * FROM " & table.TableName, connectionString)
         Dim builder As New OleDbCommandBuilder(adapter)
         adapter.Update(table)
