@@ -5,10 +5,11 @@ Public Class SoilPagesTests
 
     ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels, and a gravel type.</summary>
     ''' <param name="profile">Also a profile "Dike" of 5 m gravel.</param>
-    Private Shared Function NewProject(Optional profile As Boolean = False) As Project
+    Private Shared Function NewProject(Optional profile As Boolean = False) As FormMain
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex")
-        Dim project = IxviLin.App.Core.Project.Create(file)
-        Using connection As New OleDbConnection(project.ConnectionString)
+        Dim main As New FormMain()
+        main.NewProject(file)
+        Using connection As New OleDbConnection(main.Project.ConnectionString)
             connection.Open()
             Dim command = connection.CreateCommand()
             command.CommandText = String.Concat(From n In Enumerable.Range(1, 5) Select
@@ -20,13 +21,15 @@ Public Class SoilPagesTests
                 "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');"
             command.ExecuteNonQuery()
         End Using
-        Return IxviLin.App.Core.Project.Open(file)
+        main.OpenProject(file)
+        Return main
     End Function
 
     ''' <summary>The texts of the message boxes shown during the last run.</summary>
     Private Shared ReadOnly Shown As New List(Of String)
 
-    Private Shared Function Run(project As Project, ParamArray steps As Tuple(Of Func(Of Form, Boolean), Action(Of Form))()) As WizardResult
+    ''' <summary>Wizards > Soil model... on the open project, its dialogs worked by the steps.</summary>
+    Private Shared Function Run(main As FormMain, ParamArray steps As Tuple(Of Func(Of Form, Boolean), Action(Of Form))()) As WizardResult
         Dim i As Integer = 0, failure As Exception = Nothing
         Shown.Clear()
         Dim timer As New Timer With {.Interval = 200}
@@ -52,7 +55,7 @@ Public Class SoilPagesTests
                                 End Sub)
             End Sub
         timer.Start()
-        Dim result = WizardHost.RunWizard(New SoilModelWizard(), project.ConnectionString, project.Name, project.Tables)
+        Dim result = main.RunSoilModel(calculateDirectly:=False)
         timer.Dispose()
         If failure IsNot Nothing Then Throw New Exception("A step failed", failure)
         Return result
@@ -76,9 +79,9 @@ Public Class SoilPagesTests
         Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), T)
     End Function
 
-    Private Shared Function Rows(project As Project, table As String) As DataRow()
+    Private Shared Function Rows(main As FormMain, table As String) As DataRow()
         Dim result As New DataTable
-        Call New OleDbDataAdapter("SELECT * FROM " & table, project.ConnectionString).Fill(result)
+        Call New OleDbDataAdapter("SELECT * FROM " & table, main.Project.ConnectionString).Fill(result)
         Return result.Select()
     End Function
 
@@ -100,32 +103,34 @@ Public Class SoilPagesTests
 
     <Fact>
     Public Sub SoilType_CopiedRenamedAndSaved_IsInLayers()
-        Dim project = NewProject()
-        Run(project, [When](AddressOf IsWizard,
-                            Sub(f)
-                                Dim types = Page(f, "SoilLayersPage")
-                                Click(types, "btnCopy")
-                                Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
-                                Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
-                                Click(types, "btnNew")
-                                Click(f, "btnCancel")
-                            End Sub))
-        Assert.Equal({"Gravel", "Dense gravel"}, Rows(project, "x0_Layer").Select(Function(r) CStr(r("layer_name"))))
+        Using main = NewProject()
+            Run(main, [When](AddressOf IsWizard,
+                                Sub(f)
+                                    Dim types = Page(f, "SoilLayersPage")
+                                    Click(types, "btnCopy")
+                                    Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
+                                    Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
+                                    Click(types, "btnNew")
+                                    Click(f, "btnCancel")
+                                End Sub))
+            Assert.Equal({"Gravel", "Dense gravel"}, Rows(main, "x0_Layer").Select(Function(r) CStr(r("layer_name"))))
+        End Using
     End Sub
 
     <Fact>
     Public Sub SoilType_WithoutName_IsRefused()
-        Dim project = NewProject()
-        Run(project, [When](AddressOf IsWizard,
-                            Sub(f)
-                                Dim types = Page(f, "SoilLayersPage")
-                                Click(types, "btnNew")
-                                Click(types, "btnNew")
-                                Click(types, "btnDelete")
-                                Click(f, "btnCancel")
-                            End Sub))
-        Assert.Equal({"Please provide a soil layer name."}, Shown)
-        Assert.Single(Rows(project, "x0_Layer"))
+        Using main = NewProject()
+            Run(main, [When](AddressOf IsWizard,
+                                Sub(f)
+                                    Dim types = Page(f, "SoilLayersPage")
+                                    Click(types, "btnNew")
+                                    Click(types, "btnNew")
+                                    Click(types, "btnDelete")
+                                    Click(f, "btnCancel")
+                                End Sub))
+            Assert.Equal({"Please provide a soil layer name."}, Shown)
+            Assert.Single(Rows(main, "x0_Layer"))
+        End Using
     End Sub
 
     ''' <summary>Drags the first available soil type onto the profile, as the mouse does.</summary>
@@ -150,42 +155,44 @@ Public Class SoilPagesTests
 
     <Fact>
     Public Sub Profile_OfTwoLayers_IsInProfiles()
-        Dim project = NewProject()
-        Run(project, [When](AddressOf IsWizard, Sub(f) Click(f, "btnNext")), ' no profile yet: the page offers to create one (Yes)
-                     [When](AddressOf IsEditor,
-                            Sub(f)
-                                Find(Of Control)(f, "txtProfileName").Text = "Dike"
-                                DropFirstSoilType(f)
-                            End Sub),
-                     LayerHeight("2000"),
-                     [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
-                     LayerHeight("3000"),
-                     [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
-                     [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
-        Assert.Equal({"Dike"}, Rows(project, "x0_Profile").Select(Function(r) CStr(r("profile_name"))))
-        Assert.Equal({2000.0, 3000.0}, Rows(project, "x0_ProfileLayers").Select(Function(r) CDbl(r("layer_height"))))
+        Using main = NewProject()
+            Run(main, [When](AddressOf IsWizard, Sub(f) Click(f, "btnNext")), ' no profile yet: the page offers to create one (Yes)
+                         [When](AddressOf IsEditor,
+                                Sub(f)
+                                    Find(Of Control)(f, "txtProfileName").Text = "Dike"
+                                    DropFirstSoilType(f)
+                                End Sub),
+                         LayerHeight("2000"),
+                         [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
+                         LayerHeight("3000"),
+                         [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
+                         [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+            Assert.Equal({"Dike"}, Rows(main, "x0_Profile").Select(Function(r) CStr(r("profile_name"))))
+            Assert.Equal({2000.0, 3000.0}, Rows(main, "x0_ProfileLayers").Select(Function(r) CDbl(r("layer_height"))))
+        End Using
     End Sub
 
     <Fact>
     Public Sub Location_GivenAProfile_IsInSoilPoints()
-        Dim project = NewProject(profile:=True)
-        Run(project, [When](AddressOf IsWizard,
-                            Sub(f)
-                                Click(f, "btnNext")
-                                Click(f, "btnNext")
-                                Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
-                            End Sub),
-                     [When](Function(f) f.Name = "FormLocationsEditor",
-                            Sub(f)
-                                Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
-                                Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
-                                profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
-                                Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                                Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
-                                Member(Of Button)(f, "OK_Button").PerformClick()
-                            End Sub),
-                     [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
-        Assert.Contains(Rows(project, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
+        Using main = NewProject(profile:=True)
+            Run(main, [When](AddressOf IsWizard,
+                                Sub(f)
+                                    Click(f, "btnNext")
+                                    Click(f, "btnNext")
+                                    Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
+                                End Sub),
+                         [When](Function(f) f.Name = "FormLocationsEditor",
+                                Sub(f)
+                                    Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
+                                    Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
+                                    profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
+                                    Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                    Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+                                    Member(Of Button)(f, "OK_Button").PerformClick()
+                                End Sub),
+                         [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+            Assert.Contains(Rows(main, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
+        End Using
     End Sub
 
 End Class
