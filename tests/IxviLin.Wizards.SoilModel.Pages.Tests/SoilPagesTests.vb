@@ -105,14 +105,14 @@ Public Class SoilPagesTests
     Public Sub SoilType_CopiedRenamedAndSaved_IsInLayers()
         Using main = NewProject()
             Run(main, [When](AddressOf IsWizard,
-                                Sub(f)
-                                    Dim types = Page(f, "SoilLayersPage")
-                                    Click(types, "btnCopy")
-                                    Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
-                                    Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
-                                    Click(types, "btnNew")
-                                    Click(f, "btnCancel")
-                                End Sub))
+                             Sub(f)
+                                 Dim types = Page(f, "SoilLayersPage")
+                                 Click(types, "btnCopy")
+                                 Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
+                                 Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
+                                 Click(types, "btnNew")
+                                 Click(f, "btnCancel")
+                             End Sub))
             Assert.Equal({"Gravel", "Dense gravel"}, Rows(main, "x0_Layer").Select(Function(r) CStr(r("layer_name"))))
         End Using
     End Sub
@@ -121,13 +121,13 @@ Public Class SoilPagesTests
     Public Sub SoilType_WithoutName_IsRefused()
         Using main = NewProject()
             Run(main, [When](AddressOf IsWizard,
-                                Sub(f)
-                                    Dim types = Page(f, "SoilLayersPage")
-                                    Click(types, "btnNew")
-                                    Click(types, "btnNew")
-                                    Click(types, "btnDelete")
-                                    Click(f, "btnCancel")
-                                End Sub))
+                             Sub(f)
+                                 Dim types = Page(f, "SoilLayersPage")
+                                 Click(types, "btnNew")
+                                 Click(types, "btnNew")
+                                 Click(types, "btnDelete")
+                                 Click(f, "btnCancel")
+                             End Sub))
             Assert.Equal({"Please provide a soil layer name."}, Shown)
             Assert.Single(Rows(main, "x0_Layer"))
         End Using
@@ -157,16 +157,16 @@ Public Class SoilPagesTests
     Public Sub Profile_OfTwoLayers_IsInProfiles()
         Using main = NewProject()
             Run(main, [When](AddressOf IsWizard, Sub(f) Click(f, "btnNext")), ' no profile yet: the page offers to create one (Yes)
-                         [When](AddressOf IsEditor,
-                                Sub(f)
-                                    Find(Of Control)(f, "txtProfileName").Text = "Dike"
-                                    DropFirstSoilType(f)
-                                End Sub),
-                         LayerHeight("2000"),
-                         [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
-                         LayerHeight("3000"),
-                         [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
-                         [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+                      [When](AddressOf IsEditor,
+                             Sub(f)
+                                 Find(Of Control)(f, "txtProfileName").Text = "Dike"
+                                 DropFirstSoilType(f)
+                             End Sub),
+                      LayerHeight("2000"),
+                      [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
+                      LayerHeight("3000"),
+                      [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
+                      [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Assert.Equal({"Dike"}, Rows(main, "x0_Profile").Select(Function(r) CStr(r("profile_name"))))
             Assert.Equal({2000.0, 3000.0}, Rows(main, "x0_ProfileLayers").Select(Function(r) CDbl(r("layer_height"))))
         End Using
@@ -176,21 +176,21 @@ Public Class SoilPagesTests
     Public Sub Location_GivenAProfile_IsInSoilPoints()
         Using main = NewProject(profile:=True)
             Run(main, [When](AddressOf IsWizard,
-                                Sub(f)
-                                    Click(f, "btnNext")
-                                    Click(f, "btnNext")
-                                    Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
-                                End Sub),
-                         [When](Function(f) f.Name = "FormLocationsEditor",
-                                Sub(f)
-                                    Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
-                                    Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
-                                    profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
-                                    Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                                    Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
-                                    Member(Of Button)(f, "OK_Button").PerformClick()
-                                End Sub),
-                         [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+                             Sub(f)
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
+                             End Sub),
+                      [When](Function(f) f.Name = "FormLocationsEditor",
+                             Sub(f)
+                                 Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
+                                 Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
+                                 profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
+                                 Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                 Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+                                 Member(Of Button)(f, "OK_Button").PerformClick()
+                             End Sub),
+                      [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Assert.Contains(Rows(main, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
         End Using
     End Sub
