@@ -172,6 +172,16 @@ Public Class SoilPagesTests
         End Using
     End Sub
 
+    ''' <summary>Page 3: the profile "Dike" dragged onto the first location, saved.</summary>
+    Private Shared Sub AssignDikeToFirstLocation(editor As Form)
+        Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(editor, "cmb_IdentList").SelectedIndex = 1
+        Dim profiles = Member(Of UltraTree)(editor, "trv_AvailableProfiles")
+        profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
+        Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Raise(Member(Of Control)(editor, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+        Member(Of Button)(editor, "OK_Button").PerformClick()
+    End Sub
+
     <Fact>
     Public Sub Location_GivenAProfile_IsInSoilPoints()
         Using main = NewProject(profile:=True)
@@ -181,17 +191,34 @@ Public Class SoilPagesTests
                                  Click(f, "btnNext")
                                  Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
                              End Sub),
-                      [When](Function(f) f.Name = "FormLocationsEditor",
-                             Sub(f)
-                                 Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(f, "cmb_IdentList").SelectedIndex = 1
-                                 Dim profiles = Member(Of UltraTree)(f, "trv_AvailableProfiles")
-                                 profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
-                                 Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                                 Raise(Member(Of Control)(f, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
-                                 Member(Of Button)(f, "OK_Button").PerformClick()
-                             End Sub),
+                      [When](Function(f) f.Name = "FormLocationsEditor", AddressOf AssignDikeToFirstLocation),
                       [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Assert.Contains(Rows(main, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NenOption_SetThenCalculated_WritesResultTables()
+        Using main = NewProject(profile:=True)
+            Dim result = Run(main, [When](AddressOf IsWizard,
+                                          Sub(f)
+                                              Click(f, "btnNext")
+                                              Click(f, "btnNext")
+                                              Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
+                                          End Sub),
+                                   [When](Function(f) f.Name = "FormLocationsEditor", AddressOf AssignDikeToFirstLocation),
+                                   [When](AddressOf IsWizard,
+                                          Sub(f)
+                                              Click(f, "btnNext")
+                                              Click(f, "btnNext")
+                                              Dim options = Page(f, "SoilAdvancedNENOptions2")
+                                              Find(Of UltraTree)(options, "trList").Nodes(0).Selected = True
+                                              Find(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(options, "optAdvanced1").CheckedIndex = 1
+                                              Click(f, "btnFinish")
+                                          End Sub))
+            Assert.Equal(WizardResult.Success, result)
+            Assert.Equal(1, CInt(Rows(main, "x0_SoilPoints").Single(Function(r) CInt(r("ident_id")) = 1)("soilnb1")))
+            Assert.Single(Rows(main, "di_SOILNB")) ' the one location with a profile
         End Using
     End Sub
 
