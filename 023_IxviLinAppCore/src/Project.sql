@@ -88,6 +88,8 @@ CREATE TABLE [do_SSTIF] ([IDENT] TEXT, [E0] DOUBLE, [E] DOUBLE, [zmax] DOUBLE, [
 CREATE TABLE [do_SDOME] ([IDENT] TEXT, [GAMa] DOUBLE, [h] DOUBLE, [phi] DOUBLE, [c] DOUBLE, [G] DOUBLE, [Q] DOUBLE, [Pf] DOUBLE, [Pfmax] DOUBLE);
 
 INSERT INTO [x0_LayerFolder] VALUES (1, 'Soil types', NULL), (8, 'Gravel', 1), (9, 'Sand', 1), (10, 'Loam', 1), (11, 'Clay', 1), (12, 'Peat', 1);
+-- A first soil type: the soil types page opens on the first type of the first folder.
+INSERT INTO [x0_Layer] VALUES (1, 8, 'Gravel', 4, -1, 0, 1, 0.000018, 0.00002, 32.5, 21.7, 0, NULL, NULL, 0.002, 0, 0, 10, 2, 20, 0, 'Gravel');
 INSERT INTO [x0_Question] VALUES (1, 'Volume weight of water', 'The volume weight of water below the water level.'), (2, 'Accuracy of the half band width', 'The accuracy (VARAR) written to the soil tables.'), (3, 'Warm pipeline', 'A warm pipeline takes the low uncertainty factors.'), (4, 'Well packed soil', 'Well packed soil takes the low uncertainty for friction only.'), (5, 'Infiltration', NULL), (6, 'NEN 3650 version', 'The version of NEN 3650 the soil values are calculated by.');
 INSERT INTO [x0_Answer] VALUES (1, '0.00000981', NULL), (2, '5', NULL), (3, 'Yes', NULL), (4, 'No', NULL), (5, 'Yes', NULL), (6, 'No', NULL), (7, 'Yes', NULL), (8, 'No', NULL), (9, 'Original', NULL), (10, '2017', NULL), (11, '2020', NULL);
 INSERT INTO [x0_QuestionAnswers] VALUES (1, 1), (2, 2), (3, 3), (3, 4), (4, 5), (4, 6), (5, 7), (5, 8), (6, 9), (6, 10), (6, 11);

@@ -3,7 +3,7 @@
 ''' straight pipeline; its pages are worked by a timer, each step once its form is on top.</summary>
 Public Class SoilPagesTests
 
-    ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels, and a gravel type.</summary>
+    ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels (a new project holds a gravel type).</summary>
     ''' <param name="profile">Also a profile "Dike" of 5 m gravel.</param>
     Private Shared Function NewProject(Optional profile As Boolean = False) As FormMain
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex")
@@ -16,7 +16,6 @@ Public Class SoilPagesTests
                 $"INSERT INTO do_NODES VALUES ({n}, {(n - 1) * 10000}, 0, -1000, 0, -500); INSERT INTO do_PROFILE VALUES ({n}, 0, -500);" &
                 If(n < 5, $"INSERT INTO do_ELEMNTS VALUES ({n}, 'PIPE', 10000, 10000, 0, 0, 0, 0); INSERT INTO do_PIPEDIM VALUES ({n}, 500, 10, NULL);" &
                           $"INSERT INTO do_PIPEMAT VALUES ({n}, 'STEEL', 207000); INSERT INTO do_GRELEM VALUES ({n}, 'Pipe');", "")) &
-                "INSERT INTO x0_Layer VALUES (1, 8, 'Gravel', 4, -1, 0, 1, 0.000018, 0.00002, 32.5, 21.7, 0, NULL, NULL, 0.002, 0, 0, 10, 2, 20, 0, 'Gravel');" &
                 If(profile, "INSERT INTO x0_Profile VALUES (1, 'Dike', '', NULL); INSERT INTO x0_ProfileLayers VALUES (1, 1, 1, -1, 5000);", "") &
                 "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');"
             command.ExecuteNonQuery()

@@ -37,7 +37,6 @@ Public Class SoilModelTests
             sql.AppendFormat("INSERT INTO x0_SoilPoints VALUES ({0}, {1}, {1}, 1, 1, 1, 1, 1, 1);", node, If(node = 3 AndAlso diameter <> 323.9, "NULL", "1"))
             If node < 5 Then sql.AppendFormat(Globalization.CultureInfo.InvariantCulture, "INSERT INTO do_ELEMNTS (ELEM, TYPE, LENGTH) VALUES ({0}, 'PIPE', 10000); INSERT INTO do_PIPEDIM VALUES ({0}, {1}, 7.1, NULL); INSERT INTO do_PIPEMAT VALUES ({0}, 'STEEL', 207000); INSERT INTO do_GRELEM VALUES ({0}, 'PIPE');", node, If(node < 3, 323.9, diameter))
         Next
-        sql.Append("INSERT INTO x0_Layer VALUES (1, 8, 'Gravel', 4, -1, 0, 1, 0.000018, 0.00002, 32.5, 21.7, 0, NULL, NULL, 0.002, 0, 0, 10, 2, 20, 0, 'Gravel');")
         sql.Append("INSERT INTO x0_Profile VALUES (1, 'P1', '', NULL); INSERT INTO x0_ProfileLayers VALUES (1, 1, 1, 1, 5000);")
         Execute(main, sql.ToString())
     End Sub
