@@ -11,26 +11,12 @@ using IxviLin.Common.Visualisation3d.Core.Entities;
 using IxviLin.Common.Visualisation3d.Core.Enums;
 using IxviLin.Common.Visualisation3d.Eyeshot.Entities;
 using Xunit;
+using static IxviLin.Tests.Shared.DataTables;
 
 namespace IxviLin.Common.Visualisation3d.Tests
 {
     public class PipelineModelTests
     {
-        private static DataTable Table(string columns, params object[][] rows)
-        {
-            var table = new DataTable();
-            foreach (var c in columns.Split(' '))
-            {
-                var parts = c.Split(':');
-                table.Columns.Add(parts[0], parts.Length > 1 && parts[1] == "i" ? typeof(int) : parts.Length > 1 && parts[1] == "s" ? typeof(string) : typeof(double));
-            }
-            foreach (var r in rows)
-            {
-                table.Rows.Add(r);
-            }
-            return table;
-        }
-
         /// <summary>
         /// A pipe along X, a 90 degree bend of radius 2 turning to +Y, a pipe along Y; idents on
         /// nodes 1 and 4, a support on node 4.

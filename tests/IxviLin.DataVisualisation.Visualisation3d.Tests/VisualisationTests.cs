@@ -15,6 +15,7 @@ using IxviLin.DataVisualisation.Visualisation3dUC.ControlPanel;
 using IxviLin.DataVisualisation.Visualisation3dUC.ControlPanel.ViewModels;
 using IxviLin.DataVisualisation.Visualisation3dUC.Drawers;
 using Xunit;
+using static IxviLin.Tests.Shared.DataTables;
 
 namespace IxviLin.DataVisualisation.Visualisation3d.Tests
 {
@@ -24,21 +25,6 @@ namespace IxviLin.DataVisualisation.Visualisation3d.Tests
     /// </summary>
     public class VisualisationTests
     {
-        private static DataTable Table(string columns, params object[][] rows)
-        {
-            var table = new DataTable();
-            foreach (var c in columns.Split(' '))
-            {
-                var parts = c.Split(':');
-                table.Columns.Add(parts[0], parts.Length > 1 && parts[1] == "i" ? typeof(int) : parts.Length > 1 && parts[1] == "s" ? typeof(string) : typeof(double));
-            }
-            foreach (var r in rows)
-            {
-                table.Rows.Add(r);
-            }
-            return table;
-        }
-
         private static Dictionary<TableName, DataTable> Project() => new Dictionary<TableName, DataTable>
         {
             [TableName.Origin] = Table("X-S Y-S Z-S SNODE:i", new object[] { 0.0, 0.0, 0.0, 1 }),
