@@ -80,7 +80,7 @@ Public Class SoilDefaultsPage
     Protected Overrides Sub SelectItem()
 
         ' A pending ItemChanged is kept, so selecting another node does not hide unsaved edits.
-        If PageMode <> WizardPageMode.EditItem Then PageMode = WizardPageMode.ShowEditableItem
+        If PageMode <> WizardPageMode.EditTree Then PageMode = WizardPageMode.ShowEditableTree
 
         If trList.SelectedNodes.Count = 1 Then
 
@@ -130,7 +130,7 @@ Public Class SoilDefaultsPage
         SaveTable()
 
         'Change mode
-        PageMode = WizardPageMode.ShowEditableItem
+        PageMode = WizardPageMode.ShowEditableTree
 
     End Sub
 
@@ -431,7 +431,7 @@ Public Class SoilDefaultsPage
                 End If
 
                 'Change mode
-                PageMode = WizardPageMode.EditItem
+                PageMode = WizardPageMode.EditTree
 
                 'Save again old text-selection if needed
                 If e.Cell.EditorResolved.SupportsSelectableText Then

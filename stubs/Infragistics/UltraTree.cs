@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTree
@@ -7,7 +8,9 @@ namespace Infragistics.Win.UltraWinTree
     /// <summary>Stand-in: a WinForms TreeView showing a model of UltraTreeNodes. Hidden nodes are left out, check
     /// boxes show where the node style asks for them, several nodes may be selected (Ctrl+click), a user's check or
     /// selection goes to the model and raises this tree's events (BeforeSelect, which may refuse, also for a selection
-    /// in code; MouseEnterElement when the mouse moves onto another node), and the DrawFilter draws over each node.</summary>
+    /// in code; MouseEnterElement when the mouse moves onto another node), and the DrawFilter draws over each node.
+    /// A node of a column set without label shows its cells; a click (or F2, Space) on a node whose cells are edited on
+    /// click chooses its option, or edits its first cell in a text box (Enter or leaving it ends the edit).</summary>
     public class UltraTree : TreeView, System.ComponentModel.ISupportInitialize
     {
         private int _updating;
@@ -58,6 +61,7 @@ namespace Infragistics.Win.UltraWinTree
         public new void EndUpdate() { if (_updating > 0 && --_updating == 0) Changed(); }
         public void BeginInit() { }
         public void EndInit() { }
+        public new void ExpandAll() => ExpandAll(ExpandAllType.Always);
         public void ExpandAll(ExpandAllType type) { foreach (var n in UltraTreeNode.Flatten(Nodes)) if (type == ExpandAllType.Always || n.HasNodes) n.Expanded = true; }
         public UltraTreeNode GetNodeByKey(string key) => UltraTreeNode.Flatten(Nodes).Find(n => n.Key == key);
         public UltraTreeNode GetNodeFromPoint(Point point) => GetNodeAt(point)?.Tag as UltraTreeNode;
@@ -67,7 +71,8 @@ namespace Infragistics.Win.UltraWinTree
 
         internal void RaiseBeforeCheck(BeforeCheckEventArgs e) => BeforeCheck?.Invoke(this, e);
         internal void RaiseAfterCheck(UltraTreeNode node) => AfterCheck?.Invoke(this, new NodeEventArgs(node));
-        /// <summary>Asks BeforeSelect whether the node may be selected; a single-selection tree then drops the others.</summary>
+        /// <summary>Asks BeforeSelect whether the node may be selected; a single-selection tree then drops the others
+        /// (AfterSelect comes once, for the new selection).</summary>
         internal bool MaySelect(UltraTreeNode n)
         {
             var next = new SelectedNodesCollection();
@@ -75,7 +80,7 @@ namespace Infragistics.Win.UltraWinTree
             var args = new BeforeSelectEventArgs(next);
             BeforeSelect?.Invoke(this, args);
             if (args.Cancel) return false;
-            if (!MultiSelect) foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false;
+            if (!MultiSelect) foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Drop();
             return true;
         }
         internal void RaiseAfterSelect() { if (!_syncing) AfterSelect?.Invoke(this, new SelectEventArgs(SelectedNodes)); }
@@ -103,7 +108,8 @@ namespace Infragistics.Win.UltraWinTree
                 n.View = null;
                 if (!n.Visible) continue;
                 var color = n.Override.NodeAppearance.ForeColor;
-                n.View = new TreeNode(n.Text) { Tag = n, Checked = n.CheckedState == CheckState.Checked, ForeColor = !n.Enabled ? SystemColors.GrayText : color.IsEmpty ? SystemColors.WindowText : color };
+                var label = n.Override.ColumnSet?.LabelPosition == NodeLayoutLabelPosition.None && n.Cells.Count > 0 ? string.Join("  ", Enumerable.Range(0, n.Cells.Count).Select(i => n.Cells[i].DisplayText)) : n.Text;
+                n.View = new TreeNode(label) { Tag = n, Checked = n.CheckedState == CheckState.Checked, ForeColor = !n.Enabled ? SystemColors.GrayText : color.IsEmpty ? SystemColors.WindowText : color };
                 views.Add(n.View);
                 Show(n.View.Nodes, n.Nodes);
             }
@@ -133,9 +139,44 @@ namespace Infragistics.Win.UltraWinTree
             if (!toggle && !MaySelect(n)) return;
             BeginUpdate();
             if (toggle) n.Selected = !n.Selected;
-            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Selected = false; n.SetSelected(true, false); }
+            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Drop(); n.SetSelected(true, false); }
             ActiveNode = n;
             EndUpdate();
+        }
+
+        protected override void OnNodeMouseClick(TreeNodeMouseClickEventArgs e)
+        {
+            base.OnNodeMouseClick(e);
+            if (e.Button == MouseButtons.Left && e.Node.Tag is UltraTreeNode n) Edit(n);
+        }
+
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if ((e.KeyCode == Keys.F2 || e.KeyCode == Keys.Space) && SelectedNodes.Count == 1) Edit(SelectedNodes[0]);
+        }
+
+        private void Edit(UltraTreeNode n)
+        {
+            var action = n.Override.CellClickAction != CellClickAction.Default ? n.Override.CellClickAction : Override.CellClickAction;
+            if (action != CellClickAction.EditCell || !n.Enabled || n.Cells.Count == 0 || !n.Cells[0].BeginEdit()) return;
+            if (!(n.Cells[0].EditorComponent is UltraWinEditors.UltraOptionSet options)) return;
+            n.Cells[0].EditorResolved.Value = options.Items[0].DataValue;
+            n.Cells[0].EndEdit();
+        }
+
+        internal void ShowEditor(UltraTreeNodeCell cell)
+        {
+            if (!IsHandleCreated || cell.Node.View == null) return;
+            var bounds = cell.Node.Bounds;
+            var box = new TextBox { Text = cell.Value?.ToString(), Bounds = new Rectangle(bounds.X, bounds.Y, ClientSize.Width - bounds.X, bounds.Height) };
+            box.TextChanged += (s, e) => cell.EditorResolved.Value = box.Text;
+            void End() { if (box.Parent == null) return; Controls.Remove(box); cell.EndEdit(); }
+            box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) End(); };
+            box.Leave += (s, e) => End();
+            Controls.Add(box);
+            box.Focus();
+            box.SelectAll();
         }
 
         protected override void OnMouseMove(MouseEventArgs e) { Track(e.Location); base.OnMouseMove(e); }

@@ -68,6 +68,9 @@ namespace Infragistics.Win.UltraWinTree
             Control?.Changed();
         }
 
+        /// <summary>Unselected without AfterSelect, as another node is selected.</summary>
+        internal void Drop() { _selected = false; Control?.SelectedNodes.List.Remove(this); }
+
         public UltraTreeNode NextVisibleNode
         {
             get { var all = Flatten(Control?.Nodes); for (int i = all.IndexOf(this) + 1; i < all.Count; i++) if (all[i].IsShown) return all[i]; return null; }

@@ -1,5 +1,9 @@
 // Stand-in for Infragistics.Win.UltraWinTree.UltraTreeNodeCell (see README): a node's value in one
-// column; a new value raises the tree's CellValueChanged, leaving edit mode AfterCellExitEditMode.
+// column. While it is edited, each new value of its editor raises the tree's CellValueChanged;
+// leaving edit mode takes the editor's value and raises AfterCellExitEditMode.
+using System.Windows.Forms;
+using Infragistics.Win.UltraWinEditors;
+
 namespace Infragistics.Win.UltraWinTree
 {
     public class UltraTreeNodeCell
@@ -18,7 +22,7 @@ namespace Infragistics.Win.UltraWinTree
         public object Value
         {
             get => _value;
-            set { if (Equals(_value, value)) return; _value = value; Node.Control?.OnCellValueChanged(this); }
+            set { _value = value; Node.Control?.Changed(); }
         }
 
         /// <summary>The column's editor, or a text editor of its own.</summary>
@@ -26,9 +30,12 @@ namespace Infragistics.Win.UltraWinTree
 
         public bool BeginEdit()
         {
+            if (IsInEditMode) return true;
             if (Column.AllowCellEdit == AllowCellEdit.Disabled || Column.AllowCellEdit == AllowCellEdit.ReadOnly) return false;
             IsInEditMode = true;
             EditorResolved.Value = Value;
+            EditorResolved.ValueChanged = () => Node.Control?.OnCellValueChanged(this);
+            if (!(EditorComponent is UltraOptionSet)) Node.Control?.ShowEditor(this);
             return true;
         }
 
@@ -36,8 +43,20 @@ namespace Infragistics.Win.UltraWinTree
         {
             if (!IsInEditMode) return;
             IsInEditMode = false;
+            EditorResolved.ValueChanged = null;
             Value = EditorResolved.Value;
             Node.Control?.OnAfterCellExitEditMode(this);
+        }
+
+        /// <summary>What the cell shows: an option's mark and text, RTF as its plain text, else the value.</summary>
+        internal string DisplayText
+        {
+            get
+            {
+                if (EditorComponent is UltraOptionSet options) return (Value != null ? "(•) " : "( ) ") + options.Items[0].DisplayText;
+                if (!(Value is string text) || !text.StartsWith("{\\rtf")) return Value?.ToString();
+                using (var box = new RichTextBox { Rtf = text }) return box.Text.Trim();
+            }
         }
     }
 

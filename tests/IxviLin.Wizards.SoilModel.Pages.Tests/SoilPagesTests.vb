@@ -197,6 +197,71 @@ Public Class SoilPagesTests
     End Sub
 
     <Fact>
+    Public Sub Answer_ChosenAndSaved_IsInQuestionResults()
+        Using main = NewProject(profile:=True)
+            Run(main, [When](AddressOf IsWizard,
+                             Sub(f)
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Dim settings = Page(f, "SoilDefaultsPage")
+                                 Dim tree = Find(Of UltraTree)(settings, "trList")
+                                 tree.GetNodeByKey("6-9").Selected = True
+                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Space)) ' chooses the option "Original"
+                                 Click(settings, "btnNew") ' Save
+                                 Click(f, "btnCancel")
+                             End Sub))
+            Assert.Equal(9, CInt(Rows(main, "x0_QuestionResults").Single(Function(r) CInt(r("question_id")) = 6)("answer_id")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Answer_ChosenThenCancelled_IsNotSavedAndUnlocksThePages()
+        Dim unlocked As Boolean
+        Using main = NewProject(profile:=True)
+            Run(main, [When](AddressOf IsWizard,
+                             Sub(f)
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Dim settings = Page(f, "SoilDefaultsPage")
+                                 Dim tree = Find(Of UltraTree)(settings, "trList")
+                                 tree.GetNodeByKey("6-9").Selected = True
+                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Space))
+                                 Click(settings, "btnDelete") ' Cancel
+                                 unlocked = Find(Of Button)(f, "btnNext").Enabled
+                                 Click(f, "btnCancel")
+                             End Sub))
+            Assert.True(unlocked)
+            Assert.Equal(11, CInt(Rows(main, "x0_QuestionResults").Single(Function(r) CInt(r("question_id")) = 6)("answer_id")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Answer_NotANumber_IsRefused()
+        Using main = NewProject(profile:=True)
+            Run(main, [When](AddressOf IsWizard,
+                             Sub(f)
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Click(f, "btnNext")
+                                 Dim settings = Page(f, "SoilDefaultsPage")
+                                 Dim tree = Find(Of UltraTree)(settings, "trList")
+                                 tree.GetNodeByKey("2").Nodes(0).Selected = True
+                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.F2))
+                                 Dim box = tree.Controls.OfType(Of TextBox).Single()
+                                 box.Text = "wide"
+                                 Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                 Click(settings, "btnNew") ' Save
+                                 Click(settings, "btnDelete") ' Cancel
+                                 Click(f, "btnCancel")
+                             End Sub))
+            Assert.Equal({"Please enter a number > 0."}, Shown)
+            Assert.DoesNotContain(Rows(main, "x0_QuestionResults"), Function(r) r("answer_text").ToString() = "wide")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NenOption_SetThenCalculated_WritesResultTables()
         Using main = NewProject(profile:=True)
             Dim result = Run(main, [When](AddressOf IsWizard,
