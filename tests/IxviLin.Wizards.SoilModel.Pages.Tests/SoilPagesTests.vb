@@ -1,7 +1,7 @@
 
 ''' <summary>The soil model wizard opened as the host opens it on a project file with a short
 ''' straight pipeline; its pages are worked by a timer, each step once its form is on top.</summary>
-Public Class SoilPagesTests
+Partial Public Class SoilPagesTests
 
     ''' <summary>A new project with a pipeline of five nodes (idents A, C, E) under ground and water levels (a new project holds a gravel type).</summary>
     ''' <param name="profile">Also a profile "Dike" of 5 m gravel.</param>
