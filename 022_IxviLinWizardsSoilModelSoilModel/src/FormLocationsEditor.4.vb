@@ -279,6 +279,8 @@ Partial Friend Class FormLocationsEditor
 			' The detail view is only refreshed when it shows the ident that was altered.
 			If _currentIdentName = Trim(CType(identRow("ID_string"), String)) Then
 				_currentIdentName = Nothing
+				' Cut, Copy and Swap work on the ident's profiles as they now stand.
+				_currentProfileRows = GetProfileRowsFromIdentRow(identRow)
 				'(re)show detail information for ident 
 				ShowDetailIdent(Trim(CType(identRow("ID_string"), String)), False)
 			End If
