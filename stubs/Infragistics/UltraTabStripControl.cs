@@ -13,6 +13,13 @@ namespace Infragistics.Win.UltraWinTabControl
             ActiveTabChanged += (s, e) => SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(ActiveTab));
         }
 
+        /// <summary>The shared page is the strip's content: shown below the tabs, whichever tab is chosen.</summary>
+        protected override void OnControlAdded(System.Windows.Forms.ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            if (e.Control is UltraTabSharedControlsPage page) { page.Visible = true; page.BringToFront(); }
+        }
+
         public event EventHandler<SelectedTabChangedEventArgs> SelectedTabChanged;
 
         public new UltraTab ActiveTab { get => base.ActiveTab; set { if (value != null) Activate(value); } }

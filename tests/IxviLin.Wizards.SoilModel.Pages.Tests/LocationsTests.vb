@@ -47,6 +47,7 @@ Partial Public Class SoilPagesTests
     ''' <summary>The context menu key pressed on the ident view: the menu of the ident shown there.</summary>
     Private Shared Function IdentMenu(editor As Form) As ToolStripItemCollection
         Dim view = Member(Of Control)(editor, "ctr_DetailView")
+        Assert.True(view.Focus())
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {Message.Create(view.Handle, &H7B, view.Handle, New IntPtr(-1))})
         Return view.ContextMenuStrip.Items
     End Function
