@@ -208,6 +208,7 @@ Partial Friend Class FormLocationsEditor
         Me.SplitContainer3.Panel2.Controls.Add(Me.SplitContainer2)
         'Right side: the pipeline with its layer toolbar above the detail view and its tabs
         Me.ctr_PipeConfig.Dock = DockStyle.Fill
+        Me.ctr_PipeConfig.AllowDrop = True
         Me.tlb_PipeConfig.DockWithinContainer = Me.pnl_PipeConfig
         For Each area As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea In New Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea() {Me._pnl_PipeConfig_Toolbars_Dock_Area_Left, Me._pnl_PipeConfig_Toolbars_Dock_Area_Right, Me._pnl_PipeConfig_Toolbars_Dock_Area_Top, Me._pnl_PipeConfig_Toolbars_Dock_Area_Bottom}
             area.ToolbarsManager = Me.tlb_PipeConfig
@@ -222,6 +223,7 @@ Partial Friend Class FormLocationsEditor
         Me.UltraGroupBox2.Dock = DockStyle.Fill
         Me.UltraGroupBox2.Controls.Add(Me.pnl_PipeConfig)
         Me.ctr_DetailView.Dock = DockStyle.Fill
+        Me.ctr_DetailView.AllowDrop = True
         Me.Panel1.Dock = DockStyle.Fill
         Me.Panel1.Controls.Add(Me.ctr_DetailView)
         Me.UltraTabSharedControlsPage1.Dock = DockStyle.Fill

@@ -57,7 +57,9 @@ Partial Public Class SoilPagesTests
         Dim profiles = Member(Of UltraTree)(editor, "trv_AvailableProfiles")
         profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
         Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-        Raise(Member(Of Control)(editor, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+        Dim view = Member(Of Control)(editor, "ctr_DetailView")
+        Assert.True(view.AllowDrop) ' else no drop reaches it
+        Raise(view, "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
     End Sub
 
     Private Shared Function Profiles(main As FormMain) As String()
