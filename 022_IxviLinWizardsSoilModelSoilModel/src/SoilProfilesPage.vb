@@ -135,14 +135,14 @@ Public Class SoilProfilesPage
         Dim selectedRow As DataRow = GetSelectedNodeRow()
 
         If Not IsNothing(selectedRow) Then
-            ' Each layer is copied with its soil type, lock flag, order and height, and linked to
+            ' Each layer is copied with its soil type, order and height, and linked to
             ' the new profile. The source rows are not changed.
             For Each oRow As DataRow In selectedRow.GetChildRows("x0_Profile_x0_ProfileLayers")
                 Dim oNewlayerRow As DataRow
                 oNewlayerRow = _dataManager.GetMeData("x0_ProfileLayers").NewRow
                 oNewlayerRow.SetParentRow(_newRow, CType(_dataManager, DataManagerSoilModel).DataSet.x0_ProfileLayers.ParentRelations("x0_Profile_x0_ProfileLayers"))
                 oNewlayerRow.Item("layer_id") = oRow.Item("layer_id")
-                oNewlayerRow.Item("layerIsLocked") = oRow.Item("layerIsLocked")
+                ' The lock flag is the soil type's (x0_Layer.layerIsLocked), shared through layer_id.
                 oNewlayerRow.Item("layer_order") = oRow.Item("layer_order")
                 oNewlayerRow.Item("layer_height") = oRow.Item("layer_height")
 

@@ -118,7 +118,7 @@ namespace Infragistics.Win.UltraWinTree
         protected override void OnBeforeCheck(TreeViewCancelEventArgs e)
         {
             base.OnBeforeCheck(e);
-            if (!_syncing && e.Node.Tag is UltraTreeNode n && !n.Enabled) e.Cancel = true;
+            if (!_syncing && e.Node.Tag is UltraTreeNode n && (!n.Enabled || (n.NodeStyleResolved != NodeStyle.CheckBox && n.NodeStyleResolved != NodeStyle.CheckBoxTriState))) e.Cancel = true; // a node without check box (the TreeView shows one on every node) can't be checked
         }
 
         protected override void OnAfterCheck(TreeViewEventArgs e)
@@ -154,6 +154,15 @@ namespace Infragistics.Win.UltraWinTree
         {
             base.OnKeyDown(e);
             if ((e.KeyCode == Keys.F2 || e.KeyCode == Keys.Space) && SelectedNodes.Count == 1) Edit(SelectedNodes[0]);
+        }
+
+        /// <summary>The shortcut of an enabled item of the tree's context menu clicks it, as WinForms does on Windows (Mono leaves it out).</summary>
+        protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
+        {
+            var item = ContextMenuStrip?.Items.OfType<ToolStripMenuItem>().FirstOrDefault(i => i.Enabled && i.ShortcutKeys == keyData);
+            if (item == null) return base.ProcessCmdKey(ref msg, keyData);
+            item.PerformClick();
+            return true;
         }
 
         private void Edit(UltraTreeNode n)
