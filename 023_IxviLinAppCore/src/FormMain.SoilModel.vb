@@ -17,10 +17,12 @@ Partial Class FormMain
     ''' <summary>
     ''' Runs the soil model wizard through the wizard host on the open project. The wizard writes its
     ''' own tables to the file and the host its result and wizard tables; after a finished run the
-    ''' project's changed tables (TableOfTables) are saved and the project is read again.
+    ''' project's changed tables (TableOfTables) are saved and the project is read again. A read-only
+    ''' project file opens the wizard read-only.
     ''' </summary>
     Public Function RunSoilModel(ByVal calculateDirectly As Boolean) As WizardResult
         Dim wizard As SoilModelWizard = If(calculateDirectly, New SoilModelCalculation(), New SoilModelWizard())
+        wizard.IsReadOnly = New IO.FileInfo(_project.FullPath).IsReadOnly
         Dim result As WizardResult = WizardHost.RunWizard(wizard, _project.ConnectionString, _project.Name, _project.Tables)
         If result >= 0 Then
             _project.Save()

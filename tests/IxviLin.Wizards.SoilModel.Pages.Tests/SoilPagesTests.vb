@@ -193,6 +193,7 @@ Partial Public Class SoilPagesTests
                       [When](Function(f) f.Name = "FormLocationsEditor", AddressOf AssignDikeToFirstLocation),
                       [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Assert.Contains(Rows(main, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
+            Assert.Empty(Rows(main, "di_SOILNB")) ' Cancel calculates nothing
         End Using
     End Sub
 
@@ -258,6 +259,22 @@ Partial Public Class SoilPagesTests
                              End Sub))
             Assert.Equal({"Please enter a number > 0."}, Shown)
             Assert.DoesNotContain(Rows(main, "x0_QuestionResults"), Function(r) r("answer_text").ToString() = "wide")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReadOnlyProject_FinishIsExit_AndCalculatesNothing()
+        Using main = NewProject(profile:=True)
+            IO.File.SetAttributes(main.Project.FullPath, IO.FileAttributes.ReadOnly)
+            Dim finish As String = Nothing
+            Run(main, [When](AddressOf IsWizard,
+                             Sub(f)
+                                 finish = Find(Of Button)(f, "btnFinish").Text
+                                 Click(f, "btnFinish")
+                             End Sub))
+            Assert.Equal("Exit", finish)
+            Assert.Empty(Shown)
+            Assert.Empty(Rows(main, "di_SOILNB"))
         End Using
     End Sub
 
