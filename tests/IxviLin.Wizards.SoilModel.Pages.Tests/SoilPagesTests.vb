@@ -197,22 +197,37 @@ Partial Public Class SoilPagesTests
         End Using
     End Sub
 
+    ''' <summary>Page 4 on a project with a profile: the work done on the page and its question tree, then the wizard cancelled.</summary>
+    Private Shared Sub OnSettingsPage(main As FormMain, work As Action(Of Control, UltraTree))
+        Run(main, [When](AddressOf IsWizard,
+                         Sub(f)
+                             Click(f, "btnNext")
+                             Click(f, "btnNext")
+                             Click(f, "btnNext")
+                             Dim settings = Page(f, "SoilDefaultsPage")
+                             work(settings, Find(Of UltraTree)(settings, "trList"))
+                             Click(f, "btnCancel")
+                         End Sub))
+    End Sub
+
+    ''' <summary>The NEN 3650 version's answer "Original" chosen with Space.</summary>
+    Private Shared Sub ChooseOriginal(tree As UltraTree)
+        tree.GetNodeByKey("6-9").Selected = True
+        Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Space))
+    End Sub
+
+    Private Shared Function NenVersion(main As FormMain) As Integer
+        Return CInt(Rows(main, "x0_QuestionResults").Single(Function(r) CInt(r("question_id")) = 6)("answer_id"))
+    End Function
+
     <Fact>
     Public Sub Answer_ChosenAndSaved_IsInQuestionResults()
         Using main = NewProject(profile:=True)
-            Run(main, [When](AddressOf IsWizard,
-                             Sub(f)
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Dim settings = Page(f, "SoilDefaultsPage")
-                                 Dim tree = Find(Of UltraTree)(settings, "trList")
-                                 tree.GetNodeByKey("6-9").Selected = True
-                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Space)) ' chooses the option "Original"
-                                 Click(settings, "btnNew") ' Save
-                                 Click(f, "btnCancel")
-                             End Sub))
-            Assert.Equal(9, CInt(Rows(main, "x0_QuestionResults").Single(Function(r) CInt(r("question_id")) = 6)("answer_id")))
+            OnSettingsPage(main, Sub(settings, tree)
+                                     ChooseOriginal(tree)
+                                     Click(settings, "btnNew") ' Save
+                                 End Sub)
+            Assert.Equal(9, NenVersion(main))
         End Using
     End Sub
 
@@ -220,43 +235,28 @@ Partial Public Class SoilPagesTests
     Public Sub Answer_ChosenThenCancelled_IsNotSavedAndUnlocksThePages()
         Dim unlocked As Boolean
         Using main = NewProject(profile:=True)
-            Run(main, [When](AddressOf IsWizard,
-                             Sub(f)
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Dim settings = Page(f, "SoilDefaultsPage")
-                                 Dim tree = Find(Of UltraTree)(settings, "trList")
-                                 tree.GetNodeByKey("6-9").Selected = True
-                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Space))
-                                 Click(settings, "btnDelete") ' Cancel
-                                 unlocked = Find(Of Button)(f, "btnNext").Enabled
-                                 Click(f, "btnCancel")
-                             End Sub))
+            OnSettingsPage(main, Sub(settings, tree)
+                                     ChooseOriginal(tree)
+                                     Click(settings, "btnDelete") ' Cancel
+                                     unlocked = Find(Of Button)(settings.FindForm(), "btnNext").Enabled
+                                 End Sub)
             Assert.True(unlocked)
-            Assert.Equal(11, CInt(Rows(main, "x0_QuestionResults").Single(Function(r) CInt(r("question_id")) = 6)("answer_id")))
+            Assert.Equal(11, NenVersion(main))
         End Using
     End Sub
 
     <Fact>
     Public Sub Answer_NotANumber_IsRefused()
         Using main = NewProject(profile:=True)
-            Run(main, [When](AddressOf IsWizard,
-                             Sub(f)
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Dim settings = Page(f, "SoilDefaultsPage")
-                                 Dim tree = Find(Of UltraTree)(settings, "trList")
-                                 tree.GetNodeByKey("2").Nodes(0).Selected = True
-                                 Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.F2))
-                                 Dim box = tree.Controls.OfType(Of TextBox).Single()
-                                 box.Text = "wide"
-                                 Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-                                 Click(settings, "btnNew") ' Save
-                                 Click(settings, "btnDelete") ' Cancel
-                                 Click(f, "btnCancel")
-                             End Sub))
+            OnSettingsPage(main, Sub(settings, tree)
+                                     tree.GetNodeByKey("2").Nodes(0).Selected = True
+                                     Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.F2))
+                                     Dim box = tree.Controls.OfType(Of TextBox).Single()
+                                     box.Text = "wide"
+                                     Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                     Click(settings, "btnNew") ' Save
+                                     Click(settings, "btnDelete") ' Cancel
+                                 End Sub)
             Assert.Equal({"Please enter a number > 0."}, Shown)
             Assert.DoesNotContain(Rows(main, "x0_QuestionResults"), Function(r) r("answer_text").ToString() = "wide")
         End Using
