@@ -43,9 +43,9 @@ Public Class SoilProfilesPage
         BuildList(False)
 
         'Add context menu items
-        If Not ListContextMenu.Items.ContainsKey("Edit") Then
-            ' The ContainsKey guard keeps a second "Edit" entry from being added each time the
-            ' page is activated.
+        If Not ListContextMenu.Items.ContainsKey("TEdit") Then
+            ' The menu's TEdit is its Edit entry (wired to EditItem), so no second, unwired "Edit"
+            ' entry is added.
             Dim btnContextItem As New ToolStripMenuItem
             btnContextItem.Name = "Edit"
             btnContextItem.Size = New System.Drawing.Size(185, 22)
