@@ -9,20 +9,23 @@ Partial Public Class SoilPagesTests
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex")
         Dim main As New FormMain()
         main.NewProject(file)
-        Using connection As New OleDbConnection(main.Project.ConnectionString)
-            connection.Open()
-            Dim command = connection.CreateCommand()
-            command.CommandText = String.Concat(From n In Enumerable.Range(1, 5) Select
+        Execute(main, String.Concat(From n In Enumerable.Range(1, 5) Select
                 $"INSERT INTO do_NODES VALUES ({n}, {(n - 1) * 10000}, 0, -1000, 0, -500); INSERT INTO do_PROFILE VALUES ({n}, 0, -500);" &
                 If(n < 5, $"INSERT INTO do_ELEMNTS VALUES ({n}, 'PIPE', 10000, 10000, 0, 0, 0, 0); INSERT INTO do_PIPEDIM VALUES ({n}, 500, 10, NULL);" &
                           $"INSERT INTO do_PIPEMAT VALUES ({n}, 'STEEL', 207000); INSERT INTO do_GRELEM VALUES ({n}, 'Pipe');", "")) &
                 If(profile, "INSERT INTO x0_Profile VALUES (1, 'Dike', '', NULL); INSERT INTO x0_ProfileLayers VALUES (1, 1, 1, -1, 5000);", "") &
-                "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');"
-            command.ExecuteNonQuery()
-        End Using
+                "INSERT INTO do_IDENTS VALUES (1, 'A'), (3, 'C'), (5, 'E'); UPDATE TableOfTables SET Status = 'D', Occurence = 1 WHERE ShortName IN ('NODES', 'PROFILE', 'ELEMNTS', 'PIPEDIM', 'PIPEMAT', 'GRELEM', 'IDENTS');")
         main.OpenProject(file)
         Return main
     End Function
+
+    ''' <summary>SQL run on the project file.</summary>
+    Private Shared Sub Execute(main As FormMain, sql As String)
+        Using connection As New OleDbConnection(main.Project.ConnectionString)
+            connection.Open()
+            Call New OleDbCommand(sql, connection).ExecuteNonQuery()
+        End Using
+    End Sub
 
     ''' <summary>The texts of the message boxes shown during the last run.</summary>
     Private Shared ReadOnly Shown As New List(Of String)
@@ -173,25 +176,16 @@ Partial Public Class SoilPagesTests
 
     ''' <summary>Page 3: the profile "Dike" dragged onto the first location, saved.</summary>
     Private Shared Sub AssignDikeToFirstLocation(editor As Form)
-        Member(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(editor, "cmb_IdentList").SelectedIndex = 1
-        Dim profiles = Member(Of UltraTree)(editor, "trv_AvailableProfiles")
-        profiles.Nodes.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike").Selected = True
-        Raise(profiles, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-        Raise(Member(Of Control)(editor, "ctr_DetailView"), "OnDragDrop", New DragEventArgs(New DataObject(profiles.SelectedNodes.All), 0, 5, 5, DragDropEffects.All, DragDropEffects.Copy))
+        ChooseIdent(editor, 1)
+        DropDike(editor)
         Member(Of Button)(editor, "OK_Button").PerformClick()
     End Sub
 
     <Fact>
     Public Sub Location_GivenAProfile_IsInSoilPoints()
         Using main = NewProject(profile:=True)
-            Run(main, [When](AddressOf IsWizard,
-                             Sub(f)
-                                 Click(f, "btnNext")
-                                 Click(f, "btnNext")
-                                 Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
-                             End Sub),
-                      [When](Function(f) f.Name = "FormLocationsEditor", AddressOf AssignDikeToFirstLocation),
-                      [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
+            OpenLocations(main, [When](AddressOf IsLocations, AddressOf AssignDikeToFirstLocation),
+                                [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Assert.Contains(Rows(main, "x0_SoilPoints"), Function(r) CInt(r("profile_id1")) = 1)
             Assert.Empty(Rows(main, "di_SOILNB")) ' Cancel calculates nothing
         End Using
@@ -281,13 +275,7 @@ Partial Public Class SoilPagesTests
     <Fact>
     Public Sub NenOption_SetThenCalculated_WritesResultTables()
         Using main = NewProject(profile:=True)
-            Dim result = Run(main, [When](AddressOf IsWizard,
-                                          Sub(f)
-                                              Click(f, "btnNext")
-                                              Click(f, "btnNext")
-                                              Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
-                                          End Sub),
-                                   [When](Function(f) f.Name = "FormLocationsEditor", AddressOf AssignDikeToFirstLocation),
+            Dim result = OpenLocations(main, [When](AddressOf IsLocations, AddressOf AssignDikeToFirstLocation),
                                    [When](AddressOf IsWizard,
                                           Sub(f)
                                               Click(f, "btnNext")

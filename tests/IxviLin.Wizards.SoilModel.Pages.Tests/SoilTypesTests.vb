@@ -12,10 +12,7 @@ Partial Public Class SoilPagesTests
     Public Sub SoilType_UsedByAProfileAtALocation_DeletedByKey_TakesProfileAndLocationAlong()
         Using main = NewProject(profile:=True)
             Run(main, [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel"))) ' the wizard makes the locations
-            Using connection As New OleDbConnection(main.Project.ConnectionString)
-                connection.Open()
-                Call New OleDbCommand("UPDATE x0_SoilPoints SET profile_id1 = 1 WHERE ident_id = 1", connection).ExecuteNonQuery()
-            End Using
+            Execute(main, "UPDATE x0_SoilPoints SET profile_id1 = 1 WHERE ident_id = 1")
             Run(main, [When](AddressOf IsWizard,
                              Sub(f)
                                  Press(Find(Of UltraTree)(Page(f, "SoilLayersPage"), "trList"), Keys.Delete) ' Gravel is selected
@@ -49,10 +46,7 @@ Partial Public Class SoilPagesTests
     <Fact>
     Public Sub Profile_CopiedByKey_HasTheLayersAndTop()
         Using main = NewProject(profile:=True)
-            Using connection As New OleDbConnection(main.Project.ConnectionString)
-                connection.Open()
-                Call New OleDbCommand("UPDATE x0_Profile SET fixedTop = -1500", connection).ExecuteNonQuery()
-            End Using
+            Execute(main, "UPDATE x0_Profile SET fixedTop = -1500")
             Run(main, [When](AddressOf IsWizard,
                              Sub(f)
                                  Click(f, "btnNext")
