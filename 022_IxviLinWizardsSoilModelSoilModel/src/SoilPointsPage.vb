@@ -32,11 +32,9 @@ Public Class SoilPointsPage
     End Sub
 
     ''' <summary>
-    ''' The profile rows assigned at each ident (none yet: an empty list), keyed by the ident's name;
-    ''' the editor shows the idents this collection names.
+    ''' Each soil point's ident name with the profile rows assigned there (first, then second).
     ''' </summary>
-    Private Function GetProfileCollection() As Collection
-        Dim profiles As New Collection
+    Private Iterator Function AssignedProfiles() As IEnumerable(Of KeyValuePair(Of String, List(Of DataRow)))
         For Each soilPointRow As DataRow In _dataManager.GetMeData(_tableName).Rows
             Dim identRow As DataRow = soilPointRow.GetParentRow("x0_PleInput_x0_SoilPoints")
             If IsNothing(identRow) Then Continue For
@@ -45,22 +43,26 @@ Public Class SoilPointsPage
                 Dim profileRow As DataRow = soilPointRow.GetParentRow(relation)
                 If Not IsNothing(profileRow) Then profileRows.Add(profileRow)
             Next
-            If Not profiles.Contains(identRow("ID_string").ToString) Then profiles.Add(profileRows, identRow("ID_string").ToString)
+            Yield New KeyValuePair(Of String, List(Of DataRow))(identRow("ID_string").ToString, profileRows)
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The profile rows assigned at each ident (none yet: an empty list), keyed by the ident's name;
+    ''' the editor shows the idents this collection names.
+    ''' </summary>
+    Private Function GetProfileCollection() As Collection
+        Dim profiles As New Collection
+        For Each ident In AssignedProfiles()
+            If Not profiles.Contains(ident.Key) Then profiles.Add(ident.Value, ident.Key)
         Next
         Return profiles
     End Function
 
     Private Sub BuildList()
         lstLocations.Items.Clear()
-        For Each soilPointRow As DataRow In _dataManager.GetMeData(_tableName).Rows
-            Dim identRow As DataRow = soilPointRow.GetParentRow("x0_PleInput_x0_SoilPoints")
-            If IsNothing(identRow) Then Continue For
-            Dim names As New List(Of String)
-            For Each relation As String In {"x0_Profile_x0_SoilPoints1", "x0_Profile_x0_SoilPoints2"}
-                Dim profileRow As DataRow = soilPointRow.GetParentRow(relation)
-                If Not IsNothing(profileRow) Then names.Add(profileRow("profile_name").ToString)
-            Next
-            lstLocations.Items.Add(identRow("ID_string").ToString & ": " & If(names.Count = 0, "-", String.Join(" / ", names)))
+        For Each ident In AssignedProfiles()
+            lstLocations.Items.Add(ident.Key & ": " & If(ident.Value.Count = 0, "-", String.Join(" / ", ident.Value.Select(Function(p) p("profile_name").ToString))))
         Next
     End Sub
 
