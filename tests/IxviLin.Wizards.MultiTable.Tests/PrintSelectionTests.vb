@@ -8,16 +8,11 @@ Public Class PrintSelectionTests
     Private Shared Function NewProject(main As FormMain) As String
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "prnsel-" & Guid.NewGuid().ToString("N") & ".plex")
         main.NewProject(file)
-        Using connection As New OleDbConnection(main.Project.ConnectionString)
-            connection.Open()
-            Dim command = connection.CreateCommand()
-            command.CommandText = "CREATE TABLE POINTS (ID INT PRIMARY KEY, X DOUBLE); INSERT INTO POINTS VALUES (1, 5), (2, -3), (3, 8);" &
+        Execute(main, "CREATE TABLE POINTS (ID INT PRIMARY KEY, X DOUBLE); INSERT INTO POINTS VALUES (1, 5), (2, -3), (3, 8);" &
                 "CREATE TABLE PIPES (ID INT PRIMARY KEY, D DOUBLE); INSERT INTO PIPES VALUES (1, 100), (2, 50);" &
                 String.Concat(From code In [Enum].GetValues(GetType(IxviLin.Wizards.MultiTable.DataLayer.W_FunctIDs)).Cast(Of Integer)().Skip(1)
                               Select "INSERT INTO Functions VALUES (" & code & ", 'F" & code & "', 'Function " & code & "', 0);") &
-                "INSERT INTO TableOfTables (ShortName, LongName, Status, RcoType, IoType, RcoActual, PartOf, Rank) VALUES ('POINTS', 'Points', 'D', '', 'I', '', '11', '1'), ('PIPES', 'Pipes', 'D', '', 'I', '', '11', '2');"
-            command.ExecuteNonQuery()
-        End Using
+                "INSERT INTO TableOfTables (ShortName, LongName, Status, RcoType, IoType, RcoActual, PartOf, Rank) VALUES ('POINTS', 'Points', 'D', '', 'I', '', '11', '1'), ('PIPES', 'Pipes', 'D', '', 'I', '', '11', '2');")
         main.OpenProject(file)
         Return file
     End Function
@@ -36,30 +31,13 @@ Public Class PrintSelectionTests
         timer.Start()
     End Sub
 
-    Private Shared Function [When](condition As Func(Of Form, Boolean), action As Action(Of Form)) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
-        Return Tuple.Create(condition, action)
-    End Function
-
     Private Shared Function IsMessage(form As Form) As Boolean
         Return form.GetType().Name = "MessageBoxForm"
-    End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        If parent.Name = name OrElse parent.GetType().Name = name Then Return CType(parent, T)
-        For Each child As Control In parent.Controls
-            Dim found As T = Find(Of T)(child, name)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
     End Function
 
     Private Shared Function Tree(wizard As Form, page As String) As UltraTree
         Return Find(Of UltraTree)(Find(Of Control)(wizard, page), "trList")
     End Function
-
-    Private Shared Sub Click(parent As Control, name As String)
-        Find(Of Button)(parent, name).PerformClick()
-    End Sub
 
     <Fact>
     Public Sub Print_TwoTablesInCustomOrderWithMinima_GivesThatList()

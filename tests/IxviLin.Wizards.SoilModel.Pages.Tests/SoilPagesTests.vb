@@ -19,14 +19,6 @@ Partial Public Class SoilPagesTests
         Return main
     End Function
 
-    ''' <summary>SQL run on the project file.</summary>
-    Private Shared Sub Execute(main As FormMain, sql As String)
-        Using connection As New OleDbConnection(main.Project.ConnectionString)
-            connection.Open()
-            Call New OleDbCommand(sql, connection).ExecuteNonQuery()
-        End Using
-    End Sub
-
     ''' <summary>The texts of the message boxes shown during the last run.</summary>
     Private Shared ReadOnly Shown As New List(Of String)
 
@@ -63,19 +55,6 @@ Partial Public Class SoilPagesTests
         Return result
     End Function
 
-    Private Shared Function [When](condition As Func(Of Form, Boolean), action As Action(Of Form)) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
-        Return Tuple.Create(condition, action)
-    End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        If parent.Name = name OrElse parent.GetType().Name = name Then Return CType(parent, T)
-        For Each child As Control In parent.Controls
-            Dim found As T = Find(Of T)(child, name)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>A control the form holds as a Friend member (the location editor names none of its controls).</summary>
     Private Shared Function Member(Of T)(form As Form, name As String) As T
         Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), T)
@@ -94,10 +73,6 @@ Partial Public Class SoilPagesTests
     Private Shared Function IsEditor(form As Form) As Boolean
         Return form.GetType().Name = "FormSoilProfileLayersEditor"
     End Function
-
-    Private Shared Sub Click(parent As Control, name As String)
-        Find(Of Button)(parent, name).PerformClick()
-    End Sub
 
     Private Shared Function Page(wizard As Form, name As String) As Control
         Return Find(Of Control)(wizard, name)

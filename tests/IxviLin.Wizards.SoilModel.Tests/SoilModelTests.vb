@@ -17,16 +17,6 @@ Public Class SoilModelTests
         Next
     End Sub
 
-    Private Shared Sub Execute(main As FormMain, sql As String)
-        Using connection As New OleDbConnection(main.Project.ConnectionString)
-            connection.Open()
-            Dim command = connection.CreateCommand()
-            command.CommandText = sql
-            command.ExecuteNonQuery()
-        End Using
-        main.OpenProject(main.Project.FullPath)
-    End Sub
-
     ''' <param name="diameter">The diameter from node N3 on; N3 has no profile yet where it steps.</param>
     Private Shared Sub NewProject(main As FormMain, Optional diameter As Double = 323.9)
         main.NewProject(IO.Path.Combine(IO.Path.GetTempPath(), "soil-" & Guid.NewGuid().ToString("N") & ".plex"))
@@ -39,6 +29,7 @@ Public Class SoilModelTests
         Next
         sql.Append("INSERT INTO x0_Profile VALUES (1, 'P1', '', NULL); INSERT INTO x0_ProfileLayers VALUES (1, 1, 1, 1, 5000);")
         Execute(main, sql.ToString())
+        main.OpenProject(main.Project.FullPath)
     End Sub
 
     Private Shared Function Column(main As FormMain, table As String, name As String) As Double()
@@ -76,6 +67,7 @@ Public Class SoilModelTests
             Assert.Equal("D", main.Project.Tables.Tables("TableOfTables").Rows.Find("KLH")("Status"))
 
             Execute(main, "UPDATE x0_QuestionResults SET answer_id = 9 WHERE question_id = 6")
+            main.OpenProject(main.Project.FullPath)
             Using Drive(Function(f) f.GetType().Name = "MessageBoxForm", Sub(f) f.DialogResult = DialogResult.OK)
                 Assert.Equal(WizardResult.Success, main.RunSoilModel(True))
             End Using
