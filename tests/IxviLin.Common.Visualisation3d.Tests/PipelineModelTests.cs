@@ -23,26 +23,11 @@ namespace IxviLin.Common.Visualisation3d.Tests
         /// </summary>
         private static Dictionary<TableName, DataTable> Project(bool withDisplacements = false)
         {
-            var b = Math.Sqrt(8);
-            var tables = new Dictionary<TableName, DataTable>
-            {
-                [TableName.Origin] = Table("X-S Y-S Z-S SNODE:i", new object[] { 0.0, 0.0, 0.0, 1 }),
-                [TableName.Nodes] = Table("X Y Z Z-GROUND Z-WATER",
-                    new object[] { 0.0, 0.0, 0.0, -1.0, DBNull.Value }, new object[] { 10.0, 0.0, 0.0, -1.0, DBNull.Value },
-                    new object[] { 12.0, 2.0, 0.0, -1.0, DBNull.Value }, new object[] { 12.0, 12.0, 0.0, -1.0, DBNull.Value }),
-                [TableName.Elemnts] = Table("ELEM:i TYPE:s LENGTH X Y Z RADIUS THETA",
-                    new object[] { 1, "PIPE", 10.0, 5.0, 0.0, 0.0, DBNull.Value, 0.0 },
-                    new object[] { 2, "BEND", Math.PI, 11.0, 1.0, 0.0, 2.0, 0.0 },
-                    new object[] { 3, "PIPE", 10.0, 12.0, 7.0, 0.0, DBNull.Value, 0.0 }),
-                [TableName.PipeDim] = Table("ELEM:i DOUT T-NOM", new object[] { 1, 0.5, 0.01 }, new object[] { 2, 0.5, 0.01 }, new object[] { 3, 0.5, 0.01 }),
-                [TableName.Idents] = Table("NODE:i IDENT:s", new object[] { 1, "START" }, new object[] { 4, "END" }),
-                [TableName.Condi] = Table("NODE:i SUPPORT:s ENDCOND:s STATE:s", new object[] { 4, "YES", DBNull.Value, DBNull.Value }),
-            };
+            var tables = Pipeline();
+            tables[TableName.Condi] = Table("NODE:i SUPPORT:s ENDCOND:s STATE:s", new object[] { 4, "YES", DBNull.Value, DBNull.Value });
             if (withDisplacements)
             {
-                tables[TableName.Displac] = Table("NODE:i U-X U-Y U-Z PHI-X PHI-Y PHI-Z",
-                    new object[] { 1, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0 }, new object[] { 2, 0.0, 0.0, 0.5, 0.0, 0.0, 0.0 },
-                    new object[] { 3, 0.0, 0.0, 0.5, 0.0, 0.0, 0.0 }, new object[] { 4, 0.1, 0.0, 0.0, 0.0, 0.0, 0.0 });
+                tables[TableName.Displac] = Displacements();
             }
             return tables;
         }
