@@ -596,7 +596,7 @@ Partial Public Class PolarGraph
                 nrRight += 1
             End While
 
-            If nrRight > nrLeft Then
+            If nrRight > nrLeft + 1 Then
                 Dim arrPart(nrRight - nrLeft - 1) As PointF
                 Array.Copy(arrData, nrLeft, arrPart, 0, arrPart.GetLength(0))
                 grpWhere.DrawLines(penToUse, arrPart)

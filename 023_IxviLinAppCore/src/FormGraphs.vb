@@ -45,7 +45,7 @@ Public Class FormGraphs
         _columns.Items.Clear()
         _columns.Items.AddRange(NumericColumns(table).Select(Function(c) c.ColumnName).ToArray())
         _row.Maximum = Math.Max(0, table.Rows.Count - 1)
-        If table.Rows.Count > 0 Then ShowRow(_tables.Text, CInt(_row.Value))
+        ShowRow(_tables.Text, CInt(_row.Value))
     End Sub
 
     Private Shared Function NumericColumns(ByVal table As DataTable) As IEnumerable(Of DataColumn)
@@ -83,6 +83,7 @@ Public Class FormGraphs
         XAxis.Label = "Row"
         YAxis.Unit = column
         SetXYAxes()
+        XY.Invalidate()
     End Sub
 
     Private Sub SetXYAxes()
@@ -97,12 +98,14 @@ Public Class FormGraphs
     ''' <summary>A row's numeric values around the circumference.</summary>
     Public Sub ShowRow(ByVal table As String, ByVal row As Integer)
         Dim source As DataTable = _project.Tables.Tables(table)
+        If row >= source.Rows.Count Then Return
         Dim values As Single() = NumericColumns(source).Select(Function(c) Value(source.Rows(row)(c))).ToArray()
         If values.Length = 0 Then Return
         Polar.NrOfCurves = 1
         Polar.CurveData(0) = values.Select(Function(v, i) New PointF(i * 360.0F / values.Length, v)).ToArray()
         Polar.ReCalculate()
         SetPolarAxis()
+        Polar.Invalidate()
     End Sub
 
     Private Sub SetPolarAxis()

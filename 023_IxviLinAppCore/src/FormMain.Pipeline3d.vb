@@ -23,11 +23,12 @@ Partial Class FormMain
         view.DropDownItems.Add("&Graphs...", Nothing, Sub(s, a) If _project IsNot Nothing Then ShowGraphs())
     End Sub
 
-    ''' <summary>The open project's pipeline tables: each one's output table (do_), else its input table (di_).</summary>
+    ''' <summary>The open project's pipeline tables: each one's output table (do_) when it has rows, else its input table (di_).</summary>
     Public Function PipelineTables() As Dictionary(Of TableName, DataTable)
         Dim tables As New Dictionary(Of TableName, DataTable)
         For Each name As TableName In [Enum].GetValues(GetType(TableName))
-            Dim table As DataTable = If(_project.Tables.Tables(name.GetDataOutputTableName()), _project.Tables.Tables(name.GetDataInputTableName()))
+            Dim output As DataTable = _project.Tables.Tables(name.GetDataOutputTableName())
+            Dim table As DataTable = If(output IsNot Nothing AndAlso output.Rows.Count > 0, output, If(_project.Tables.Tables(name.GetDataInputTableName()), output))
             If table IsNot Nothing Then tables(name) = table
         Next
         Return tables
@@ -42,18 +43,22 @@ Partial Class FormMain
         Dim window As New Form() With {.Text = "3-D " & type.ToString() & " - " & ProjectName, .Size = New Size(1200, 700)}
         window.Controls.Add(view)
         window.Show(Me)
-        Dim tables As Dictionary(Of TableName, DataTable) = PipelineTables()
-        AddHandler view.DataSelectionChanged,
-            Sub(s, e)
-                Dim colorData As ColoringInputData = Nothing
-                If e.DataDescription.HasTable Then
-                    colorData = New ColoringInputData With {.Description = e.DataDescription,
-                        .TableAndRowData = New TableAndRow With {.Table = tables(TableName.Elemnts), .RowName = e.DataDescription.Name, .Description = e.DataDescription}}
-                End If
-                view.DrawPipeline(ProjectName, view.Pipeline, colorData, _project.Info())
-            End Sub
-        view.DrawPipeline(ProjectName, tables, type, Nothing, _project.Info(), Nothing)
+        AddHandler view.DataSelectionChanged, Sub(s, e) view.DrawPipeline(ProjectName, view.Pipeline, ColoringBy(e.DataDescription), _project.Info())
+        AddHandler view.DrawingException, Sub(s, e) Messages.ErrorMsg(e.Message)
+        view.DrawPipeline(ProjectName, PipelineTables(), type, Nothing, _project.Info(), Nothing)
         Return window
+    End Function
+
+    ''' <summary>
+    ''' The colouring by the element table's column chosen in the view's panel (Nothing for none), in
+    ''' the form RowsToColorData reads: the element number in the second column.
+    ''' </summary>
+    Public Function ColoringBy(ByVal description As DataDescription) As ColoringInputData
+        If Not description.HasTable Then Return Nothing
+        Dim values As DataTable = PipelineTables()(TableName.Elemnts).Copy()
+        values.Columns("ELEM").SetOrdinal(1)
+        Return New ColoringInputData With {.Description = description,
+            .TableAndRowData = New TableAndRow With {.Table = values, .RowName = description.Name, .Description = description}}
     End Function
 
     ''' <summary>View > Graphs: the plan, XY and polar graphs of the open project.</summary>

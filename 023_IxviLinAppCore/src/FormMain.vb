@@ -218,8 +218,12 @@ Public Class FormMain
         Return If(target.EndsWith(".plt", StringComparison.OrdinalIgnoreCase), utilities.ExportPlt(target), utilities.ExportCsv(target))
     End Function
 
-    ''' <summary>Writes the open project's pipeline to a PCF file.</summary>
+    ''' <summary>Writes the open project's pipeline to a PCF file (None, after telling the user, when it has no route).</summary>
     Public Function ExportPcf(ByVal file As String) As Results
+        If _project.Tables.Tables("di_ORIGIN").Rows.Count = 0 Then
+            Messages.InfoMsg("The project has no route to export.")
+            Return Results.None
+        End If
         Dim exporter As New PcfExporter(New PcfData(), file, _project.Name)
         exporter.SetTables(_project.Tables.Tables("di_ORIGIN"), _project.Tables.Tables("di_POLYDIF"), _project.Tables.Tables("do_SHAPEB"))
         Dim result As Results = exporter.SetUnits(New Core2.UnitStructure(0, "Length", _project.LengthUnit, 1.0),
@@ -228,6 +232,10 @@ Public Class FormMain
     End Function
 
     Private Sub MenuImportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuImportPcf.Click
+        If _project Is Nothing Then
+            Messages.InfoMsg("Please open a project first.")
+            Return
+        End If
         Using dialog As New OpenFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf", .Multiselect = True}
             If dialog.ShowDialog(Me) = DialogResult.OK Then ImportPcf(dialog.FileNames)
         End Using
@@ -242,10 +250,14 @@ Public Class FormMain
     End Sub
 
     Private Sub MenuExportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuExportPcf.Click
+        If _project Is Nothing Then
+            Messages.InfoMsg("Please open a project first.")
+            Return
+        End If
         Using dialog As New SaveFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf"}
             If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
             Dim result As Results = ExportPcf(dialog.FileName)
-            If result <> Results.Success Then Messages.ErrorMsg("The PCF file could not be written: " & result.ToString())
+            If result <> Results.Success AndAlso result <> Results.None Then Messages.ErrorMsg("The PCF file could not be written: " & result.ToString())
         End Using
     End Sub
 

@@ -49,4 +49,15 @@ Public Class PcfJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PcfExport_OfAProjectWithoutARoute_ReportsAndReturns()
+        Dim exported As String = Temp(".pcf")
+        Using main As New FormMain()
+            main.NewProject(Temp(".plex"))
+            Assert.Equal(Results.None, main.ExportPcf(exported))
+            Assert.False(File.Exists(exported))
+            main.CloseProject(False)
+        End Using
+    End Sub
+
 End Class
