@@ -67,7 +67,7 @@ namespace Infragistics.Win.UltraWinTree
         public UltraTreeNode GetNodeFromPoint(Point point) => GetNodeAt(point)?.Tag as UltraTreeNode;
         public UltraTreeNode GetNodeFromPoint(int x, int y) => GetNodeFromPoint(new Point(x, y));
 
-        private bool MultiSelect => SelectionBehavior == SelectionBehavior.MultiSelect || Override.SelectionType == SelectType.Extended || Override.SelectionType == SelectType.ExtendedAutoDrag;
+        private bool MultiSelect => SelectionBehavior == SelectionBehavior.MultiSelect || SelectionBehavior == SelectionBehavior.SelectNodeOnly || Override.SelectionType == SelectType.Extended || Override.SelectionType == SelectType.ExtendedAutoDrag;
 
         internal void RaiseBeforeCheck(BeforeCheckEventArgs e) => BeforeCheck?.Invoke(this, e);
         internal void RaiseAfterCheck(UltraTreeNode node) => AfterCheck?.Invoke(this, new NodeEventArgs(node));
@@ -136,12 +136,10 @@ namespace Infragistics.Win.UltraWinTree
             e.Cancel = true;
             if (e.Action == TreeViewAction.Unknown) return; // the TreeView's own choice (on focus), not the user's
             bool toggle = MultiSelect && (ModifierKeys & Keys.Control) != 0;
-            if (!toggle && !MaySelect(n)) return;
-            BeginUpdate();
-            if (toggle) n.Selected = !n.Selected;
-            else { foreach (var s in SelectedNodes.List.ToArray()) if (s != n) s.Drop(); n.SetSelected(true, false); }
+            if (!MaySelect(n)) return;
+            if (toggle) n.SetSelected(!n.Selected, false);
+            else if (SelectedNodes.Count != 1 || !n.Selected) { foreach (var s in SelectedNodes.List.ToArray()) s.Drop(); n.SetSelected(true, false); }
             ActiveNode = n;
-            EndUpdate();
         }
 
         protected override void OnNodeMouseClick(TreeNodeMouseClickEventArgs e)

@@ -39,6 +39,14 @@ Public Class PrintSelectionTests
         Return Find(Of UltraTree)(Find(Of Control)(wizard, page), "trList")
     End Function
 
+    ''' <summary>A left click on the node, as the mouse gives it to the tree.</summary>
+    Private Shared Sub ClickNode(node As UltraTreeNode)
+        Dim point As IntPtr = New IntPtr((node.Bounds.Y + 2) << 16 Or (node.Bounds.X + 2))
+        For Each msg As Integer In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP
+            GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(node.Control, {Message.Create(node.Control.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), point)})
+        Next
+    End Sub
+
     <Fact>
     Public Sub Print_TwoTablesInCustomOrderWithMinima_GivesThatList()
         Using main As New FormMain()
@@ -48,7 +56,7 @@ Public Class PrintSelectionTests
                              Tree(f, "PRNSELSelectionsPage").GetNodeByKey("POINTS").CheckedState = CheckState.Checked
                              Tree(f, "PRNSELSelectionsPage").GetNodeByKey("PIPES").CheckedState = CheckState.Checked
                              Click(f, "btnNext")
-                             Tree(f, "PRNSELOptionsPage").GetNodeByKey("PIPES").Selected = True
+                             ClickNode(Tree(f, "PRNSELOptionsPage").GetNodeByKey("PIPES"))
                              Find(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(Find(Of Control)(f, "PRNSELOptionsPage"), "UltraOptionSet1").CheckedIndex = RowSelection.MinimaOnly
                              Click(f, "btnNext")
                              Tree(f, "PRNSELLayoutPage").SelectedNodes.Clear()
@@ -60,6 +68,27 @@ Public Class PrintSelectionTests
             Dim tables = main.RunPrintSelection(PRNSELMode.Print, preview:=False)
             Assert.Equal({"PIPES MinimaOnly", "POINTS All"}, tables.Select(Function(t) t.TableName & " " & t.RowSelection.ToString()))
             Assert.Equal({"PIPES (MinimaOnly)", "ID" & vbTab & "D", "2" & vbTab & "50", "", "POINTS"}, ModPrintSelection.PrintLines(main.Project.Tables, tables).Take(5))
+            main.CloseProject(False)
+            IO.File.Delete(file)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Options_RowOptionOfAClickedFunctionFolder_ReachesEachTableInIt()
+        Using main As New FormMain()
+            Dim file = NewProject(main)
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
+                         Sub(f)
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("POINTS").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("PIPES").CheckedState = CheckState.Checked
+                             Click(f, "btnNext")
+                             ClickNode(Tree(f, "PRNSELOptionsPage").GetNodeByKey("POINTS").Parent)
+                             Find(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(Find(Of Control)(f, "PRNSELOptionsPage"), "UltraOptionSet1").CheckedIndex = RowSelection.MaximaOnly
+                             Click(f, "btnFinish")
+                         End Sub),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
+            Dim tables = main.RunPrintSelection(PRNSELMode.Print, preview:=False)
+            Assert.Equal({"POINTS MaximaOnly", "PIPES MaximaOnly"}, tables.Select(Function(t) t.TableName & " " & t.RowSelection.ToString()))
             main.CloseProject(False)
             IO.File.Delete(file)
         End Using
@@ -78,6 +107,28 @@ Public Class PrintSelectionTests
                   [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnCancel")))
             Assert.Null(main.RunPrintSelection(PRNSELMode.Print, preview:=False))
             Assert.True(refused)
+            main.CloseProject(False)
+            IO.File.Delete(file)
+        End Using
+    End Sub
+
+    ''' <summary>The wizard base form (both wizards inherit it) as shown: Finish lies inside its box and the form.</summary>
+    <Fact>
+    Public Sub Shown_FinishLiesInsideItsBoxAndTheForm()
+        Using main As New FormMain()
+            Dim file = NewProject(main)
+            Dim finish, box, client As Drawing.Rectangle
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
+                         Sub(f)
+                             Dim button = Find(Of Control)(f, "btnFinish")
+                             finish = button.RectangleToScreen(button.ClientRectangle)
+                             box = button.Parent.RectangleToScreen(button.Parent.ClientRectangle)
+                             client = f.RectangleToScreen(f.ClientRectangle)
+                             Click(f, "btnCancel")
+                         End Sub))
+            main.RunPrintSelection(PRNSELMode.Print, preview:=False)
+            Assert.True(box.Contains(finish), finish.ToString() & " in " & box.ToString())
+            Assert.True(client.Contains(finish), finish.ToString() & " in " & client.ToString())
             main.CloseProject(False)
             IO.File.Delete(file)
         End Using
