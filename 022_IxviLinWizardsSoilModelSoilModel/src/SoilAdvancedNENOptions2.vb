@@ -39,14 +39,7 @@ Public Class SoilAdvancedNENOptions2
         _soilPoints = _dataManager.GetMeData(_tableName)
 
         'First set all null values to zero
-        For Each row As DataRow In _soilPoints.Select
-            ' Only the at-ident columns get defaults. The after-ident columns stay null because
-            ' null means no separate value. These assignments mark the rows as modified, so the
-            ' next SaveTable writes the defaults too.
-            If IsDBNull(row.Item("soilnb1")) Then row.Item("soilnb1") = EnumSoilNB.Neutral
-            If IsDBNull(row.Item("install_method1")) Then row.Item("install_method1") = EnumInstallationMethod.TrenchUnCompressed
-            If IsDBNull(row.Item("deformation_speed1")) Then row.Item("deformation_speed1") = EnumDeformationSpeed.Slow
-        Next
+        SetDefaults(_soilPoints)
 
         ' Now add items to control
         With cmbAdvancedSettings
@@ -103,6 +96,19 @@ Public Class SoilAdvancedNENOptions2
             PageInformation = "The specified advanced calculation options for the Soil Model Wizard calculation."
             DisableFields(boolLocked:=True)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Only the at-ident columns get defaults. The after-ident columns stay null because null means
+    ''' no separate value. These assignments mark the rows as modified, so the next save of the table
+    ''' writes the defaults too: SaveTable here, or OK on page 3 (SoilPointsPage).
+    ''' </summary>
+    Friend Shared Sub SetDefaults(ByVal soilPoints As DataTable)
+        For Each row As DataRow In soilPoints.Select
+            If IsDBNull(row.Item("soilnb1")) Then row.Item("soilnb1") = EnumSoilNB.Neutral
+            If IsDBNull(row.Item("install_method1")) Then row.Item("install_method1") = EnumInstallationMethod.TrenchUnCompressed
+            If IsDBNull(row.Item("deformation_speed1")) Then row.Item("deformation_speed1") = EnumDeformationSpeed.Slow
+        Next
     End Sub
 
     Protected Overridable Sub SetCorrectImages()

@@ -4,7 +4,8 @@ Imports IxviLin.Wizards.SoilModel.DataLayer.SoilModelDataSetTableAdapters
 
 ''' <summary>
 ''' Page 3, Locations: lists the idents with the profiles assigned to them and opens the
-''' FormLocationsEditor on them; OK there saves x0_SoilPoints, Cancel leaves them.
+''' FormLocationsEditor on them; OK there saves x0_SoilPoints with the at-ident defaults of page 5
+''' (which the calculation reads), Cancel leaves them.
 ''' </summary>
 Public Class SoilPointsPage
     Inherits WizardPage
@@ -71,6 +72,7 @@ Public Class SoilPointsPage
         Dim inputTables As Dictionary(Of String, DataTable) = wizard.Tables(SoilModelWizard.TableCategories.InputTables)
         Using editor As New FormLocationsEditor(_wizardForm, inputTables, GetProfileCollection(), wizard.UnitsLength, IsReadOnly)
             If editor.ShowDialog(Me) = DialogResult.OK AndAlso Not IsReadOnly Then
+                SoilAdvancedNENOptions2.SetDefaults(_dataManager.GetMeData(_tableName))
                 Call New x0_SoilPointsTableAdapter().Update(CType(_dataManager.GetMeData(_tableName), SoilModelDataSet.x0_SoilPointsDataTable))
             Else
                 _dataManager.GetMeData(_tableName).RejectChanges()

@@ -266,4 +266,52 @@ Partial Public Class SoilPagesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PlainPageRun_Finished_WritesTheSoilTables()
+        Using main = NewProject()
+            Dim result = Run(main, [When](AddressOf IsWizard,
+                                          Sub(f)
+                                              Dim types = Page(f, "SoilLayersPage")
+                                              Click(types, "btnCopy")
+                                              Find(Of UltraTree)(types, "trList").ContextMenuStrip.Items("TEdit").PerformClick()
+                                              Find(Of Control)(types, "txtSoilName").Text = "Dense gravel"
+                                              Click(types, "btnNew") ' Save
+                                              Click(f, "btnNext") ' no profile yet: the page offers to create one (Yes)
+                                          End Sub),
+                                   [When](AddressOf IsEditor,
+                                          Sub(f)
+                                              Find(Of Control)(f, "txtProfileName").Text = "Dike"
+                                              DropFirstSoilType(f)
+                                          End Sub),
+                                   LayerHeight("2000"),
+                                   [When](AddressOf IsEditor, AddressOf DropFirstSoilType),
+                                   LayerHeight("3000"),
+                                   [When](AddressOf IsEditor, Sub(f) Click(f, "btnOK")),
+                                   [When](AddressOf IsWizard,
+                                          Sub(f)
+                                              Click(f, "btnNext")
+                                              Page(f, "SoilPointsPage").Controls.OfType(Of Button).Single().PerformClick() ' Edit locations...
+                                          End Sub),
+                                   [When](AddressOf IsLocations,
+                                          Sub(f)
+                                              ChooseIdent(f, 1)
+                                              PipeKey(f, Keys.Control Or Keys.A)
+                                              Dim assign = CType(CType(Item(IdentMenu(f), "Assign profile"), ToolStripMenuItem).DropDownItems(0), ToolStripComboBox)
+                                              assign.SelectedItem = assign.Items.Cast(Of UltraTreeNode).First(Function(n) n.Text = "Dike")
+                                              Member(Of Button)(f, "OK_Button").PerformClick()
+                                          End Sub),
+                                   [When](AddressOf IsWizard,
+                                          Sub(f)
+                                              Click(f, "btnNext")
+                                              ChooseOriginal(Find(Of UltraTree)(Page(f, "SoilDefaultsPage"), "trList"))
+                                              Click(Page(f, "SoilDefaultsPage"), "btnNew") ' Save
+                                              Click(f, "btnNext")
+                                              Click(f, "btnFinish")
+                                              Click(f, "btnCancel") ' ends the test when Finish left the wizard open
+                                          End Sub))
+            Assert.Equal(WizardResult.Success, result)
+            Assert.Equal(3, Rows(main, "di_SOILNB").Length) ' every location
+        End Using
+    End Sub
+
 End Class

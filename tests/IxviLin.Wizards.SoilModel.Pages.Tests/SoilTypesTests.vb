@@ -11,8 +11,8 @@ Partial Public Class SoilPagesTests
     <Fact>
     Public Sub SoilType_UsedByAProfileAtALocation_DeletedByKey_TakesProfileAndLocationAlong()
         Using main = NewProject(profile:=True)
-            Run(main, [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel"))) ' the wizard makes the locations
-            Execute(main, "UPDATE x0_SoilPoints SET profile_id1 = 1 WHERE ident_id = 1")
+            OpenLocations(main, [When](AddressOf IsLocations, AddressOf AssignDikeToFirstLocation),
+                                [When](AddressOf IsWizard, Sub(f) Click(f, "btnCancel")))
             Run(main, [When](AddressOf IsWizard,
                              Sub(f)
                                  Press(Find(Of UltraTree)(Page(f, "SoilLayersPage"), "trList"), Keys.Delete) ' Gravel is selected
