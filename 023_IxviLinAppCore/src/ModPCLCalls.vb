@@ -233,13 +233,13 @@ Public Module ModPCLCalls
         Dim tables As DataTable = Known().Tables("TableOfTables")
         If tables Is Nothing Then Return Nothing
         Return tables.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r.RowState <> DataRowState.Deleted AndAlso
-                                                             String.Equals(CStr(r("ShortName")), tableName, StringComparison.OrdinalIgnoreCase))
+                                                             String.Equals(Project.TableNameOf(r), tableName, StringComparison.OrdinalIgnoreCase))
     End Function
 
-    ''' <summary>TableOfTables.Toggle holds a toggable table's toggle type (PCL ToggleTypes), else Null.</summary>
+    ''' <summary>TableOfTables.Toggle holds a toggable table's toggle type (PCL ToggleTypes), else Null or 0 (the soil model's NoToggle).</summary>
     Public Function PCL_IsTableToggable(tableName As String) As Boolean
         Dim info As DataRow = TableInfo(tableName)
-        Return info IsNot Nothing AndAlso Not IsDBNull(info("Toggle"))
+        Return info IsNot Nothing AndAlso Not IsDBNull(info("Toggle")) AndAlso CInt(info("Toggle")) <> 0
     End Function
 
     Public Function PCL_GetToggleStatus(tableName As String) As Boolean

@@ -38,6 +38,11 @@ Public Module ModPrintSelection
         Return tables
     End Function
 
+    ''' <summary>The project's table that the wizard's table (a TableOfTables short name) stands for.</summary>
+    Private Function ProjectTable(tables As DataSet, info As TablePrintInfo) As DataTable
+        Return tables.Tables(Project.TableNameOf(tables.Tables("TableOfTables").Rows.Find(info.TableName)))
+    End Function
+
     ''' <summary>The sheet names of the workbook, which name the tables it holds.</summary>
     Public Function SheetNames(fileName As String) As List(Of String)
         Using package As New OfficeOpenXml.ExcelPackage(New IO.FileInfo(fileName))
@@ -52,9 +57,9 @@ Public Module ModPrintSelection
     Public Sub ExportTables(project As DataSet, tables As TablePrintInfo(), fileName As String, columnsOnly As Boolean)
         PCL_OpenExcel(Nothing)
         For Each info As TablePrintInfo In tables
-            Dim sheet As DataTable = project.Tables(info.TableName).Clone()
+            Dim sheet As DataTable = ProjectTable(project, info).Clone()
             If Not columnsOnly Then
-                For Each row As DataRow In SelectRows(project.Tables(info.TableName), info.RowSelection)
+                For Each row As DataRow In SelectRows(ProjectTable(project, info), info.RowSelection)
                     sheet.ImportRow(row)
                 Next
             End If
@@ -71,7 +76,7 @@ Public Module ModPrintSelection
         PCL_OpenExcel(fileName)
         Try
             For Each info As TablePrintInfo In tables
-                Dim table As DataTable = project.Tables(info.TableName)
+                Dim table As DataTable = ProjectTable(project, info)
                 Dim columns As New List(Of String)
                 Dim value As Object = Nothing
                 Do
@@ -125,7 +130,7 @@ Public Module ModPrintSelection
         Dim lines As New List(Of String)
         For Each info As TablePrintInfo In tables
             If info.StartOnNewPage AndAlso lines.Count > 0 Then lines.Add(Nothing)
-            Dim table As DataTable = project.Tables(info.TableName)
+            Dim table As DataTable = ProjectTable(project, info)
             lines.Add(info.TableName & If(info.RowSelection = RowSelection.All, "", " (" & info.RowSelection.ToString() & ")"))
             lines.Add(String.Join(vbTab, From c As DataColumn In table.Columns Select c.ColumnName))
             For Each row As DataRow In SelectRows(table, info.RowSelection)

@@ -1,12 +1,14 @@
 -- A project's tables (*.plex, one SQLite file), created by running this script on a new file.
 -- Project metadata the wizards read from the host; later parts add their tables with a row each
--- in TableOfTables.
+-- in TableOfTables, under its short name: the project's table is di_ (IoType I) or do_ (O) and that name.
 
 CREATE TABLE [TableOfTables] ([ShortName] TEXT, [LongName] TEXT, [Status] TEXT, [RcoType] TEXT, [IoType] TEXT, [RcoActual] TEXT, [ModuleID] TEXT, [PartOf] TEXT, [Rank] TEXT, [Toggle] INT, [Occurence] INT, [LastChange] DATETIME, PRIMARY KEY ([ShortName]));
 CREATE TABLE [Info] ([ID] INT, [Norm] INT, [Material] INT, [L_UNIT] TEXT, [F_UNIT] TEXT, PRIMARY KEY ([ID]));
 CREATE TABLE [Functions] ([Code] INT, [ShortName] TEXT, [LongName] TEXT, [Status] INT, PRIMARY KEY ([Code]));
 
 INSERT INTO [Info] ([ID], [Norm], [Material], [L_UNIT], [F_UNIT]) VALUES (1, 0, 0, 'mm', 'N');
+-- The design functions (W_FunctIDs, 026); a table's PartOf names the function it is shown under.
+INSERT INTO [Functions] ([Code], [ShortName], [LongName], [Status]) VALUES (10, 'Identify', 'Identify', 0), (20, 'DefineInput', 'DefineInput', 0), (30, 'LoadFiles', 'LoadFiles', 0), (40, 'MergeTables', 'MergeTables', 0), (50, 'ViewOutput', 'ViewOutput', 0), (60, 'BuildCheckScreen', 'BuildCheckScreen', 0), (70, 'Normalization', 'Normalization', 0), (80, 'DefineLookUp', 'DefineLookUp', 0), (90, 'DefineRelations', 'DefineRelations', 0), (100, 'DefineFiles', 'DefineFiles', 0), (110, 'Denorm_Mat_Text', 'Denorm_Mat_Text', 0), (120, 'Denorm_Eng_Text', 'Denorm_Eng_Text', 0), (130, 'NormInput', 'NormInput', 0), (140, 'NormLookUp', 'NormLookUp', 0), (150, 'NormFiles', 'NormFiles', 0), (160, 'NormRelations', 'NormRelations', 0);
 
 -- The print selection wizard's named definitions and the tables each selects (026).
 CREATE TABLE [t0_PRNSELDefinition] ([PRNSEL_id] INTEGER PRIMARY KEY AUTOINCREMENT, [PRNSEL_name] TEXT, [has_layout] BIT, [has_options] BIT, [selection_sorting] INT, [selection_showEmpty] BIT, [layout_sequence] INT);
@@ -17,10 +19,10 @@ CREATE TABLE [di_ORIGIN] ([IDENT] TEXT, [X-S] DOUBLE, [Y-S] DOUBLE, [Z-S] DOUBLE
 CREATE TABLE [di_POLYDIF] ([IDENT] TEXT, [DX-N] DOUBLE, [DY-N] DOUBLE, [Z-N] DOUBLE, [BENDRAD] DOUBLE, [ETYPE] TEXT, [BEND_EL] DOUBLE, [PIPE_EL] DOUBLE, [EXT] INT, [N-KINK] INT, [L-SEGM] DOUBLE, PRIMARY KEY ([IDENT]));
 CREATE TABLE [di_DIAM] ([IDENT] TEXT, [DOUT] DOUBLE, PRIMARY KEY ([IDENT]));
 CREATE TABLE [do_SHAPEB] ([IDENT] TEXT, [M-X] DOUBLE, [M-Y] DOUBLE, [M-Z] DOUBLE, [T1-X] DOUBLE, [T1-Y] DOUBLE, [T1-Z] DOUBLE, [T2-X] DOUBLE, [T2-Y] DOUBLE, [T2-Z] DOUBLE, PRIMARY KEY ([IDENT]));
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('ORIGIN', 'Origin', 'E', '', 'I', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('POLYDIF', 'Polygon', 'E', '', 'I', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('DIAM', 'Diameters', 'E', '', 'I', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SHAPEB', 'Bend shapes', 'E', '', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('ORIGIN', 'Origin', 'E', '', 'I', '20', '1');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('POLYDIF', 'Polygon', 'E', '', 'I', '20', '2');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('DIAM', 'Diameters', 'E', '', 'I', '20', '3');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SHAPEB', 'Bend shapes', 'E', '', 'O', '50', '1');
 
 -- The pipeline model (nodes, elements and their data), which the 3-D view and the graphs draw.
 CREATE TABLE [do_ORIGIN] ([IDENT] TEXT, [X-S] DOUBLE, [Y-S] DOUBLE, [Z-S] DOUBLE, [SNODE] INT);
@@ -34,16 +36,16 @@ CREATE TABLE [do_CONDATA] ([NODE1] INT, [NODE2] INT, [CONTYPE] TEXT);
 CREATE TABLE [do_DISPLAC] ([NODE] INT, [U-X] DOUBLE, [U-Y] DOUBLE, [U-Z] DOUBLE, [PHI-X] DOUBLE, [PHI-Y] DOUBLE, [PHI-Z] DOUBLE);
 CREATE TABLE [do_SHAPEP] ([IDENT] TEXT, [X] DOUBLE, [Y] DOUBLE, [Z] DOUBLE, [BEND] DOUBLE, [H_BEND] DOUBLE, [V_BEND] DOUBLE, [RADIUS] DOUBLE);
 CREATE TABLE [do_SETTLEMENTS] ([SETLX*F] DOUBLE, [SETLY*F] DOUBLE, [SETLZ*F] DOUBLE);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('NODES', 'Nodes', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('ELEMNTS', 'Elements', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('PIPEDIM', 'Pipe dimensions', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('PIPEMAT', 'Pipe materials', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('IDENTS', 'Idents', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('CONDI', 'Conditions', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('CONDATA', 'Connections', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('DISPLAC', 'Displacements', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SHAPEP', 'Shape points', 'E', '', 'O', '', '');
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SETTLEMENTS', 'Settlements', 'E', '', 'O', '', '');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('NODES', 'Nodes', 'E', '', 'O', '50', '2');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('ELEMNTS', 'Elements', 'E', '', 'O', '50', '3');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('PIPEDIM', 'Pipe dimensions', 'E', '', 'O', '50', '4');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('PIPEMAT', 'Pipe materials', 'E', '', 'O', '50', '5');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('IDENTS', 'Idents', 'E', '', 'O', '50', '6');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('CONDI', 'Conditions', 'E', '', 'O', '50', '7');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('CONDATA', 'Connections', 'E', '', 'O', '50', '8');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('DISPLAC', 'Displacements', 'E', '', 'O', '50', '9');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SHAPEP', 'Shape points', 'E', '', 'O', '50', '10');
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank]) VALUES ('SETTLEMENTS', 'Settlements', 'E', '', 'O', '50', '11');
 
 -- The soil model's tables (004, 020-022): its own x0_ tables with the questions, answers and
 -- soil type folders it offers, the result tables (di_) and wizard tables (do_) it writes.
@@ -94,17 +96,18 @@ INSERT INTO [x0_Question] VALUES (1, 'Volume weight of water', 'The volume weigh
 INSERT INTO [x0_Answer] VALUES (1, '0.00000981', NULL), (2, '5', NULL), (3, 'Yes', NULL), (4, 'No', NULL), (5, 'Yes', NULL), (6, 'No', NULL), (7, 'Yes', NULL), (8, 'No', NULL), (9, 'Original', NULL), (10, '2017', NULL), (11, '2020', NULL);
 INSERT INTO [x0_QuestionAnswers] VALUES (1, 1), (2, 2), (3, 3), (3, 4), (4, 5), (4, 6), (5, 7), (5, 8), (6, 9), (6, 10), (6, 11);
 INSERT INTO [x0_QuestionResults] VALUES (1, 1, NULL), (2, 2, NULL), (3, 4, NULL), (4, 6, NULL), (6, 11, NULL);
+-- Toggle on the result tables: the toggle the soil model gives them once it fills them (DefDefin.UpdateTableOfTables).
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('PROFILE', 'Ground and water levels', 'E', '', 'O', '', '', 0);
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('GRELEM', 'Element groups', 'E', '', 'O', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('KLH', 'Soil stiffness horizontal', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('KLS', 'Soil stiffness vertical upward', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('KLT', 'Soil stiffness vertical downward', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('F', 'Soil friction', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('UF', 'Soil friction displacement', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('RVS', 'Soil load vertical upward', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('RVT', 'Soil load vertical downward', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('RH', 'Soil load horizontal', 'E', '', 'I', '', '', 0);
-INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('SOILNB', 'Neutral soil loads', 'E', '', 'I', '', '', 0);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('KLH', 'Soil stiffness horizontal', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('KLS', 'Soil stiffness vertical upward', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('KLT', 'Soil stiffness vertical downward', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('F', 'Soil friction', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('UF', 'Soil friction displacement', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('RVS', 'Soil load vertical upward', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('RVT', 'Soil load vertical downward', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('RH', 'Soil load horizontal', 'E', '', 'I', '', '', 0, 36);
+INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence], [Toggle]) VALUES ('SOILNB', 'Neutral soil loads', 'E', '', 'I', '', '', 0, 36);
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('UNCER', 'Soil uncertainties', 'E', '', 'I', '', '', 0);
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('SLAYER', 'Soil types', 'E', '', 'O', '', '', 0);
 INSERT INTO [TableOfTables] ([ShortName], [LongName], [Status], [RcoType], [IoType], [PartOf], [Rank], [Occurence]) VALUES ('SPROF', 'Soil profiles', 'E', '', 'O', '', '', 0);

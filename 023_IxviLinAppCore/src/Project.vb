@@ -5,6 +5,7 @@ Imports System.IO
 Imports IxviLin.Common.Core
 Imports IxviLin.Common.DAL
 Imports IxviLin.Common.DAL.Enums
+Imports IxviLin.Common.DAL.Extensions
 Imports Enums = IxviLin.Common.DAL.Enums
 
 ''' <summary>
@@ -148,6 +149,12 @@ Public Class Project
         End Using
         _tables.AcceptChanges()
     End Sub
+
+    ''' <summary>The project's table that a TableOfTables row names: its short name after di_ for an input table (IoType I), else do_.</summary>
+    Public Shared Function TableNameOf(ByVal tableOfTablesRow As DataRow) As String
+        Dim shortName As String = CStr(tableOfTablesRow("ShortName"))
+        Return If(CStr(tableOfTablesRow("IoType")) = "I", shortName.ToInputTableName(), shortName.ToOutputTableName())
+    End Function
 
     ''' <summary>The project's length unit (Info.L_UNIT).</summary>
     Public ReadOnly Property LengthUnit As String

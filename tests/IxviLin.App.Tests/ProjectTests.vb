@@ -15,7 +15,7 @@ Public Class ProjectTests
             main.NewProject(file)
             Assert.Equal("IxviLin - " & Path.GetFileNameWithoutExtension(file), main.Text)
             Assert.Equal("mm", main.Project.Info().LengthUnits)
-            main.Project.Tables.Tables("Functions").Rows.Add(10, "ID", "Identify", 0)
+            main.Project.Tables.Tables("di_DIAM").Rows.Add("P1", 323.9)
             main.Project.Tables.Tables("Info").Rows(0)("Norm") = 2
             main.SaveProject()
             Assert.True(main.CloseProject())
@@ -23,16 +23,16 @@ Public Class ProjectTests
 
             main.HandleCommandLine({file})
             Assert.Equal(2, main.Project.Tables.Tables("Info").Rows(0)("Norm"))
-            Assert.Equal("Identify", main.Project.Tables.Tables("Functions").Rows.Find(10)("LongName"))
+            Assert.Equal(323.9, main.Project.Tables.Tables("di_DIAM").Rows.Find("P1")("DOUT"))
 
-            main.Project.Tables.Tables("Functions").Rows.Find(10).Delete()
+            main.Project.Tables.Tables("di_DIAM").Rows.Find("P1").Delete()
             Assert.True(main.CloseProject(False))
             main.OpenProject(file)
-            Assert.Equal(1, main.Project.Tables.Tables("Functions").Rows.Count)
-            main.Project.Tables.Tables("Functions").Rows.Find(10).Delete()
+            Assert.Equal(1, main.Project.Tables.Tables("di_DIAM").Rows.Count)
+            main.Project.Tables.Tables("di_DIAM").Rows.Find("P1").Delete()
             Assert.True(main.CloseProject(True))
             main.OpenProject(file)
-            Assert.Equal(0, main.Project.Tables.Tables("Functions").Rows.Count)
+            Assert.Equal(0, main.Project.Tables.Tables("di_DIAM").Rows.Count)
         End Using
         IO.File.Delete(file)
     End Sub

@@ -48,8 +48,22 @@ Public Class PclTests
         Assert.Equal({"total 20", "4", "code 21"}, File.ReadAllLines(pcl & ".log"))
         Assert.Contains("ran 4", _messages)
         Assert.Null(_main.Project)
-        Dim row As DataRow = Project.Open(_project).Tables.Tables("Functions").Rows.Cast(Of DataRow).Single()
-        Assert.Equal({7, "seven"}, {row("Code"), row("LongName")})
+        Assert.Equal("seven", Project.Open(_project).Tables.Tables("Functions").Rows.Find(7)("LongName"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyInputSecondary_CopiesTheSecondarysInputTables_AndXLImportTablesCompilesForOne()
+        Dim secondary As Project = Project.Create(Path.Combine(_dir, "secondary.plex"))
+        secondary.Tables.Tables("di_DIAM").Rows.Add("P1", 323.9)
+        secondary.Tables.Tables("do_NODES").Rows.Add(1, 0, 0, 0, 0, 0)
+        secondary.Save()
+
+        Dim pcl As String = Run("opensecondary '" & secondary.FullPath & "'", "copyinputsecondary", "xlimporttables [di_ORIGIN]", "save", "close")
+
+        Assert.False(File.Exists(pcl & ".err"))
+        Dim copy As DataSet = Project.Open(_project).Tables
+        Assert.Equal(323.9, copy.Tables("di_DIAM").Rows.Find("P1")("DOUT"))
+        Assert.Equal(0, copy.Tables("do_NODES").Rows.Count)
     End Sub
 
     <Fact>
@@ -79,7 +93,7 @@ Public Class PclTests
         _main.BatchProcess()
 
         Assert.Equal({"ExtendCDM True", "SetBack 1", "Process 6"}, PleEngine.Engine.Calls)
-        Assert.Equal("three", Project.Open(_project).Tables.Tables("Functions").Rows(0)("LongName"))
+        Assert.Equal("three", Project.Open(_project).Tables.Tables("Functions").Rows.Find(3)("LongName"))
         Application.DoEvents()
         Assert.False(_main.Visible)
     End Sub

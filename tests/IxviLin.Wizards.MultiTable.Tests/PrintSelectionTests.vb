@@ -4,15 +4,11 @@ Imports Infragistics.Win.UltraWinTree
 ''' dialogs are worked by a timer, each step once its condition holds for the form on top.</summary>
 Public Class PrintSelectionTests
 
-    ''' <summary>A new project with its functions and two input tables (POINTS, PIPES) in its TableOfTables.</summary>
+    ''' <summary>A new project (File > New) with rows in its input tables di_DIAM and di_ORIGIN.</summary>
     Private Shared Function NewProject(main As FormMain) As String
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "prnsel-" & Guid.NewGuid().ToString("N") & ".plex")
         main.NewProject(file)
-        Execute(main, "CREATE TABLE POINTS (ID INT PRIMARY KEY, X DOUBLE); INSERT INTO POINTS VALUES (1, 5), (2, -3), (3, 8);" &
-                "CREATE TABLE PIPES (ID INT PRIMARY KEY, D DOUBLE); INSERT INTO PIPES VALUES (1, 100), (2, 50);" &
-                String.Concat(From code In [Enum].GetValues(GetType(IxviLin.Wizards.MultiTable.DataLayer.W_FunctIDs)).Cast(Of Integer)().Skip(1)
-                              Select "INSERT INTO Functions VALUES (" & code & ", 'F" & code & "', 'Function " & code & "', 0);") &
-                "INSERT INTO TableOfTables (ShortName, LongName, Status, RcoType, IoType, RcoActual, PartOf, Rank) VALUES ('POINTS', 'Points', 'D', '', 'I', '', '11', '1'), ('PIPES', 'Pipes', 'D', '', 'I', '', '11', '2');")
+        Execute(main, "INSERT INTO di_DIAM VALUES ('A', 100), ('B', 50); INSERT INTO di_ORIGIN VALUES ('A', 5, -3, 8, 1, 0, 0);")
         main.OpenProject(file)
         Return file
     End Function
@@ -45,21 +41,21 @@ Public Class PrintSelectionTests
             Dim file = NewProject(main)
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
                          Sub(f)
-                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("POINTS").CheckedState = CheckState.Checked
-                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("PIPES").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("ORIGIN").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("DIAM").CheckedState = CheckState.Checked
                              Click(f, "btnNext")
-                             Tree(f, "PRNSELOptionsPage").GetNodeByKey("PIPES").Selected = True
+                             Tree(f, "PRNSELOptionsPage").GetNodeByKey("DIAM").Selected = True
                              Find(Of Infragistics.Win.UltraWinEditors.UltraOptionSet)(Find(Of Control)(f, "PRNSELOptionsPage"), "UltraOptionSet1").CheckedIndex = RowSelection.MinimaOnly
                              Click(f, "btnNext")
                              Tree(f, "PRNSELLayoutPage").SelectedNodes.Clear()
-                             Tree(f, "PRNSELLayoutPage").GetNodeByKey("PIPES").Selected = True
+                             Tree(f, "PRNSELLayoutPage").GetNodeByKey("DIAM").Selected = True
                              Click(Find(Of Control)(f, "PRNSELLayoutPage"), "btnUp")
                              Click(f, "btnFinish")
                          End Sub),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
             Dim tables = main.RunPrintSelection(PRNSELMode.Print, preview:=False)
-            Assert.Equal({"PIPES MinimaOnly", "POINTS All"}, tables.Select(Function(t) t.TableName & " " & t.RowSelection.ToString()))
-            Assert.Equal({"PIPES (MinimaOnly)", "ID" & vbTab & "D", "2" & vbTab & "50", "", "POINTS"}, ModPrintSelection.PrintLines(main.Project.Tables, tables).Take(5))
+            Assert.Equal({"DIAM MinimaOnly", "ORIGIN All"}, tables.Select(Function(t) t.TableName & " " & t.RowSelection.ToString()))
+            Assert.Equal({"DIAM (MinimaOnly)", "IDENT" & vbTab & "DOUT", "B" & vbTab & "50", "", "ORIGIN"}, ModPrintSelection.PrintLines(main.Project.Tables, tables).Take(5))
             main.CloseProject(False)
             IO.File.Delete(file)
         End Using
@@ -90,7 +86,8 @@ Public Class PrintSelectionTests
             Dim workbook As String = IO.Path.ChangeExtension(file, ".xlsx")
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm,
                          Sub(f)
-                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("POINTS").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("DIAM").CheckedState = CheckState.Checked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("ORIGIN").CheckedState = CheckState.Checked
                              Click(f, "btnFinish")
                          End Sub),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.Yes),
@@ -99,14 +96,15 @@ Public Class PrintSelectionTests
                              Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
                              Click(f, "btnOK")
                          End Sub))
-            Assert.Equal({"POINTS"}, main.RunPrintSelection(PRNSELMode.Export, workbook).Select(Function(t) t.TableName))
-            Assert.Equal({"POINTS"}, ModPrintSelection.SheetNames(workbook))
+            Assert.Equal({"ORIGIN", "DIAM"}, main.RunPrintSelection(PRNSELMode.Export, workbook).Select(Function(t) t.TableName))
+            Assert.Equal({"ORIGIN", "DIAM"}, ModPrintSelection.SheetNames(workbook))
 
-            main.Project.Tables.Tables("POINTS").Rows(0).Delete()
+            main.Project.Tables.Tables("di_DIAM").Rows(0).Delete()
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
             main.RunPrintSelection(PRNSELMode.Import, workbook)
-            Assert.Equal({5.0, -3.0, 8.0}, main.Project.Tables.Tables("POINTS").Select().Select(Function(r) CDbl(r("X"))))
+            Assert.Equal({100.0, 50.0}, main.Project.Tables.Tables("di_DIAM").Select().Select(Function(r) CDbl(r("DOUT"))))
+            Assert.Equal({"A", "5", "-3", "8", "1", "0", "0"}, main.Project.Tables.Tables("di_ORIGIN").Select().Single().ItemArray.Select(Function(v) v.ToString()))
 
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(Find(Of Control)(f, "PRNSELSelectionsPage"), "btnLoadDefinition")),
                   [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
@@ -116,7 +114,7 @@ Public Class PrintSelectionTests
                          End Sub),
                   [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
-            Assert.Equal({"POINTS"}, main.RunPrintSelection(PRNSELMode.Print, preview:=False).Select(Function(t) t.TableName))
+            Assert.Equal({"ORIGIN", "DIAM"}, main.RunPrintSelection(PRNSELMode.Print, preview:=False).Select(Function(t) t.TableName))
             main.CloseProject(False)
             IO.File.Delete(file)
             IO.File.Delete(workbook)
