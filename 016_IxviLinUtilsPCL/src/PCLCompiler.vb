@@ -2749,7 +2749,7 @@ Public Class PCLCompiler
         Dim blnValid As Boolean = True
         typeDataItem = 3
         nkar = FindEndDataItem(pclLine.Substring(1))
-        pleVariable = pclLine.Substring(1, nkar - 1).ToUpperInvariant.Trim()
+        pleVariable = pclLine.Substring(1, nkar).ToUpperInvariant.Trim()
         nkar += 1 ' increment index, so it indicates the start of the next token
         If (pclLine.Substring(0, 1) = "@") Then
             If Not IsPLEVariable(pleVariable.ToString()) Then Return False

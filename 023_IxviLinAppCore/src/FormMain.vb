@@ -149,9 +149,9 @@ Public Class FormMain
         RunPrintSelection(mode, fileName)
     End Sub
 
-    ''' <summary>Runs the PCL script on the open project (its path, or "" when none is open).</summary>
-    Public Sub RunPclFile(ByVal pclFile As String)
-        RaiseEvent RunPCL(pclFile, If(_project Is Nothing, "", _project.FullPath), "", "")
+    ''' <summary>Opens the PCL panel, to select and process scripts, on the open project (its path, or "" when none is open).</summary>
+    Public Sub RunPclFile()
+        RaiseEvent RunPCL("", If(_project Is Nothing, "", _project.FullPath), "", "")
     End Sub
 
     ''' <summary>Batch-processes the open project.</summary>
@@ -160,9 +160,7 @@ Public Class FormMain
     End Sub
 
     Private Sub MenuToolsRunPcl_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuToolsRunPcl.Click
-        Using dialog As New OpenFileDialog With {.Filter = "PCL files (*.pcl)|*.pcl|All files (*.*)|*.*"}
-            If dialog.ShowDialog(Me) = DialogResult.OK Then RunPclFile(dialog.FileName)
-        End Using
+        RunPclFile()
     End Sub
 
     Private Sub MenuToolsBatch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuToolsBatch.Click

@@ -290,8 +290,8 @@ Public Module ModPCLCalls
                 text = Date.Now.ToString("HH:mm:ss", CultureInfo.InvariantCulture)
             Case Else
                 Dim info As DataTable = Known().Tables("Info")
-                If info Is Nothing OrElse info.Rows.Count = 0 OrElse Not info.Columns.Contains(name) Then Return -1
-                Dim found As Object = info.Rows(0)(name)
+                If info Is Nothing OrElse info.Select().Length = 0 OrElse Not info.Columns.Contains(name) Then Return -1
+                Dim found As Object = info.Select()(0)(name)
                 If IsDBNull(found) Then Return -1
                 If TypeOf found Is String Then text = CStr(found) Else value = CDbl(found)
         End Select

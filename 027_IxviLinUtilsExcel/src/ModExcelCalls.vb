@@ -34,10 +34,11 @@ Public Module ModExcelCalls
         Dim sheet As ExcelWorksheet = GetSheet(sheetName)
         If column <= 0 Then column = 1
         sheet.Cells(1, column).Value = columnTitle
+        Dim rows As DataRow() = table.Rows.Cast(Of DataRow).Where(Function(r) r.RowState <> DataRowState.Deleted).ToArray()
         Dim first As Integer = Math.Max(rowFirst, 1)
-        Dim last As Integer = If(rowLast <= 0, table.Rows.Count, Math.Min(rowLast, table.Rows.Count))
+        Dim last As Integer = If(rowLast <= 0, rows.Length, Math.Min(rowLast, rows.Length))
         For i As Integer = first To last
-            sheet.Cells(i - first + 2, column).Value = CellValue(table.Rows(i - 1)(columnName))
+            sheet.Cells(i - first + 2, column).Value = CellValue(rows(i - 1)(columnName))
         Next
     End Sub
 
@@ -47,12 +48,13 @@ Public Module ModExcelCalls
     ''' </summary>
     Public Sub PCL_ExportRow(table As DataTable, sheetName As String, rowFirst As Integer, rowLast As Integer)
         Dim sheet As ExcelWorksheet = GetSheet(sheetName)
+        Dim rows As DataRow() = table.Rows.Cast(Of DataRow).Where(Function(r) r.RowState <> DataRowState.Deleted).ToArray()
         Dim first As Integer = Math.Max(rowFirst, 1)
-        Dim last As Integer = If(rowLast <= 0, table.Rows.Count, Math.Min(rowLast, table.Rows.Count))
+        Dim last As Integer = If(rowLast <= 0, rows.Length, Math.Min(rowLast, rows.Length))
         For c As Integer = 0 To table.Columns.Count - 1
             sheet.Cells(1, c + 1).Value = table.Columns(c).ColumnName
             For i As Integer = first To last
-                sheet.Cells(i - first + 2, c + 1).Value = CellValue(table.Rows(i - 1)(c))
+                sheet.Cells(i - first + 2, c + 1).Value = CellValue(rows(i - 1)(c))
             Next
         Next
     End Sub

@@ -3,7 +3,7 @@ Imports IxviLin.Common.UI
 
 ''' <summary>
 ''' PCL scripts run as the command line's batch form runs them (PclControlForm with a script and a
-''' project), on a project open in the main window, behind the licence.
+''' project) or from the main window's menu, on a project open in the main window, behind the licence.
 ''' </summary>
 Public Class PclTests
     Implements IDisposable
@@ -26,10 +26,15 @@ Public Class PclTests
         Directory.Delete(_dir, True)
     End Sub
 
+    Private Function Script(name As String, ParamArray lines As String()) As String
+        Dim pcl As String = Path.Combine(_dir, name)
+        File.WriteAllLines(pcl, lines)
+        Return pcl
+    End Function
+
     ''' <summary>Writes the script and runs it in batch mode with the project; returns its path.</summary>
     Private Function Run(ParamArray lines As String()) As String
-        Dim pcl As String = Path.Combine(_dir, "script.pcl")
-        File.WriteAllLines(pcl, lines)
+        Dim pcl As String = Script("script.pcl", lines)
         Using form As New PclControlForm With {.PCLFile = pcl, .PleDbs = _project}
             form.Show()
             _messages = form.Controls.Find("textPclMessage", True).Single().Text
@@ -61,6 +66,31 @@ Public Class PclTests
     End Sub
 
     <Fact>
+    Public Sub PleVariable_WithAt_ReadsTheProjectsUnit()
+        Assert.Equal({"mm"}, File.ReadAllLines(Run("print @L_UNIT") & ".log"))
+    End Sub
+
+    <Fact>
+    Public Sub Script_DeletingASavedRow_ThenExportingTheTableAndReadingAPleVariable_RunsToItsEnd()
+        _main.Project.Tables.Tables("Functions").Rows.Add(3, "F3", "three", 0)
+        _main.Project.Tables.Tables("Functions").Rows.Add(4, "F4", "four", 0)
+        _main.SaveProject()
+        Dim book As String = Path.Combine(_dir, "book.xlsx")
+        Dim pcl As String = Run("deltablerow [Functions] 1", "xlopenworkbook '" & book.Replace("/", "\") & "'", "xlexportrow [Functions] 'rows'",
+                                "xlexportcolumn [Functions(LongName)] 'names' 1", "xlcloseworkbook",
+                                "opensecondary '" & _project.Replace("/", "\") & "'", "copyallsecondary", "getplevar unit length", "print unit")
+
+        Assert.False(File.Exists(pcl & ".EXCEPTION"))
+        Assert.Equal({"mm"}, File.ReadAllLines(pcl & ".log"))
+        Dim names As Object = Nothing, rows As Object = Nothing
+        IxviLin.Utils.Excel.PCL_OpenExcel(book)
+        IxviLin.Utils.Excel.PCL_ImportValue(names, "names", 1, 2)
+        IxviLin.Utils.Excel.PCL_ImportValue(rows, "rows", 3, 3)
+        IxviLin.Utils.Excel.PCL_CloseExcel(Nothing)
+        Assert.Equal({"four", Nothing}, {names, rows})
+    End Sub
+
+    <Fact>
     Public Sub WaitOnNothing_MakesMessagesSilent()
         Run("waiton errors")
         Assert.False(Messages.IsSilentMode)
@@ -68,12 +98,97 @@ Public Class PclTests
         Assert.True(Messages.IsSilentMode)
     End Sub
 
+    ''' <summary>My.MyApplication, which handles the main window's RunPCL (PclControlForm) and RunBatch (FormBusy running BatchProcess).</summary>
+    Private Function App() As Object
+        Dim handler As Object = Activator.CreateInstance(Reflection.Assembly.Load("IxviLin.App.Portal").GetType("IxviLin.App.Portal.My.MyApplication"), True)
+        handler.GetType().GetProperty("_frmMain", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(handler, _main)
+        Return handler
+    End Function
+
+    ''' <summary>Works the dialogs a timer sees on top, each step once the top form has the step's title.</summary>
+    Private Shared Sub Drive(ParamArray steps As Tuple(Of String, Action(Of Form))())
+        Dim i As Integer = 0
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                Dim top As Form = Application.OpenForms.Cast(Of Form)().Last()
+                If i >= steps.Length Then timer.Stop() : Return
+                If top.Text <> steps(i).Item1 Then Return
+                i += 1
+                top.BeginInvoke(steps(i - 1).Item2, top) ' after this tick, so that a dialog it opens still sees ticks
+            End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function Panel(action As Action(Of Form)) As Tuple(Of String, Action(Of Form))
+        Return Tuple.Create("PCL control panel", action)
+    End Function
+
+    ''' <summary>The file dialog's step: the user types the file's folder and presses Open, then its name and Open.</summary>
+    Private Shared Function Choose(file As String) As Tuple(Of String, Action(Of Form))
+        Return Tuple.Create(Of String, Action(Of Form))("Open",
+            Sub(f)
+                For Each typed As String In {Path.GetDirectoryName(file), file}
+                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = typed
+                    f.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Open").PerformClick()
+                Next
+            End Sub)
+    End Function
+
+    Private Shared Sub Click(form As Form, name As String)
+        CType(form.Controls.Find(name, True).Single(), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub RunPclFile_FromTheMenu_AScriptWithAnErrorLeavesTheProjectOpen_AndAGoodOneRunsOnIt()
+        App()
+        Dim errors As String = Nothing
+        Drive(Panel(Sub(f) Click(f, "SelectPCL")), Choose(Script("bad.pcl", "x 2")),
+              Panel(Sub(f)
+                        errors = f.Controls.Find("textPclMessage", True).Single().Text
+                        Click(f, "SelectPCL")
+                    End Sub),
+              Choose(Script("good.pcl", "addtablerow [Functions] row", "[Functions(Code,row)] = 5")),
+              Panel(Sub(f) Click(f, "ProcessPCL")), Panel(Sub(f) f.Close()))
+
+        CType(_main.MainMenuStrip.Items("MenuTools"), ToolStripMenuItem).DropDownItems("MenuToolsRunPcl").PerformClick()
+
+        Assert.Contains("Missing = sign", errors)
+        Application.DoEvents()
+        Assert.True(_main.Visible)
+        Assert.Equal(_project, _main.Project.FullPath)
+        Assert.Equal(5, _main.Project.Tables.Tables("Functions").Rows(0)("Code"))
+    End Sub
+
+    <Fact>
+    Public Sub BatchProcess_CancelPressedWhileItWorks_RaisesTheCancel()
+        Dim app As Object = Me.App()
+        Dim batch As Reflection.MethodInfo = app.GetType().GetMethod("BatchProcess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim painted, paintedFirst, cancelled, cancelledInRun As Boolean
+        Dim busy As CommonUC.FormBusy = Nothing
+        busy = New CommonUC.FormBusy("Batch processing", True,
+            Function(pleDbs)
+                paintedFirst = painted
+                busy.BeginInvoke(New MethodInvoker(AddressOf busy.Controls.OfType(Of Button)().Single().PerformClick)) ' the user presses Cancel
+                Threading.Thread.Sleep(300) ' while something slow of the test's own works, then the batch
+                Dim result As Boolean = CBool(batch.Invoke(app, {pleDbs}))
+                cancelledInRun = cancelled
+                Return result
+            End Function, _project)
+        AddHandler busy.Controls.OfType(Of Button)().Single().Paint, Sub() painted = True
+        AddHandler busy.CancelOperation, Sub() cancelled = True
+        Using busy
+            busy.ShowDialog()
+        End Using
+
+        Assert.True(paintedFirst, "Cancel drawn before the work")
+        Assert.True(cancelledInRun, "Cancel handled during the work")
+    End Sub
+
     <Fact>
     Public Sub BatchProcess_FromTheMainWindow_ProcessesThroughTheEngineAndSaves()
         _main.Project.Tables.Tables("Functions").Rows.Add(3, "F3", "three", 0)
-        ' My.MyApplication handles the main window's RunBatch (FormBusy running BatchProcess).
-        Dim app As Object = Activator.CreateInstance(Reflection.Assembly.Load("IxviLin.App.Portal").GetType("IxviLin.App.Portal.My.MyApplication"), True)
-        app.GetType().GetProperty("_frmMain", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, _main)
+        App()
         PleEngine.Engine.Calls.Clear()
 
         _main.BatchProcess()

@@ -293,6 +293,7 @@ Partial Friend Class MyApplication
             ModPCLCalls.PCL_SetBack(1)
             ModPCLCalls.PCL_Process(6)
             ModPCLCalls.PCL_SaveProject()
+            ModPCLCalls.PCL_DoEvents() ' a Cancel pressed (FormBusy) during the run is handled here
             Return True
         Catch
             ' Any failure in the sequence is reported only as False.

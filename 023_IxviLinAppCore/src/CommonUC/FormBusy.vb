@@ -2,8 +2,9 @@ Namespace CommonUC
 
     ''' <summary>
     ''' A busy dialog: shows the caption, runs the given function with its argument once shown and
-    ''' closes when it returns (OK on True, Abort on False). Cancel raises CancelOperation for the
-    ''' caller to stop the work.
+    ''' drawn, and closes when it returns (OK on True, Abort on False). Cancel raises CancelOperation
+    ''' for the caller to stop the work; the work runs on this thread, so a Cancel pressed while it
+    ''' runs is handled where it pumps events (PCL_DoEvents).
     ''' </summary>
     Public Class FormBusy
         Inherits Form
@@ -30,7 +31,7 @@ Namespace CommonUC
 
         Protected Overrides Sub OnShown(e As EventArgs)
             MyBase.OnShown(e)
-            Refresh()
+            Application.DoEvents()
             DialogResult = If(_work(_arg), DialogResult.OK, DialogResult.Abort)
         End Sub
     End Class
