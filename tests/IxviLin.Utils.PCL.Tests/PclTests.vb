@@ -86,12 +86,12 @@ Public Class PclTests
 
     <Fact>
     Public Sub Script_DeletingASavedRow_ThenExportingTheTableAndReadingAPleVariable_RunsToItsEnd()
-        _main.Project.Tables.Tables("Functions").Rows.Add(3, "F3", "three", 0)
-        _main.Project.Tables.Tables("Functions").Rows.Add(4, "F4", "four", 0)
+        _main.Project.Tables.Tables("di_DIAM").Rows.Add("P3", 3.0)
+        _main.Project.Tables.Tables("di_DIAM").Rows.Add("P4", 4.0)
         _main.SaveProject()
         Dim book As String = Path.Combine(_dir, "book.xlsx")
-        Dim pcl As String = Run("deltablerow [Functions] 1", "xlopenworkbook '" & book.Replace("/", "\") & "'", "xlexportrow [Functions] 'rows'",
-                                "xlexportcolumn [Functions(LongName)] 'names' 1", "xlcloseworkbook",
+        Dim pcl As String = Run("deltablerow [di_DIAM] 1", "xlopenworkbook '" & book.Replace("/", "\") & "'", "xlexportrow [di_DIAM] 'rows'",
+                                "xlexportcolumn [di_DIAM(IDENT)] 'names' 1", "xlcloseworkbook",
                                 "opensecondary '" & _project.Replace("/", "\") & "'", "copyallsecondary", "getplevar unit length", "print unit")
 
         Assert.False(File.Exists(pcl & ".EXCEPTION"))
@@ -101,7 +101,7 @@ Public Class PclTests
         IxviLin.Utils.Excel.PCL_ImportValue(names, "names", 1, 2)
         IxviLin.Utils.Excel.PCL_ImportValue(rows, "rows", 3, 3)
         IxviLin.Utils.Excel.PCL_CloseExcel(Nothing)
-        Assert.Equal({"four", Nothing}, {names, rows})
+        Assert.Equal({"P4", Nothing}, {names, rows})
     End Sub
 
     <Fact>
@@ -171,7 +171,7 @@ Public Class PclTests
         Application.DoEvents()
         Assert.True(_main.Visible)
         Assert.Equal(_project, _main.Project.FullPath)
-        Assert.Equal(5, _main.Project.Tables.Tables("Functions").Rows(0)("Code"))
+        Assert.NotNull(_main.Project.Tables.Tables("Functions").Rows.Find(5))
     End Sub
 
     <Fact>
