@@ -133,11 +133,14 @@ Public Class FormMain
         Return ModPrintSelection.Run(mode, _project, fileName, preview)
     End Function
 
+    ''' <summary>Whether a project is open; when none is, the user is told to open one first.</summary>
+    Private Function ProjectIsOpen() As Boolean
+        If _project Is Nothing Then Messages.InfoMsg("Please open a project first.")
+        Return _project IsNot Nothing
+    End Function
+
     Private Sub MenuPrintSelection_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuPrintSelectionPrint.Click, MenuPrintSelectionExport.Click, MenuPrintSelectionImport.Click, MenuPrintSelectionGenerate.Click
-        If _project Is Nothing Then
-            Messages.InfoMsg("Please open a project first.")
-            Return
-        End If
+        If Not ProjectIsOpen() Then Return
         Dim mode As PRNSELMode = If(sender Is MenuPrintSelectionExport, PRNSELMode.Export, If(sender Is MenuPrintSelectionImport, PRNSELMode.Import, If(sender Is MenuPrintSelectionGenerate, PRNSELMode.Generate, PRNSELMode.Print)))
         Dim fileName As String = Nothing
         If mode <> PRNSELMode.Print Then
@@ -230,10 +233,7 @@ Public Class FormMain
     End Function
 
     Private Sub MenuImportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuImportPcf.Click
-        If _project Is Nothing Then
-            Messages.InfoMsg("Please open a project first.")
-            Return
-        End If
+        If Not ProjectIsOpen() Then Return
         Using dialog As New OpenFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf", .Multiselect = True}
             If dialog.ShowDialog(Me) = DialogResult.OK Then ImportPcf(dialog.FileNames)
         End Using
@@ -248,10 +248,7 @@ Public Class FormMain
     End Sub
 
     Private Sub MenuExportPcf_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuExportPcf.Click
-        If _project Is Nothing Then
-            Messages.InfoMsg("Please open a project first.")
-            Return
-        End If
+        If Not ProjectIsOpen() Then Return
         Using dialog As New SaveFileDialog With {.Filter = "PCF files (*.pcf)|*.pcf"}
             If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
             Dim result As Results = ExportPcf(dialog.FileName)
