@@ -2,7 +2,7 @@ using System.Drawing;
 
 namespace Infragistics.Win.Misc
 {
-    /// <summary>Stand-in: a group box whose content panel collapses to its caption when not Expanded.</summary>
+    /// <summary>Stand-in: a group box whose content panel collapses to its caption when not Expanded; a click on the caption toggles it.</summary>
     public class UltraExpandableGroupBox : System.Windows.Forms.GroupBox, System.ComponentModel.ISupportInitialize
     {
         private bool _expanded = true;
@@ -16,6 +16,7 @@ namespace Infragistics.Win.Misc
         public bool UseAppStyling { get; set; }
         public DefaultableBoolean UseFlatMode { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
+        protected override void OnMouseClick(System.Windows.Forms.MouseEventArgs e) { base.OnMouseClick(e); if (e.Y <= Font.Height) Expanded = !Expanded; }
         public void BeginInit() { }
         public void EndInit() { }
     }

@@ -8,7 +8,8 @@ namespace Infragistics.Win.UltraWinTree
     /// <summary>Stand-in: a WinForms TreeView showing a model of UltraTreeNodes. Hidden nodes are left out, check
     /// boxes show where the node style asks for them, several nodes may be selected (Ctrl+click), a user's check or
     /// selection goes to the model and raises this tree's events (BeforeSelect, which may refuse, also for a selection
-    /// in code; MouseEnterElement when the mouse moves onto another node), and the DrawFilter draws over each node.
+    /// in code; MouseEnterElement when the mouse moves onto another node), a node's left images stand before its text, and the
+    /// DrawFilter draws over each node.
     /// A node of a column set without label shows its cells; a click (or F2, Space) on a node whose cells are edited on
     /// click chooses its option, or edits its first cell in a text box (Enter or leaving it ends the edit).</summary>
     public class UltraTree : TreeView, System.ComponentModel.ISupportInitialize
@@ -95,10 +96,34 @@ namespace Infragistics.Win.UltraWinTree
             var all = UltraTreeNode.Flatten(Nodes);
             CheckBoxes = Override.NodeStyle == NodeStyle.CheckBox || Override.NodeStyle == NodeStyle.CheckBoxTriState || all.Exists(n => n.NodeStyleResolved == NodeStyle.CheckBox || n.NodeStyleResolved == NodeStyle.CheckBoxTriState);
             Show(base.Nodes, Nodes);
+            var images = ImageList;
+            ImageList = LeftImageList(all);
+            images?.Dispose();
             foreach (var n in all) if (n.View != null && n.Expanded) n.View.Expand();
             if (_top?.View != null) base.TopNode = _top.View;
             base.EndUpdate();
             _syncing = false;
+        }
+
+        /// <summary>The shown nodes' left images side by side, a picture a node that the TreeView draws before its text, each
+        /// image in a slot of LeftImagesSize (else of the largest image); a blank picture for the others, none without left images.</summary>
+        private ImageList LeftImageList(System.Collections.Generic.List<UltraTreeNode> all)
+        {
+            var images = all.SelectMany(n => n.LeftImages.OfType<Image>()).ToList();
+            if (images.Count == 0) return null;
+            var slot = LeftImagesSize.IsEmpty ? new Size(images.Max(i => i.Width), images.Max(i => i.Height)) : LeftImagesSize;
+            var list = new ImageList { ColorDepth = ColorDepth.Depth32Bit, ImageSize = new Size(slot.Width * all.Max(n => n.LeftImages.OfType<Image>().Count()), slot.Height) };
+            list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height));
+            foreach (var n in all.Where(n => n.View != null))
+            {
+                var own = n.LeftImages.OfType<Image>().ToList();
+                n.View.ImageIndex = n.View.SelectedImageIndex = own.Count == 0 ? 0 : list.Images.Count;
+                if (own.Count == 0) continue;
+                var picture = new Bitmap(list.ImageSize.Width, list.ImageSize.Height);
+                using (var g = Graphics.FromImage(picture)) for (int i = 0; i < own.Count; i++) g.DrawImage(own[i], i * slot.Width, 0, slot.Width, slot.Height);
+                list.Images.Add(picture);
+            }
+            return list;
         }
 
         private static void Show(TreeNodeCollection views, TreeNodesCollection nodes)

@@ -81,6 +81,32 @@ Public Class SoilModelTests
     End Sub
 
     <Fact>
+    Public Sub Calculated_ThePrintSelectionExportsKLHWithItsRows()
+        Using main As New FormMain()
+            NewProject(main)
+            Assert.Equal(WizardResult.Success, main.RunSoilModel(True))
+            Dim workbook As String = IO.Path.ChangeExtension(main.Project.FullPath, ".xlsx")
+            Using answer = Drive(Function(f) f.GetType().Name = "MessageBoxForm", Sub(f) f.DialogResult = DialogResult.No),
+                  choose = Drive(Function(f) TypeOf f Is IxviLin.Wizards.MultiTable.Core.PRNSELWizardForm,
+                                 Sub(f)
+                                     Dim klh = Find(Of Infragistics.Win.UltraWinTree.UltraTree)(f, "trList").GetNodeByKey("KLH")
+                                     If klh IsNot Nothing Then klh.CheckedState = CheckState.Checked
+                                     Click(f, If(klh Is Nothing, "btnCancel", "btnFinish"))
+                                 End Sub)
+                Assert.Equal({"KLH"}, main.RunPrintSelection(IxviLin.Wizards.MultiTable.Core.PRNSELMode.Export, workbook).Select(Function(t) t.TableName))
+            End Using
+            Using package As New OfficeOpenXml.ExcelPackage(New IO.FileInfo(workbook))
+                Dim sheet = package.Workbook.Worksheets("KLH")
+                Assert.Equal(Column(main, "di_KLH", "KLH1"), Enumerable.Range(2, sheet.Dimension.End.Row - 1).Select(Function(r) CDbl(sheet.Cells(r, 2).Value)))
+            End Using
+            Dim file As String = main.Project.FullPath
+            main.CloseProject(False)
+            IO.File.Delete(file)
+            IO.File.Delete(workbook)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Finish_WithALocationStillNeedingAProfile_StopsWithItsMessage()
         Using main As New FormMain()
             NewProject(main, 406.4)
