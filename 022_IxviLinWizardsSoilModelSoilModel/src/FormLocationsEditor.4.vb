@@ -494,7 +494,8 @@ Partial Friend Class FormLocationsEditor
 				dragRect.X = dragRect.X - (System.Windows.Forms.SystemInformation.DragSize.Width / 2)
 				dragRect.Y = dragRect.Y - (System.Windows.Forms.SystemInformation.DragSize.Height / 2)
 
-				If dragRect.Contains(currentPoint) Then
+				' The drag starts once the mouse leaves the rectangle, as on the other trees' pages.
+				If Not dragRect.Contains(currentPoint) Then
 					objectView.DoDragDrop(objectView.SelectedNodes.All, DragDropEffects.All)
 				End If
 			End If

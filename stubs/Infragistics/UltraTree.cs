@@ -7,16 +7,16 @@ namespace Infragistics.Win.UltraWinTree
 {
     /// <summary>Stand-in: a WinForms TreeView showing a model of UltraTreeNodes. Hidden nodes are left out, check
     /// boxes show where the node style asks for them, several nodes may be selected (Ctrl+click), a user's check or
-    /// selection goes to the model and raises this tree's events (BeforeSelect, which may refuse, also for a selection
-    /// in code; MouseEnterElement when the mouse moves onto another node), a node's left images stand before its text, and the
-    /// DrawFilter draws over each node.
+    /// selection (on the press of the mouse) goes to the model and raises this tree's events (BeforeSelect, which may
+    /// refuse, also for a selection in code; MouseEnterElement when the mouse moves onto another node), a node's left
+    /// images stand before its text, and the DrawFilter draws over each node.
     /// A node of a column set without label shows its cells; a click (or F2, Space) on a node whose cells are edited on
     /// click chooses its option, or edits its first cell in a text box (Enter or leaving it ends the edit).</summary>
     public class UltraTree : TreeView, System.ComponentModel.ISupportInitialize
     {
         private int _updating;
         private bool _syncing;
-        private UltraTreeNode _top, _hovered;
+        private UltraTreeNode _top, _hovered, _pressed;
         private readonly ControlUIElement _element;
 
         public UltraTree()
@@ -159,7 +159,13 @@ namespace Infragistics.Win.UltraWinTree
             base.OnBeforeSelect(e);
             if (_syncing || !(e.Node?.Tag is UltraTreeNode n)) return;
             e.Cancel = true;
-            if (e.Action == TreeViewAction.Unknown) return; // the TreeView's own choice (on focus), not the user's
+            if (e.Action == TreeViewAction.Unknown || n == _pressed) return; // the TreeView's own choice (on focus), or chosen on the press
+            Choose(n);
+        }
+
+        /// <summary>Selects the node as the user's click does: alone, or Ctrl toggles it in a multi-selection tree.</summary>
+        private void Choose(UltraTreeNode n)
+        {
             bool toggle = MultiSelect && (ModifierKeys & Keys.Control) != 0;
             if (!MaySelect(n)) return;
             if (toggle) n.SetSelected(!n.Selected, false);
@@ -212,7 +218,19 @@ namespace Infragistics.Win.UltraWinTree
         }
 
         protected override void OnMouseMove(MouseEventArgs e) { Track(e.Location); base.OnMouseMove(e); }
-        protected override void OnMouseDown(MouseEventArgs e) { Track(e.Location); base.OnMouseDown(e); }
+
+        /// <summary>A left press on a node's text that is not selected selects it before the page's MouseDown sees it, so a drag
+        /// carries the pressed node (the TreeView selects only when the button is released).</summary>
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            Track(e.Location);
+            var hit = HitTest(e.Location);
+            _pressed = e.Button == MouseButtons.Left && (hit.Location == TreeViewHitTestLocations.Label || hit.Location == TreeViewHitTestLocations.Image) && hit.Node.Tag is UltraTreeNode n && !n.Selected ? n : null;
+            if (_pressed != null) Choose(_pressed);
+            base.OnMouseDown(e);
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); _pressed = null; }
 
         private void Track(Point p)
         {
