@@ -49,10 +49,9 @@ namespace IxviLin.Common.Core.Entities
 
         public override int GetHashCode()
         {
-            return (((
-                    ((Name != null ? Name.GetHashCode() : 0) * 397)
-                    ^ X.GetHashCode()) * 397
-                    ^ Y.GetHashCode()) * 397 ^ Z.GetHashCode());
+            // Equals compares coordinates within Epsilon and ignores Name, so no coordinate
+            // based hash can stay consistent with it; all points share one hash code.
+            return 0;
         }
 
         /// <summary>
