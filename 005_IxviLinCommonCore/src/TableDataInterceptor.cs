@@ -193,6 +193,7 @@ namespace IxviLin.Common.Core
                 }
                 catch (Exception)
                 {
+                    throw;
                 }
             }
 
@@ -201,14 +202,13 @@ namespace IxviLin.Common.Core
 
         private static int FindDestinationRow(System.Data.DataTable from, System.Data.DataTable to, int currentToIndex, int j)
         {
-            // Checked once, so this flag is not refreshed while skipping deleted rows.
-            bool thereAreMoreToRows = to.Rows.Count > currentToIndex;
-
             // Find the right destination row
-            while (thereAreMoreToRows && to.Rows[currentToIndex].RowState == DataRowState.Deleted)
+            while (to.Rows.Count > currentToIndex && to.Rows[currentToIndex].RowState == DataRowState.Deleted)
             {
                 currentToIndex++;
             }
+
+            bool thereAreMoreToRows = to.Rows.Count > currentToIndex;
 
             if (!thereAreMoreToRows)
             {
