@@ -58,13 +58,16 @@ namespace IxviLin.Common.DAL
 						// to 0 before the next read.
 						newTable.ReadXml(inputFile);
 						result.Add(tableName, newTable);
-						// When ReadXml throws, this reset is skipped and the next table reads from
-						// wherever the stream was left.
-						inputFile.Position = 0;
 					}
 					catch(Exception)
 					{
 						// If it happens - it happens. Try and add the next one ... 
+					}
+					finally
+					{
+						// The reset runs even when ReadXml throws, so the next table reads from
+						// the start of the stream.
+						inputFile.Position = 0;
 					}
 				}
 			}
