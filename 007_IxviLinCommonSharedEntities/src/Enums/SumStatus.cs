@@ -9,7 +9,7 @@ namespace IxviLin.Common.SharedEntities.Enums
         Debugs = 1,
         Messages = 2,
         Infos = 3,
-        Warnings = 3,
+        Warnings = 4,
         Severes = 5,
         Errors = 6
     }
