@@ -25,6 +25,8 @@ namespace IxviLin.Common.UI
 
         bool _isPrimarySelected;
 
+        bool _saveDeclined;
+
         public T SettingsData { get; set; }
 
         public SaveOpenFeatureDialog() => InitializeComponent();
@@ -119,13 +121,14 @@ namespace IxviLin.Common.UI
                 if (_dialogType == DialogType.Save)
                 {
                     Save();
+                    if (_saveDeclined) return;
                 }
                 else
                 {
                     SettingsData = _service.Get(cmbSettingName.Text, _isPrimarySelected);
                 }
-                // Reached only when no exception was thrown; on failure the error message shows
-                // and the dialog stays open.
+                // Reached only when no exception was thrown and the save was not declined; on
+                // failure the error message shows and the dialog stays open.
                 DialogResult = DialogResult.OK;
             }
             catch (Exception)
@@ -138,9 +141,11 @@ namespace IxviLin.Common.UI
         {
             // Checks whether the typed name is already in the selected database's list, to choose
             // between Update and Save.
+            _saveDeclined = false;
             if (_service.Get(_isPrimarySelected).Contains(cmbSettingName.Text))
             {
-                if (Messages.ConfirmMsg("The settings will be overriden."))
+                _saveDeclined = !Messages.ConfirmMsg("The settings will be overriden.");
+                if (!_saveDeclined)
                 {
                     _service.Update(SettingsData, cmbSettingName.Text);
                 }
@@ -167,17 +172,9 @@ namespace IxviLin.Common.UI
 
         private void ListFilesItemDoubleClick(object sender, ItemDoubleClickEventArgs e)
         {
-            if (_dialogType == DialogType.Open)
-            {
-                // The name comes from the combo box, which ItemActivated has already set from the
-                // clicked row.
-                SettingsData = _service.Get(cmbSettingName.Text, _isPrimarySelected);
-            }
-            else
-            {
-                Save();
-            }
-            DialogResult = DialogResult.OK;
+            // The name comes from the combo box, which ItemActivated has already set from the
+            // clicked row.
+            OpenSave();
         }
 
         private void ListFilesItemActivated(object sender, ItemActivatedEventArgs e)
