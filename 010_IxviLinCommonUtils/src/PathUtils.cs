@@ -65,6 +65,12 @@ namespace IxviLin.Common.Utils
                 }
             }
 
+            if (start == -1 && _primary.Length != _secondary.Length && _primary[minLength - 1] != '\\'
+                && (_primary.Length > minLength ? _primary : _secondary)[minLength] != '\\')
+            {
+                start = minLength - 1; // last folder names differ only in their trailing characters
+            }
+
             if (start == -1)
             {
                 // Returns an empty string for identical paths and the remaining tail when
