@@ -26,13 +26,13 @@ namespace IxviLin.Common.Utils
                 }
                 if (pos == html.Length)
                 {
-                    // RTF control characters such as "\", "{" and "}" are copied unescaped.
-                    rtf += html.Substring(next);
+                    // RTF control characters such as "\", "{" and "}" are escaped.
+                    rtf += EscapeRtf(html.Substring(next));
                 }
                 else
                 {
                     int tagLength = 0;
-                    rtf += html.Substring(next, pos - next);
+                    rtf += EscapeRtf(html.Substring(next, pos - next));
                     
                    
                     if (html.Length - pos > 2) //open tags require at least 3 chars
@@ -68,6 +68,18 @@ namespace IxviLin.Common.Utils
             }
             rtf += "\\par}";
             return rtf;
+        }
+
+        private static string EscapeRtf(string text)
+        {
+            var sb = new System.Text.StringBuilder();
+            foreach (char c in text)
+            {
+                if (c == '\\' || c == '{' || c == '}') sb.Append('\\').Append(c);
+                else if (c > 127) sb.Append("\\u").Append((int)unchecked((short)c)).Append('?');
+                else sb.Append(c);
+            }
+            return sb.ToString();
         }
 
         
