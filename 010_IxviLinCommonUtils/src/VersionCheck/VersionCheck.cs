@@ -206,7 +206,7 @@ namespace IxviLin.Common.Utils.VersionCheck
       {
         return;
       }
-      _busy = true;
+      _busy = IsBusy = true;
       OnBusyVersionChecking(_busy);
       _versions = new List<VersionInfo>();
       ErrorOccurred = false;
@@ -215,7 +215,7 @@ namespace IxviLin.Common.Utils.VersionCheck
       string content = await AccessTheWebAsync();
       HandleContent(content);
       OnFinishedVersionCheck();
-      _busy = false;
+      _busy = IsBusy = false;
       OnBusyVersionChecking(_busy);
     }
 
