@@ -103,8 +103,8 @@ namespace IxviLin.Common.Visualisation3d.Core.Coloring
 
 		private int GetVariantColorIndex()
 		{
-			// First requires at least one channel to differ between the two colours.
-			return _minColor.Select((v, i) => new { value = v, index = i }).First(minColorArray => _maxColor[minColorArray.index] != minColorArray.value).index;
+			// Falls back to channel 0 when no channel differs between the two colours.
+			return _minColor.Select((v, i) => new { value = v, index = i }).FirstOrDefault(minColorArray => _maxColor[minColorArray.index] != minColorArray.value)?.index ?? 0;
 		}
 	}
 }
