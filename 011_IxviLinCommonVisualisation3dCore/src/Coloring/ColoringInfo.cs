@@ -36,7 +36,7 @@ namespace IxviLin.Common.Visualisation3d.Core.Coloring
 		public void SetValues(Dictionary<int, List<double?>> values, DataDescription description)
 		{
 			Description = description;
-			Values = values;
+			Values = values == null ? null : new Dictionary<int, List<double?>>(values);
 			_allValues = new Dictionary<int, List<double?>>();
 			// On null input, min, max and colours keep their previous state.
 			if (values == null)
