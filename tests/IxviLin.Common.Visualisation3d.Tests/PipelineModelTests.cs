@@ -118,6 +118,10 @@ namespace IxviLin.Common.Visualisation3d.Tests
             Assert.InRange(ranges[2].MaxColor.R, 101, 102);
             Assert.Equal(255, ranges[2].MaxColor.G);
             Assert.Equal(Color.Purple.ToArgb(), picker.GetColorForValue(0.8, true).ToArgb());
+
+            // A reference below the minimum lies in no range: every value above it is out of range.
+            picker.AdjustColorRanges(0.2, 1, 0.1);
+            Assert.Equal(Color.Purple.ToArgb(), picker.GetColorForValue(0.5, true).ToArgb());
         }
 
         [Fact]

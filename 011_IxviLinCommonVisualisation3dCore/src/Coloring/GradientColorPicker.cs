@@ -37,9 +37,9 @@ namespace IxviLin.Common.Visualisation3d.Core.Coloring
 			_colorRanges = DefaultColorRanges.Select((r, i) => new ColorRange(min + i * step, min + (i + 1) * step, r.MinColor, r.MaxColor, i == DefaultColorRanges.Count - 1)).ToList();
 			if (referenceValue != null)
 			{
-				// A reference below max cuts its range at the reference and drops all later
+				// A reference from min up to max cuts its range at the reference and drops all later
 				// ranges.
-				if (referenceValue < max)
+				if (referenceValue >= min && referenceValue < max)
 				{
 					var rangeOfReference = _colorRanges.First(loop => loop.IsInInterval((double)referenceValue));
 					rangeOfReference.MaxColor = rangeOfReference.GetColorByValue((double)referenceValue);
