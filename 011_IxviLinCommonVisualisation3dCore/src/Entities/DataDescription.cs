@@ -72,9 +72,17 @@ namespace IxviLin.Common.Visualisation3d.Core.Entities
         {
             get { return _tableName; }
             set {
+                if (_tableName != value)
+                {
+                    _column = null;
+                }
                 _tableName = value;
                 if (!string.IsNullOrEmpty(_groupName))
                 {
+                    if (_column == null && _designFunctions != null)
+                    {
+                        _column = Column;
+                    }
                     if (!CanGroup)
                     {
                         GroupName = "";
