@@ -58,14 +58,14 @@ namespace WelsaZa.IxviLin.DataVisualisation.Common.Core.Data_Ranges
             var countPerGroup = _values
                 .GroupBy(x => valueRanges.FirstOrDefault(r => r.MinBoundary <= x && x <= r.MaxBoundary))
                 .Where(g => g.Key != null)
-                .Select(g => new { Max = g.Key.MaxBoundary, Count = g.Count() })
+                .Select(g => new { Range = g.Key, Count = g.Count() })
                 .ToList();
 
             // assign calculated value (how many data in range)
             valueRanges.Each((val, i) =>
             {
-                // Counts are matched back to ranges by their upper boundary.
-                var g = countPerGroup.FirstOrDefault(c => Math.Abs(val.MaxBoundary - c.Max) < double.Epsilon);
+                // Counts are matched back to the range instance they were grouped by.
+                var g = countPerGroup.FirstOrDefault(c => ReferenceEquals(c.Range, val));
                 if (g != null)
                 {
                     val.Count = g.Count;
