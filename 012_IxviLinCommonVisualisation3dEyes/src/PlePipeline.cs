@@ -351,7 +351,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
                     MainTables.Clear();
                     MainTables = null;
 
-                    LayerEntities.Clear();
+                    LayerEntities?.Clear();
                     LayerEntities = null;
                     Coloring = null;
                     ProjectInfo = null;
@@ -360,7 +360,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities
                     ElementData = null;
                     Labels = null;
                     Displacements = null;
-                    PipelineAsMesh.Elements.Clear();
+                    PipelineAsMesh?.Elements?.Clear();
                     PipelineAsMesh = null;
                     _sisData = null;
                     Displacements = null;
