@@ -82,9 +82,8 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
             var end = new devDept.Geometry.Point3D(p2.X, p2.Y, p2.Z);
             var profileEntity = new Line(start, end);
             profileEntity.Color = color;
-            // The color is applied by layer, so the Color assigned above takes effect only if the
-            // layer's setting allows it, while line weight is taken from the entity.
-            profileEntity.ColorMethod = colorMethodType.byLayer;
+            // Both the color assigned above and the line weight are taken from the entity.
+            profileEntity.ColorMethod = colorMethodType.byEntity;
             profileEntity.LineWeightMethod = colorMethodType.byEntity;
             profileEntity.Selectable = true;
             return profileEntity;
