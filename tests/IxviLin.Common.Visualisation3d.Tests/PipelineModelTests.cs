@@ -142,6 +142,13 @@ namespace IxviLin.Common.Visualisation3d.Tests
 
             pipeline.DisplaceElements(0);
             Assert.Equal(new Common.Core.Entities.Point3D(10, 0, 0), first.ElementData.EndPoint);
+
+            // A project without idents is displaced too.
+            var withoutIdents = Project(true);
+            withoutIdents.Remove(TableName.Idents);
+            pipeline = Build(withoutIdents);
+            pipeline.DisplaceElements(2);
+            Assert.Equal(new Common.Core.Entities.Point3D(10, 0, 1), pipeline.PipelineAsMesh.Elements[0].ElementData.EndPoint);
         }
     }
 }

@@ -22,7 +22,7 @@ namespace IxviLin.Common.Visualisation3d.Eyeshot.Entities.SupplementaryInfo
 
         private readonly Dictionary<Point3D, LabelsFactory> _currentlyUserSelectedPoints;
         private Dictionary<Point3D, PointLabelsInfo> _importantPoints;
-        private Dictionary<int, List<string>> _nodeIdents;
+        private Dictionary<int, List<string>> _nodeIdents = new Dictionary<int, List<string>>();
         private readonly IDictionary<int, NodeInfo> _nodeToPointMapperOriginal;
         private IDictionary<int, NodeInfo> _nodeToPointMapperActual;
 
