@@ -127,9 +127,13 @@ namespace IxviLin.HardwareKey.Entities.LicenseInfo
                 var ver2 = BitConverter.ToInt32(data, 30);
                 var ver3 = BitConverter.ToInt32(data, 34);
                 var ver4 = BitConverter.ToInt32(data, 38);
-                // A short array or a negative version part throws here, which leaves the object
+                // A short array or a negative major or minor part throws here, which leaves the object
                 // marked empty, with any earlier fields already overwritten.
-                ProgramVersion = new Version(ver1, ver2, ver3, ver4);
+                ProgramVersion = ver3 < 0
+                    ? new Version(ver1, ver2)
+                    : ver4 < 0
+                        ? new Version(ver1, ver2, ver3)
+                        : new Version(ver1, ver2, ver3, ver4);
                 IsEmpty = false;
             }
             catch (Exception)
