@@ -245,6 +245,14 @@ namespace IxviLin.Utils.PCF
             }
             // reset this end point to split point and complete Pipe removal
             SetPoint3D(newEndPoint, "E2", ref _endPoint2);
+            string[] endPoints = Attributes.GetValues("END-POINT");
+            if (endPoints != null && endPoints.Length > 1)
+            {
+                Attributes.Set("END-POINT", endPoints[0]);
+                Attributes.Add("END-POINT", newEndPoint);
+                for (int i = 2; i < endPoints.Length; i++)
+                    Attributes.Add("END-POINT", endPoints[i]);
+            }
             // SetPoint3D sets no diameter, so the diameter is copied in by hand and the length
             // recomputed afterwards.
             _endPoint2Diam = diam;
