@@ -277,9 +277,8 @@ namespace IxviLin.Utils.PCF
 			var result = new List<string>();
 			foreach (string tableName in TableNamesPerCategory(TableCategories.ResultToBeStoredInDb))
 			{
-				// Lists the result tables still needed, like WhatTablesAreNeeded limited to this
-				// category.
-				if (!_tableDictionaryPerCategory[TableCategories.ResultToBeStoredInDb].ContainsKey(tableName))
+				// Lists the result tables that were passed in through SetTables for this category.
+				if (_tableDictionaryPerCategory[TableCategories.ResultToBeStoredInDb].ContainsKey(tableName))
 				{
 					result.Add(tableName);
 				}
