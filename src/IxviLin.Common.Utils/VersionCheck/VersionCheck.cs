@@ -52,7 +52,7 @@ namespace IxviLin.Common.Utils.VersionCheck
     }
     #endregion
 
-    #region Busyere-event
+    #region BusyVersionChecking-event
     internal virtual void OnBusyVersionChecking(bool busy)
     {
       var handler = BusyVersionChecking;
