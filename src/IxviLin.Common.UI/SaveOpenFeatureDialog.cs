@@ -166,7 +166,7 @@ namespace IxviLin.Common.UI
             cmbProjects.SelectedIndex = e.Item.Index;
             // Index 0 is the primary item in the list bar, so any other index selects the
             // secondary database.
-            _isPrimarySelected = (e.Item.Index == 0) ? true : false;
+            _isPrimarySelected = e.Item.Index == 0;
             ReloadSettingsList();
         }
 
@@ -181,10 +181,9 @@ namespace IxviLin.Common.UI
         {
             if (e.Item != null)
             {
-                int x = e.Item.Index;
                 // This relies on listFiles and cmbSettingName holding the same items in the same
                 // order, so the row index also picks the combo entry.
-                cmbSettingName.SelectedIndex = x;
+                cmbSettingName.SelectedIndex = e.Item.Index;
             }
         }
 
