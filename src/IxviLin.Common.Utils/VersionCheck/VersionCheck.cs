@@ -17,7 +17,6 @@ namespace IxviLin.Common.Utils.VersionCheck
 
     private List<VersionInfo> _versions;
     private readonly Version _current;
-    private bool _busy;
     private readonly bool _showInternal;
 
     public bool ErrorOccurred { get; private set; }
@@ -196,18 +195,18 @@ namespace IxviLin.Common.Utils.VersionCheck
     }
 
     /// <summary>
-    /// The _busy flag makes a second call during a running check a no-op. The flag is not
+    /// The IsBusy flag makes a second call during a running check a no-op. The flag is not
     /// synchronized, so calls are expected on the UI thread. Handlers see the Busy true event
     /// before the download starts and the false event only after FinishedVersionCheck.
     /// </summary>
     private async void GetLatestAvailableVersions()
     {
-      if (_busy)
+      if (IsBusy)
       {
         return;
       }
-      _busy = IsBusy = true;
-      OnBusyVersionChecking(_busy);
+      IsBusy = true;
+      OnBusyVersionChecking(IsBusy);
       _versions = new List<VersionInfo>();
       ErrorOccurred = false;
       // Every failure comes back as "". Error has already set Message by then, so HandleContent's
@@ -215,8 +214,8 @@ namespace IxviLin.Common.Utils.VersionCheck
       string content = await AccessTheWebAsync();
       HandleContent(content);
       OnFinishedVersionCheck();
-      _busy = IsBusy = false;
-      OnBusyVersionChecking(_busy);
+      IsBusy = false;
+      OnBusyVersionChecking(IsBusy);
     }
 
     private async Task<string> AccessTheWebAsync()
