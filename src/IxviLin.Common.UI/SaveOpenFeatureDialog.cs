@@ -25,8 +25,6 @@ namespace IxviLin.Common.UI
 
         bool _isPrimarySelected;
 
-        bool _saveDeclined;
-
         public T SettingsData { get; set; }
 
         public SaveOpenFeatureDialog() => InitializeComponent();
@@ -120,8 +118,7 @@ namespace IxviLin.Common.UI
             {
                 if (_dialogType == DialogType.Save)
                 {
-                    Save();
-                    if (_saveDeclined) return;
+                    if (!Save()) return;
                 }
                 else
                 {
@@ -137,23 +134,27 @@ namespace IxviLin.Common.UI
             }
         }
 
-        private void Save()
+        /// <returns>False when the user declines to overwrite the existing settings, so nothing is saved.</returns>
+        private bool Save()
         {
             // Checks whether the typed name is already in the selected database's list, to choose
             // between Update and Save.
-            _saveDeclined = false;
             if (_service.Get(_isPrimarySelected).Contains(cmbSettingName.Text))
             {
-                _saveDeclined = !Messages.ConfirmMsg("The settings will be overriden.");
-                if (!_saveDeclined)
+                if (Messages.ConfirmMsg("The settings will be overriden."))
                 {
                     _service.Update(SettingsData, cmbSettingName.Text);
+                }
+                else
+                {
+                    return false;
                 }
             }
             else
             {
                 _service.Save(SettingsData, cmbSettingName.Text);
             }
+            return true;
         }
         private void CancelButtonClick(object sender, EventArgs e)
         {
