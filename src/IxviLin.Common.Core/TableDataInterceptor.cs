@@ -148,52 +148,45 @@ namespace IxviLin.Common.Core
         {
             lock (TableUpdateLock)
             {
-                try
-                {
-                    bool isToRelative = to == Relative;
-                    // Deleted source rows are skipped so row positions match the visible rows.
-                    var fromRows = @from.AsEnumerable().Where(r => r.RowState != DataRowState.Deleted).ToList();
+                bool isToRelative = to == Relative;
+                // Deleted source rows are skipped so row positions match the visible rows.
+                var fromRows = @from.AsEnumerable().Where(r => r.RowState != DataRowState.Deleted).ToList();
 
-                    // Every column is copied, and origin restarts at the table origin for each
-                    // column.
-                    for (int i = 0; i < from.Columns.Count; i++)
+                // Every column is copied, and origin restarts at the table origin for each
+                // column.
+                for (int i = 0; i < from.Columns.Count; i++)
+                {
+                    double origin = _mapIndexToOrigin.Invoke(i, _originPoint);
+                    int currentTo = 0;
+                    for (int j = 0; j < fromRows.Count; j++)
                     {
-                        double origin = _mapIndexToOrigin.Invoke(i, _originPoint);
-                        int currentTo = 0;
-                        for (int j = 0; j < fromRows.Count; j++)
+                        currentTo = FindDestinationRow(@from, to, currentTo, j);
+                        if (i == XColumn || i == YColumn)
                         {
-                            currentTo = FindDestinationRow(@from, to, currentTo, j);
-                            if (i == XColumn || i == YColumn)
-                            {
-                                double? switched = fromRows[j].GetDoubleOrNull(i);
-                                if (!switched.HasValue)
-                                {
-                                    to.Rows[currentTo][i] = fromRows[j][i];
-                                }
-                                else
-                                {
-                                    // Converting to relative subtracts the previous absolute
-                                    // value; converting to absolute adds. Example: origin 10,
-                                    // absolutes 12 and 15 give relatives 2 and 3.
-                                    double dif = isToRelative ? switched.Value - origin : switched.Value + origin;
-                                    to.Rows[currentTo][i] = dif;
-                                    // The running origin always holds the last absolute value, so
-                                    // a null cell leaves it unchanged for the next row.
-                                    origin = isToRelative ? switched.Value : dif;
-                                }
-                            }
-                            else
+                            double? switched = fromRows[j].GetDoubleOrNull(i);
+                            if (!switched.HasValue)
                             {
                                 to.Rows[currentTo][i] = fromRows[j][i];
                             }
-
-                            currentTo++;
+                            else
+                            {
+                                // Converting to relative subtracts the previous absolute
+                                // value; converting to absolute adds. Example: origin 10,
+                                // absolutes 12 and 15 give relatives 2 and 3.
+                                double dif = isToRelative ? switched.Value - origin : switched.Value + origin;
+                                to.Rows[currentTo][i] = dif;
+                                // The running origin always holds the last absolute value, so
+                                // a null cell leaves it unchanged for the next row.
+                                origin = isToRelative ? switched.Value : dif;
+                            }
                         }
+                        else
+                        {
+                            to.Rows[currentTo][i] = fromRows[j][i];
+                        }
+
+                        currentTo++;
                     }
-                }
-                catch (Exception)
-                {
-                    throw;
                 }
             }
 
