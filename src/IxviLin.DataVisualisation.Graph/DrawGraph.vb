@@ -587,7 +587,7 @@ Public Class DrawGraph
             _pnlArea.BackColor = Color.WhiteSmoke
 
             'Draw
-            DoPaint(sender, e.Graphics, e.ClipRectangle)
+            DoPaint(sender, e.Graphics, ClientRectangle)
 
             _isPainting = False
         End If
@@ -921,7 +921,9 @@ Public Class DrawGraph
                     ' On screen, the whole panel gets the back colour and the model rectangle
                     ' is painted white.
                     If _pnlArea.Text <> "Print" Then
-                        grpHandle.FillRectangle(New SolidBrush(_pnlArea.BackColor), _pnlArea.DisplayRectangle)
+                        Using brBack As New SolidBrush(_pnlArea.BackColor)
+                            grpHandle.FillRectangle(brBack, _pnlArea.DisplayRectangle)
+                        End Using
                         grpHandle.FillRectangle(Brushes.White, _offsetX, _offsetY, _widthX, _widthY)
                     End If
 
