@@ -436,7 +436,9 @@ Partial Public Class PolarGraph
                                 ' NaN points were moved to the centre, so they pull the outline
                                 ' inward. Excluding the Y = 0 ellipse then leaves only the area
                                 ' above zero.
-                                Dim rgnCurveFill As Region = New Region(New GraphicsPath(scaledDataTemp, arrTypes))
+                                Dim pathCurve As New GraphicsPath(scaledDataTemp, arrTypes)
+                                Dim rgnCurveFill As Region = New Region(pathCurve)
+                                pathCurve.Dispose()
                                 ' Now exclude shape above the zero level
                                 Dim pathOrigin As New GraphicsPath
                                 pathOrigin.AddEllipse(rect)
@@ -446,7 +448,9 @@ Partial Public Class PolarGraph
                                     grpHandle.FillRegion(Brushes.Blue, rgnCurveFill)
                                 Else
                                     ' Color on-screen
-                                    grpHandle.FillRegion(PolarBrush(New RectangleF(0, 0, _pnlArea.Width, _pnlArea.Height), Color.White, Color.Blue), rgnCurveFill)
+                                    Using brushFill As Brush = PolarBrush(New RectangleF(0, 0, _pnlArea.Width, _pnlArea.Height), Color.White, Color.Blue)
+                                        grpHandle.FillRegion(brushFill, rgnCurveFill)
+                                    End Using
                                 End If
 
                                 ' Replace invalid points (NaN's) with a different value temporarily
@@ -466,15 +470,20 @@ Partial Public Class PolarGraph
                                     End If
                                 Next
                                 ' Draw the part beneath the zero level
+                                rgnCurveFill.Dispose()
                                 rgnCurveFill = New Region(pathOrigin)
                                 ' The zero disc minus the curve outline is the area where the
                                 ' curve dips below zero.
-                                rgnCurveFill.Exclude(New GraphicsPath(scaledDataTemp, arrTypes))
+                                pathCurve = New GraphicsPath(scaledDataTemp, arrTypes)
+                                rgnCurveFill.Exclude(pathCurve)
+                                pathCurve.Dispose()
                                 If _pnlArea.Text = "Print" Then
                                     grpHandle.FillRegion(Brushes.Gold, rgnCurveFill)
                                 Else
                                     ' Color on-screen
-                                    grpHandle.FillRegion(PolarBrush(rect, Color.Gold, Color.FromArgb(255, 255, 128)), rgnCurveFill)
+                                    Using brushFill As Brush = PolarBrush(rect, Color.Gold, Color.FromArgb(255, 255, 128))
+                                        grpHandle.FillRegion(brushFill, rgnCurveFill)
+                                    End Using
                                 End If
                                 pathOrigin.Dispose()
                                 rgnCurveFill.Dispose()
@@ -546,6 +555,8 @@ Partial Public Class PolarGraph
         Finally
             ' Reset clipping rectangle back to original
             grpHandle.SetClip(clipbefore)
+            AxesBrush.Dispose()
+            AxesFont.Dispose()
         End Try
     End Sub
     Private Sub DoShowIcons(ByVal showAllZero As Boolean, ByVal showOneValue As Boolean)
@@ -553,8 +564,8 @@ Partial Public Class PolarGraph
         If (_showIcons = GraphIcons.None Or _showIcons = GraphIcons.OneValue) Then showAllZero = False
         If (_showIcons = GraphIcons.None Or _showIcons = GraphIcons.AllZero) Then showOneValue = False
 
-        ' Visibility is only changed when it differs from the two single icons.
-        If (picAllZero.Visible <> showAllZero) Or (picOneValue.Visible <> showOneValue) Then
+        ' Visibility is only changed when it differs from the current icons.
+        If (picAllZero.Visible <> showAllZero) Or (picOneValue.Visible <> showOneValue) Or (picBoth.Visible <> (showAllZero And showOneValue)) Then
             ' Adjust icon show status
             If (showAllZero And showOneValue) Then
                 ' When both flags are set, picBoth replaces the two single icons, which share the

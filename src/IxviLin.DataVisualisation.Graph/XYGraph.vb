@@ -329,7 +329,7 @@ Public Class XYGraph
         ' ShowIcons filters which flags may show an icon.
         If _showIcons = Enums.GraphIcons.None Or _showIcons = Enums.GraphIcons.OneValue Then showAllZero = False
         If _showIcons = Enums.GraphIcons.None Or _showIcons = Enums.GraphIcons.AllZero Then showOneValue = False
-        If picAllZero.Visible = showAllZero And picOneValue.Visible = showOneValue Then
+        If picAllZero.Visible = showAllZero And picOneValue.Visible = showOneValue And picBoth.Visible = (showAllZero And showOneValue) Then
             ' nothing to do
         Else
             ' When both apply, only the combined icon is shown.
