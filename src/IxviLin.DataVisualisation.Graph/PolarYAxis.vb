@@ -139,6 +139,8 @@ Public Class PolarYAxis
       ReCalculate()
     Catch ex As Exception
     End Try
+    _caledTiks = Nothing
+
 
   End Sub
 
@@ -256,9 +258,11 @@ Public Class PolarYAxis
     'Let DoPaint do the actual work
     _pnlArea.Text = "Print"
     _pnlArea.Enabled = True
+    _caledTiks = Nothing
     ' This overwrites _pnlArea with print geometry. The next screen paint copies the control's own
     ' size back.
     DoPaint(sender, e.Graphics)
+    _caledTiks = Nothing
     'Change back the Pen colors
     _penAxis1A.Color = clrA1
     _penAxis1B.Color = clrA2
