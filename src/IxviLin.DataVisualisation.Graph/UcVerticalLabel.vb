@@ -89,6 +89,7 @@ Partial Public Class UcVerticalLabel
       ltrGraph.DrawString(_text, Font, brs, -1, -1)
     End If
 
+    brs.Dispose()
     ltrGraph = Nothing
 
   End Sub
