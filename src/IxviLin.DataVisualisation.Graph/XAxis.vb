@@ -135,6 +135,8 @@ Public Class XAxis
         ' Text as "Print"; every later paint sees "Paint" and sets it False.
         _pnlArea.Enabled = Not _pnlArea.Text = "Paint"
         _pnlArea.Text = "Paint"
+        ' The area may have changed size, so the scale is rebuilt for it.
+        _scaleFactor = 0
 
         DoPaint(sender, e.Graphics)
 
@@ -467,6 +469,7 @@ Public Class XAxis
         _pnlArea.DockPadding.Top = _pnlPrint.DockPadding.Top
         _pnlArea.DockPadding.Left = _pnlPrint.DockPadding.Left
         _pnlArea.DockPadding.Right = _pnlPrint.DockPadding.Right
+        _scaleFactor = 0
 
         Dim clrBackUp1 As Color      ' backup of color
         Dim dshBackUp1 As Drawing2D.DashStyle  ' backup of dash style
