@@ -634,8 +634,8 @@ Public Class XAxis
     Public Property CurveDashPattern() As Single()
 
         Get
-            ' Returns the pattern only at run time; in design mode it returns Nothing.
-            If ActuallyRunning Then
+            ' Returns the pattern only at run time; in design mode or for a solid line it returns Nothing.
+            If ActuallyRunning AndAlso _penAxis1.DashStyle <> Drawing2D.DashStyle.Solid Then
                 Return (_penAxis1.DashPattern)
             Else
                 Return Nothing

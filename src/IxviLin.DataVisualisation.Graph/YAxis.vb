@@ -132,7 +132,7 @@ Public Class YAxis
     End Property
     Public Property CurveDashPattern() As Single()
         Get
-            If ActuallyRunning Then
+            If ActuallyRunning AndAlso _penAxis1.DashStyle <> Drawing2D.DashStyle.Solid Then
                 Return _penAxis1.DashPattern
             Else
                 Return Nothing
@@ -349,6 +349,8 @@ Public Class YAxis
             _penAxis1.DashStyle = Drawing2D.DashStyle.Solid
         End If
         _pnlArea.Text = "Paint"
+        ' The area may have changed size, so the scale is rebuilt for it.
+        _scaleFactor = 0
         DoPaint(sender, e.Graphics)
         If _noColor Then
             _penAxis1.Color = clColor
@@ -413,7 +415,7 @@ Public Class YAxis
                         .DrawLine(_penAxis2, sngXRight, sngTop, sngXRight, _pnlArea.Location.Y)
                     End If
                 Else
-                    sngTop = _pnlArea.Location.Y + _width + _offset
+                    sngTop = _width + _offset
                     If _width > ArrowTipLength(_penAxis1) Then
                         .DrawLine(_penAxis1, sngXRight, _pnlArea.Location.Y + sngTop, sngXRight, _pnlArea.Location.Y + _offset + ArrowTipLength(_penAxis1))
                         .DrawLine(_penAxis2, sngXRight, _pnlArea.Location.Y + _offset + CSng(0.8 * _width), sngXRight, _pnlArea.Location.Y + _offset + Math.Max(CSng(0.2 * _width), ArrowTipLength(_penAxis1)))
@@ -519,7 +521,11 @@ Public Class YAxis
         _penAxis1.DashStyle = Drawing2D.DashStyle.Solid
         _pnlArea.Text = "Print"
         _pnlArea.Enabled = True
+        ' A zero factor makes DoPaint rescale the ticks for the print geometry.
+        _scaleFactor = 0
         DoPaint(sender, e.Graphics)
+        ' Zeroed again so the next screen paint rescales for the screen geometry.
+        _scaleFactor = 0
         _penAxis1.Color = objColor
         _penAxis1.DashStyle = objDashStyle
         If objDashStyle = Drawing2D.DashStyle.Custom Then _penAxis1.DashPattern = sngDashStyle
