@@ -112,13 +112,13 @@ Friend Module ModDraw
                 'if specified, snap to integer tiks (this can omit negative tiks!)
                 If boolIntOnly = True AndAlso dblBegin < 1 Then dblBegin = 1.0
                 'Rond het eerste nummer af naar boven
-                intBegin = CInt(Math.Ceiling(sngMin / dblBegin))
+                intBegin = CInt(Math.Floor(sngMin / dblBegin)) + 1
                 'Bereken het eerste getekende nummer
                 dblTikVal = intBegin * dblBegin
                 'Bereken het aantal getekende units
-                intBegin = CInt(sngRange / dblBegin)
-                ' The array holds two endpoint slots plus intBegin - 1 interior ticks. CInt
-                ' rounds, so the last interior tick can fall close to or past sngMax.
+                ' These are the steps from dblTikVal up to, but not at, sngMax.
+                intBegin = CInt(Math.Ceiling((sngMax - dblTikVal) / dblBegin - 0.0001))
+                ' The array holds two endpoint slots plus intBegin - 1 interior ticks.
                 intBegin += 1
                 'Stel de eerste en laatste waarde gelijk aan respectivelijk de minimum en maxima
                 ReDim sngTiks(intBegin)
@@ -206,7 +206,7 @@ Friend Module ModDraw
         If isElements Then
             If iTikEnd <> iTikBegin Then
                 'If velocity point is not the last tik, remove label in the corner
-                If Not MoreMath.IsApproximatelyEqual(liTiks.Item(liTiks.Count - 1).Y, liTiks.Item(liTiks.Count - 2).Y + 1) Then
+                If liTiks.Count > 1 AndAlso Not MoreMath.IsApproximatelyEqual(liTiks.Item(liTiks.Count - 1).Y, liTiks.Item(liTiks.Count - 2).Y + 1) Then
                     liTiks.Item(liTiks.Count - 1) = New PointF(liTiks.Item(liTiks.Count - 1).X, -1)
                 End If
                 If iTikEnd > iTikBegin Then
@@ -457,6 +457,8 @@ Friend Module ModDraw
                 End With
             Next i
         End With
+        fnt.Dispose()
+        sbr.Dispose()
 
     End Sub
 
@@ -501,6 +503,8 @@ Friend Module ModDraw
                 End With
             Next i
         End With
+        fnt.Dispose()
+        sbr.Dispose()
     End Sub
 
     Friend Sub PlotPoly(groPointer As Graphics)
@@ -567,6 +571,10 @@ Friend Module ModDraw
                 End With
             Next i
         End With
+        pth.Dispose()
+        pen.Dispose()
+        fnt.Dispose()
+        sbr.Dispose()
     End Sub
 
     Friend Sub PlotBend(groPointer As Graphics)

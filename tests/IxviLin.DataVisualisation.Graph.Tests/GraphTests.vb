@@ -143,11 +143,14 @@ Public Class GraphTests
     <InlineData(0, 7, 1)>
     <InlineData(0, 12, 2)>
     <InlineData(3, 40, 5)>
+    <InlineData(0, 37, 5)>
     Public Sub CalculateTiks_StepsOf1Or2Or5(min As Single, max As Single, stepSize As Single)
         Dim tiks() As Single = Nothing
         ModDraw.CalculateTiks(tiks, min, max, 600, 75) ' room for 8 ticks
         Assert.Equal(min, tiks.First())
         Assert.Equal(max, tiks.Last())
+        Assert.InRange(tiks(1) - min, 0.0001, stepSize)
+        Assert.InRange(max - tiks(tiks.Length - 2), 0.0001, stepSize)
         For i = 2 To tiks.Length - 2
             Assert.Equal(stepSize, tiks(i) - tiks(i - 1), 4)
         Next
