@@ -26,6 +26,7 @@ Friend Module ModGeneral
         pth.CloseAllFigures()
         'Maak een customlinecap
         ArrowTip = New CustomLineCap(Nothing, pth)
+        pth.Dispose()
         'Bepaal de maximum net breedte
         ArrowTip.StrokeJoin = LineJoin.Miter
         'Hoe breed de cap is ten opzichte van de cap breedte
@@ -106,6 +107,9 @@ Friend Module ModGeneral
             .FillRectangle(Brushes.WhiteSmoke, (szeSize.Width - szeText.Width) / 2, (szeSize.Height - szeText.Height) / 2, szeText.Width, szeText.Height)
             .DrawString(strMessage, fntError, sbrRed, (szeSize.Width - szeText.Width) / 2, (szeSize.Height - szeText.Height) / 2)
         End With
+        penRed.Dispose()
+        sbrRed.Dispose()
+        fntError.Dispose()
     End Sub
 
     Friend Function PointFNaN(pntTest As PointF) As Boolean
