@@ -39,6 +39,11 @@ Public Class StartTests
             Assert.Null(InstanceContainer.KeyModule.Heartbeat.Handle)
             Assert.Contains("ErrorMsg: IxviLin can not start: no valid licence was found.", LogText().Substring(logBefore))
         End Using
+
+        ' A second start that reaches a first one still at its licence check leaves that one running.
+        Dim portal As Object = Activator.CreateInstance(GetType(FormLicenseSelect).Assembly.GetType("IxviLin.App.Portal.My.MyApplication"), True)
+        portal.GetType().GetMethod("MyApplication_StartupNextInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(portal, {portal, New StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({"x.plex"}), True)})
     End Sub
 
     <Theory>

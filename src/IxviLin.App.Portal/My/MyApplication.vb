@@ -158,7 +158,9 @@ Partial Friend Class MyApplication
     Private Sub MyApplication_StartupNextInstance(ByVal sender As Object, ByVal e As StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
         EventLogger.LogVerbose("MyApplication_StartupNextInstance")
         ' IsSingleInstance is True, so a second launch lands here in the running instance.
-        _app.HandleApplicationStartupNextInstance(sender, e)
+        If _app IsNot Nothing Then
+            _app.HandleApplicationStartupNextInstance(sender, e)
+        End If
     End Sub
 
     Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs) Handles Me.UnhandledException
@@ -254,6 +256,7 @@ Partial Friend Class MyApplication
         Dim y As Integer = _frmMain.Location.Y + _frmMain.Height - frmPCL.Height
         frmPCL.Location = New Point(x, y)
         frmPCL.ShowDialog(CType(_frmMain, IWin32Window))
+        frmPCL.Dispose()
 
         ' The flag is set only while the modal dialog is open.
         GlobalSettings.Instance.IsExecutingPcl = False
