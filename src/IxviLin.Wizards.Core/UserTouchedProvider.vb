@@ -135,6 +135,11 @@ Public Class UserTouchedProvider
     End Function
     Public Sub SetWatchForUserTouch(ByVal ctrl As Control, ByVal value As Boolean)
         _watchForUserTouch(ctrl) = value
+        If TypeOf ctrl Is TextBoxBase Then
+            RemoveHandler CType(ctrl, TextBoxBase).TextChanged, AddressOf OnValueChanged
+        ElseIf TypeOf ctrl Is UltraWinEditors.TextEditorControlBase Then
+            RemoveHandler CType(ctrl, UltraWinEditors.TextEditorControlBase).ValueChanged, AddressOf OnValueChanged
+        End If
         If (value = True) Then
             If TypeOf ctrl Is TextBoxBase Then
                 AddHandler CType(ctrl, TextBoxBase).TextChanged, AddressOf OnValueChanged
