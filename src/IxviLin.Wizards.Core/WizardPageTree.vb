@@ -309,7 +309,7 @@ Public Class WizardPageTree
             BuildList(True)
             ' selection changes of treelist is disallowed in EditItem Mode,
             ' so nothing changes in tree if you don't select row
-            If Not selectedRow.Equals(GetSelectedNodeRow()) Then
+            If IsNothing(selectedRow) OrElse Not selectedRow.Equals(GetSelectedNodeRow()) Then
                 SetSelected(selectedRow)
             End If
         End If
