@@ -352,7 +352,7 @@ Partial Class PRNSELLayoutPage
         Me.TableLayoutPanel1.ColumnCount = 2
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 49.23077!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.76923!))
-        Me.TableLayoutPanel1.Controls.Add(Me.UltraCheckEditor1, 1, -1)
+        Me.TableLayoutPanel1.Controls.Add(Me.UltraCheckEditor1, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.UltraLabel1, 0, 2)
         Me.TableLayoutPanel1.Controls.Add(Me.btnUp, 1, 2)
         Me.TableLayoutPanel1.Controls.Add(Me.btnDown, 1, 3)
@@ -429,7 +429,7 @@ Partial Class PRNSELLayoutPage
         Me.TableLayoutPanel2.ColumnCount = 2
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 6.923077!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 93.07692!))
-        Me.TableLayoutPanel2.Controls.Add(Me.UltraOptionSet1, 1, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.UltraOptionSet1, 0, 1)
         Me.TableLayoutPanel2.Controls.Add(Me.UltraLabel2, 0, 0)
         Me.TableLayoutPanel2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel2.Location = New System.Drawing.Point(3, 16)
