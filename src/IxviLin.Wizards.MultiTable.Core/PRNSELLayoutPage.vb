@@ -16,6 +16,7 @@ Public Class PRNSELLayoutPage
     Protected _listOfFunctions As List(Of Integer)
     Protected _tableNodes As List(Of Infragistics.Win.UltraWinTree.UltraTreeNode)
     Protected _lastMouseDownPoint As System.Drawing.Point
+    Private _sortingTree As Boolean
 
     Protected WithEvents _dropTreeFilter As DropTreeFilter = New DropTreeFilter()
 
@@ -264,7 +265,8 @@ Public Class PRNSELLayoutPage
                     For Each row In rows
                         ' Node keys are the table names. GetNodeByKey and Rows.Find elsewhere rely
                         ' on the same rule, so a node with any other key breaks the custom order.
-                        newNodes.Add(Me.trList.Nodes.Item(row.Item("table_name")))
+                        node = TryCast(.GetNodeByKey(CStr(row.Item("table_name"))), TableNode)
+                        If Not IsNothing(node) Then newNodes.Add(node)
                     Next
                     _tableNodes = newNodes
                 Case Else ' Table_Seq asc, Function_Seq(10000/32000, 1.3) asc
@@ -279,7 +281,9 @@ Public Class PRNSELLayoutPage
             If Not updating Then .EndUpdate()
         End With
 
+        _sortingTree = True
         LayoutSequenceChanged()
+        _sortingTree = False
 
     End Sub
 
@@ -869,10 +873,10 @@ Public Class PRNSELLayoutPage
                     uti.Current.Selected = True
                 End While
                 With UltraOptionSet1
-                    ' Setting index 2 raises ValueChanged, which stores layout_sequence 2 without
-                    ' re-sorting, so the manual order is kept.
-                    If .CheckedIndex <> 2 Then
-                        .CheckedIndex = 2
+                    ' Selecting the last option (custom order) raises ValueChanged, which stores
+                    ' layout_sequence 2 without re-sorting, so the manual order is kept.
+                    If .CheckedIndex <> .Items.Count - 1 Then
+                        .CheckedIndex = .Items.Count - 1
                     End If
                 End With
                 LayoutSequenceChanged()
@@ -901,6 +905,8 @@ Public Class PRNSELLayoutPage
 
         btnSaveDefinition.Enabled = True
 
+        If _sortingTree Then Exit Sub
+
         With UltraOptionSet1
             If DirectCast(_wizardForm.WizardCommunicator, PRNSELWizard).PRNSELMode = PRNSELMode.Generate Then
                 If .CheckedIndex = 1 Then
@@ -908,10 +914,11 @@ Public Class PRNSELLayoutPage
                 End If
                 .CheckedIndex = 1
             Else
-                ' Outside Generate mode the selected option is not changed here.
+                ' Outside Generate mode custom order is index 2.
                 If .CheckedIndex = 2 Then
                     Exit Sub
                 End If
+                .CheckedIndex = 2
             End If
         End With
     End Sub
@@ -953,8 +960,8 @@ Public Class PRNSELLayoutPage
                     utn = uti.Current
                 End While
                 With UltraOptionSet1
-                    If .CheckedIndex <> 2 Then
-                        .CheckedIndex = 2
+                    If .CheckedIndex <> .Items.Count - 1 Then
+                        .CheckedIndex = .Items.Count - 1
                     End If
                 End With
                 LayoutSequenceChanged()
