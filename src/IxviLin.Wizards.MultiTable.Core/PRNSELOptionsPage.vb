@@ -478,6 +478,7 @@ Public Class PRNSELOptionsPage
         With UltraOptionSet1
             Dim intNewIndex As Integer = -1
             .BeginUpdate()
+            .CheckedIndex = -1
             For Each drRow As DataRow In Me.GetSelectedNodeRows
                 intNewIndex = CType(drRow.Item("row_selection"), Integer)
                 If .CheckedIndex < 0 Then
