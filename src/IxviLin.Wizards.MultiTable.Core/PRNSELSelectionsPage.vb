@@ -959,6 +959,7 @@ Public Class PRNSELSelectionsPage
             ' An upper bound of -1 means no row matched.
             If foundRows.GetUpperBound(0) < 0 Then
                 MsgBox("Error: Unable to load selected definition, please contact the developer.")
+                dlgLoadDefinition.Dispose()
                 Exit Sub
             End If
 
