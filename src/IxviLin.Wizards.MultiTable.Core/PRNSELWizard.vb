@@ -322,6 +322,7 @@ Public Class PRNSELWizard
             ' kept.
             Throw New Exception(ex.Message)
         End Try
+        wzf.Dispose()
 
         ' Every dialog result other than OK, closing the window included, counts as Cancelled.
         If wizardDialogResult = System.Windows.Forms.DialogResult.OK Then
@@ -374,6 +375,10 @@ Public Class PRNSELWizard
                     Throw New Exception("Error: unable to save the definition, please contact the developer.")
                 End If
 
+                If IsNothing(definitionRow) Then
+                    Return result
+                End If
+
                 ' Check for changes
                 If IsNothing(selectedTables.GetChanges) AndAlso definitionRow.RowState = DataRowState.Unchanged Then
                     Return result
@@ -383,11 +388,12 @@ Public Class PRNSELWizard
                 If MsgBox("Do you want to save the changes to the Multi Table definition?", MsgBoxStyle.YesNo, "Save Multi Table Definition") = MsgBoxResult.Yes Then
                     ' This form is never shown. It is only started so that SaveDefinition can run
                     ' against this wizard's data.
-                    Dim wzf As New PRNSELWizardForm(PRNSELMode.Unknown) ' a fresh start
-                    Call wzf.StartTheWizard(Me)
+                    Using wzf As New PRNSELWizardForm(PRNSELMode.Unknown) ' a fresh start
+                        Call wzf.StartTheWizard(Me)
 
-                    ' Do the actual work here
-                    Call wzf.SaveDefinition(definitionRow, selectedTables)
+                        ' Do the actual work here
+                        Call wzf.SaveDefinition(definitionRow, selectedTables)
+                    End Using
                 End If
 
             End If
@@ -615,6 +621,7 @@ Public Class PRNSELWizard
             For Each tName As String In tableNames
                 ' The table name is joined into the SQL text, so it must be a plain table
                 ' identifier.
+                If Not IsNothing(adapter) Then adapter.Dispose()
                 adapter = New OleDbDataAdapter("SELECT * FROM " & tName, My.Settings.SoilModelConnectionString)
                 If Not _tableDictionaryPerCategory(tableCategory).ContainsKey(tName) Then
                     _tableDictionaryPerCategory(tableCategory).Add(tName, New DataTable(tName))
@@ -650,6 +657,7 @@ Public Class PRNSELWizard
 
         Catch ex As Exception
             Call MsgBox("Error occured")
+            Throw
         Finally
             If Not IsNothing(adapter) Then adapter.Dispose()
         End Try
@@ -657,17 +665,19 @@ Public Class PRNSELWizard
     End Sub
 
     Friend Sub SendTablesToXML(xmlFile As String, tableCategory As TableCategories)
-        ' Append creates the file if it is missing and otherwise writes after the existing
-        ' content. Several calls therefore concatenate their XML into one file.
-        Dim xFile As New FileStream(xmlFile, FileMode.Append) ' Notice Append
+        ' Create replaces any existing file, so the file holds one XML document with all tables
+        ' of the category.
+        Dim xFile As New FileStream(xmlFile, FileMode.Create)
         Try
+            Dim xSet As New DataSet("DocumentElement")
             For Each tName As String In _tableDictionaryPerCategory(tableCategory).Keys
                 If _tableDictionaryPerCategory(tableCategory).ContainsKey(tName) Then
-                    ' IgnoreSchema writes no schema, so column types are inferred again when the
-                    ' file is read.
-                    _tableDictionaryPerCategory(tableCategory)(tName).WriteXml(xFile, XmlWriteMode.IgnoreSchema)
+                    xSet.Tables.Add(_tableDictionaryPerCategory(tableCategory)(tName).Copy())
                 End If
             Next
+            ' IgnoreSchema writes no schema, so column types are inferred again when the
+            ' file is read.
+            xSet.WriteXml(xFile, XmlWriteMode.IgnoreSchema)
         Catch ex As Exception
             Call MsgBox("Error writing entire data set to XML file " & xmlFile)
         Finally
@@ -704,7 +714,16 @@ Public Class PRNSELWizard
         Try
             For Each tName As String In tableNames
                 If Not _tableDictionaryPerCategory(tableCategory).ContainsKey(tName) Then
-                    _tableDictionaryPerCategory(tableCategory).Add(tName, New DataTable(tName))
+                    ' The columns of a new table are inferred by reading the file into a DataSet.
+                    Dim inferred As New DataSet()
+                    inferred.ReadXml(fs)
+                    fs.Position = 0
+                    If inferred.Tables.Contains(tName) Then
+                        _tableDictionaryPerCategory(tableCategory).Add(tName, inferred.Tables(tName).Clone())
+                    Else
+                        _tableDictionaryPerCategory(tableCategory).Add(tName, New DataTable(tName))
+                        Continue For
+                    End If
                 Else
                     _tableDictionaryPerCategory(tableCategory)(tName).Clear()
                 End If

@@ -331,6 +331,7 @@ Public Class SoilModelWizard
                     End If
                     wizardPage1 = Nothing
                 Next
+                wizards.Dispose()
             End If
             wizards = Nothing
             ' A full garbage collection runs after the pages are disposed.
