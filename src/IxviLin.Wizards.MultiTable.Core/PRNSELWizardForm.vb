@@ -112,11 +112,16 @@ Public Class PRNSELWizardForm : Inherits IxviLin.Wizards.Core.WizardForm
      definitionRow = newDefinitionRow
     End If
 
+    ' Tables taken out before the save as stay with the stored original, so no delete is sent.
+    For Each deletedRow As DataRow In selectedTables.Select(Nothing, Nothing, DataViewRowState.Deleted)
+     deletedRow.AcceptChanges()
+    Next
     ' Select() returns an array of current rows, so rows can be removed and added inside the loop.
     ' Deleted rows are not included, so the Else branch handles Modified rows.
     For Each selectedTableRow As DataRow In selectedTables.Select()
      If selectedTableRow.RowState = DataRowState.Added Then
-      ' Keep as is
+      ' Keep as added, under the current definition
+      selectedTableRow.SetParentRow(definitionRow)
      ElseIf selectedTableRow.RowState = DataRowState.Unchanged Then
       selectedTableRow.SetAdded()
       selectedTableRow.SetParentRow(definitionRow)
@@ -526,8 +531,9 @@ Friend Class TableNode : Inherits UltraTreeNode
  End Function
 
  ''' <summary>
- ''' The result is the parent's result, plus all descendants of earlier siblings, plus the sibling
- ''' index. For example, a second root node after a root with two children gets 0 + 2 + 1 = 3.
+ ''' The result is the parent's result plus one for the parent itself (if any), plus all descendants
+ ''' of earlier siblings, plus the sibling index. For example, a second root node after a root with
+ ''' two children gets 0 + 2 + 1 = 3.
  ''' Nothing gives 0.
  ''' </summary>
  Friend Shared Function GetAbsoluteIndexInTree(ByRef t As UltraTreeNode) As Integer
@@ -535,6 +541,7 @@ Friend Class TableNode : Inherits UltraTreeNode
    Return 0
   Else
    Dim result As Integer = GetAbsoluteIndexInTree(t.Parent)
+   If Not IsNothing(t.Parent) Then result += 1
    For i As Integer = 0 To t.Index - 1
     result += GetNumberOfChilds(t.ParentNodesCollection.Item(i))
    Next

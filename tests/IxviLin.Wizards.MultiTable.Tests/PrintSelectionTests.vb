@@ -166,6 +166,37 @@ Public Class PrintSelectionTests
                   [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
             Assert.Equal({"ORIGIN", "DIAM"}, main.RunPrintSelection(PRNSELMode.Print, preview:=False).Select(Function(t) t.TableName))
+
+            ' Changed, then saved under a new name: the copy holds the tables as chosen, the original stays as stored.
+            Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(Find(Of Control)(f, "PRNSELSelectionsPage"), "btnLoadDefinition")),
+                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
+                         Sub(f)
+                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
+                             Click(f, "btnOK")
+                         End Sub),
+                  [When](Function(f) TypeOf f Is PRNSELWizardForm,
+                         Sub(f)
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("ORIGIN").CheckedState = CheckState.Unchecked
+                             Tree(f, "PRNSELSelectionsPage").GetNodeByKey("POLYDIF").CheckedState = CheckState.Checked
+                             Click(f, "btnNext")
+                             Click(f, "btnNext")
+                             Tree(f, "PRNSELLayoutPage").SelectedNodes.Clear()
+                             Tree(f, "PRNSELLayoutPage").GetNodeByKey("POLYDIF").Selected = True
+                             Click(Find(Of Control)(f, "PRNSELLayoutPage"), "btnUp")
+                             Click(f, "btnFinish")
+                         End Sub),
+                  [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.Yes),
+                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
+                         Sub(f)
+                             Find(Of Control)(f, "UltraComboEditor1").Text = "Pipe first"
+                             Click(f, "btnOK")
+                         End Sub))
+            main.RunPrintSelection(PRNSELMode.Print, preview:=False)
+            Dim stored As New DataTable()
+            Using adapter As New OleDbDataAdapter("SELECT d.PRNSEL_name || ' ' || s.table_name FROM t0_SelectedTables s JOIN t0_PRNSELDefinition d ON d.PRNSEL_id = s.PRNSEL_id ORDER BY 1", main.Project.ConnectionString)
+                adapter.Fill(stored)
+            End Using
+            Assert.Equal({"Nodes only DIAM", "Nodes only ORIGIN", "Pipe first DIAM", "Pipe first POLYDIF"}, stored.Select().Select(Function(r) r(0).ToString()))
             main.CloseProject(False)
             IO.File.Delete(file)
             IO.File.Delete(workbook)
