@@ -269,6 +269,7 @@ Friend Class dialogPRNSELDefinition
                 Me._PRNSELDefinitions2 = Me._dataLayerSecondary.GetMeData("t0_PRNSELDefinition")
             Catch ex As Exception
                 Me._unableToOpenSecondary = True
+                MsgBox("Loading definitions from Secondary Database failed: " & ex.Message)
             End Try
         End If
 
@@ -416,7 +417,7 @@ Friend Class dialogPRNSELDefinition
 
                 Select Case meaning
                     Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind, Settings.ShortcutMeaning.HelpToc
-                        Dim iFrm As New Form
+                        Dim iFrm As Form = Me
                         Dim topic As String = Nothing
                         Select Case CType(Me._wizardForm.WizardCommunicator, PRNSELWizard).PRNSELMode
                             Case PRNSELMode.Print
