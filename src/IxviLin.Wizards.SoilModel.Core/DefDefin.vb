@@ -99,6 +99,8 @@ Public Class DefDefin
         _soilPoints.Clear()
         For Each soilPointRow In _dataManagerSoilModel.GetMeData("x0_SoilPoints").Rows
 
+            point = Nothing
+
             '// Clear the place holders from the datatable
             ClearPlaceholders(soilPointRow)
 
@@ -815,7 +817,7 @@ Public Class DefDefin
                                     resultRow("Sq") = SigFig(point.Sq(EnumSoilType.Sand), _sf_)
                                     resultRow("dq") = SigFig(point.dq(EnumSoilType.Sand), _sf_)
                                     resultRow("phi0") = SigFig(point.PhiSandPipeaxis1DBelow, _sf_)
-                                    resultRow("H*") = SigFig(point.HeightSoilGroundPipetop + 0.5 * point.PipePoint.Diameter / lengthMult, _sf_)
+                                    resultRow("H*") = SigFig((point.HeightSoilGroundPipetop + 0.5 * point.PipePoint.Diameter) / lengthMult, _sf_)
                                     resultRow("Pwe") = SigFig(point.CalcSoilRVS / tabType, _sf_)
                                 End If
                                 wizardTables("do_" & table.ToString).Rows.Add(resultRow)
@@ -868,7 +870,7 @@ Public Class DefDefin
                                             resultRow("dq") = SigFig(point.dq(EnumSoilType.Clay), _sf_)
                                             resultRow("phi0") = SigFig(point.PhiDrainedClayPipeaxis1DBelow, _sf_)
                                             resultRow("c") = SigFig(point.CohesionDrained1DBelow / tabType, _sf_)
-                                            resultRow("H*") = SigFig(point.HeightSoilGroundPipetop + 0.5 * point.PipePoint.Diameter / lengthMult, _sf_)
+                                            resultRow("H*") = SigFig((point.HeightSoilGroundPipetop + 0.5 * point.PipePoint.Diameter) / lengthMult, _sf_)
                                         End If
                                     End If
 
