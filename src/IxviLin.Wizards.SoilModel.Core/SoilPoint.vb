@@ -927,8 +927,10 @@ Public Class SoilPoint
 
                             Dim d As Double = _pipePoint.Diameter
                             Dim sand As Double = GetErealForDepth(_pipePoint.GLevel, _pipePoint.ZTop, _pipePoint.ZTop, EnumSoilType.NotDefined)
-                            Dim teller As Double = DoubleExtensions.ToDouble(m) * (1 - DoubleExtensions.ToDouble(vGroundPipeAxis) ^ 2)
-                            sv = sand / (teller * Math.Sqrt(DoubleExtensions.ToDouble(l * d)))
+                            Dim lT As Double = Math.PI / Math.Pow(d * _iteratedkvT / (4 * _pipePoint.Epipe * DoubleExtensions.ToDouble(Ib)), 0.25)
+                            Dim mT As Double = (52.31 + lT / d) / (51.9 + 3.596 * lT / d)
+                            Dim teller As Double = mT * (1 - DoubleExtensions.ToDouble(vGroundPipeAxis) ^ 2)
+                            sv = sand / (teller * Math.Sqrt(lT * d))
                             _iterationCounter += 1
                             If Math.Abs(sv - _iteratedkvT) <= 0.00000001 OrElse _iterationCounter > 100 Then
                                 _iterationCounter = 0
