@@ -1447,6 +1447,8 @@ Public Class SoilPoint
                         For Each sp As SoilProfileLayer In _soilProfile.GetSoilLayersByRangeAndType(zTop, zBottom, EnumSoilType.Sand)
                             Dim zT As Double = Math.Min(sp.ZTop, zTop)
                             Dim zB As Double = Math.Max(sp.ZBottom, zBottom)
+                            ' The lowest layer in range counts down to zBottom, as in GetHeight.
+                            If sp.Equals(_soilProfile.GetSoilLayersByRange(zTop, zBottom).Last()) Then zB = zBottom
                             Dim ereal As Double = GetErealForDepth(zTop, zBottom, zReference, EnumSoilType.Sand)
                             Dim h As Double = zT - zB
                             Dim p As Double = sp.GetPhiValueForEreal(ereal)

@@ -251,8 +251,8 @@ Public Class SoilProfile
     Dim layerTop As Double
     Dim layerBottom As Double
     Dim layerHeight As Double
-    Dim zt As Double = zTop
-    Dim zb As Double = zBottom
+    Dim zt As Double = zTop.GetValueOrDefault(Double.MaxValue)
+    Dim zb As Double = zBottom.GetValueOrDefault(Double.MinValue)
     Dim layers As List(Of SoilProfileLayer)
     If soilType > 0 Then
       layers = GetSoilLayersByRangeAndType(zt, zb, soilType)
@@ -266,6 +266,11 @@ Public Class SoilProfile
     For Each item In layers
       layerTop = Math.Min(item.ZTop, zt)
       layerBottom = Math.Max(item.ZBottom, zb)
+      If zBottom.HasValue AndAlso item.Equals(_soilLayers(_soilLayers.Count)) Then
+        If item.ZBottom > zb Then
+          layerBottom = zb
+        End If
+      End If
       layerHeight = layerTop - layerBottom
       sumHeight = sumHeight + layerHeight
       sum = sum + layerHeight * item(soilValueName)
