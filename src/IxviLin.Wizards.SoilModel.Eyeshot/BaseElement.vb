@@ -180,6 +180,9 @@ Friend Structure ElementData
             '        I = J = Z-axis x VecAxis / length VecJ
             ' ************************************************************
             VecJ = Vector3D.Cross(VecAxis, Vector3D.AxisZ)
+            If VecJ.IsZero Then
+                VecJ = New Vector3D(1, 1, 0)
+            End If
             VecJ.Normalize()
 
             ' ************************************************************
@@ -217,7 +220,7 @@ Friend Structure ElementData
 
         VecK.Normalize()
 
-        Return New Plane(_endPoint, VecK, VecJ)
+        Return New Plane(CType(_endPoint.Clone, Point3D), VecK, VecJ)
 
     End Function
 
@@ -274,6 +277,9 @@ Friend Structure ElementData
             '        I = J = Z-axis x VecAxis / length VecJ
             ' ************************************************************
             VecJ = Vector3D.Cross(VecAxis, Vector3D.AxisZ)
+            If VecJ.IsZero Then
+                VecJ = New Vector3D(1, 1, 0)
+            End If
             VecJ.Normalize()
 
             ' ************************************************************
@@ -854,6 +860,10 @@ Friend MustInherit Class ElementBase
         VecTemp += PlStartPoint
 
         VecJ = Vector3D.Cross(axisVector, Vector3D.AxisZ)
+
+        If VecJ.IsZero Then
+            VecJ = New Vector3D(1, 1, 0)
+        End If
 
         VecJ.Normalize()
 
