@@ -134,7 +134,11 @@ Friend Class PageProfile
 
             ' The profile_id column holds either a real profile ID or one of the
             ' EnumSoilProfileDataType markers, so both are compared as the same integer.
-            profileID = CInt(dr("profile_id"))
+            If IsNothing(dr) Then
+                profileID = EnumSoilProfileDataType.NotDefined
+            Else
+                profileID = CInt(dr("profile_id"))
+            End If
             ' Get the relevant data for this point
             Select Case profileID
                 Case EnumSoilProfileDataType.EmptyProfileAfterThisNode, _
@@ -461,7 +465,7 @@ Friend Class PageProfile
                 newMesh.ApplyMaterial("Blank", textureMappingType.Planar, 1, 1)
             Case EnumSoilProfileDataType.NotDefined
                 ' Profile not defined
-                newMesh = lineTemp.ExtrudeAsMesh(widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
+                newMesh = lineTemp.ExtrudeAsMesh(If(soilPointType = EnumSoilPointType.ToPipePoint, -1, If(soilPointType = EnumSoilPointType.AtPipePoint, 2, 1)) * widthFactor * (_nodeInfo.Diameter + specialOffsetHeight) * _nodeInfo.XVector _
                                                  , _nodeInfo.Diameter / 100)
                 newMesh2 = CType(newMesh.Clone, Mesh)
                 newMesh2.FlipNormal()
