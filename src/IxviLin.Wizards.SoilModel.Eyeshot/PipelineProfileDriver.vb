@@ -212,7 +212,7 @@ Public Class PipelineProfileDriver
     End Sub
 
     Public Function IsSelectedIdent(ByVal identName As String) As Boolean
-        Dim page As PageAtNode = DirectCast(_nodePageCollection(identName), PageAtNode)
+        Dim page As PageAtNode = If(_nodePageCollection.Contains(identName), DirectCast(_nodePageCollection(identName), PageAtNode), Nothing)
         If Not IsNothing(page) Then
             Return page.Entities.Item(0).Selected
         Else
@@ -465,10 +465,10 @@ Public Class PipelineProfileDriver
             (VisualisationAddInsController.GetPipelineDirectionArrow(startPoint, endPoint, ident.Diameter))
 
 
-        index = ident.NodeNumber - 1
-        ' Walks forward by the same three-diameter rule. The last element is never checked
-        ' because the loop stops at Count - 1.
-        Do While index < _pipeline.Elements.Count - 1
+        index = ident.NodeNumber - _pipeline.FirstNodeNr
+        ' Walks forward by the same three-diameter rule, up to and including the last
+        ' element.
+        Do While index < _pipeline.Elements.Count
 
             el = _pipeline.Elements(index)
 
