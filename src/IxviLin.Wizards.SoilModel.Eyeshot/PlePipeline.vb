@@ -647,7 +647,7 @@ Public Class PlePipeline
 
     Public Sub SetAllElementsUnselected()
         For elementIndex As Integer = 0 To _elementList.Count - 1
-            ElementSelected(elementIndex + 1) = False
+            ElementSelected(elementIndex + _firstNodeNr) = False
         Next
     End Sub
 

@@ -200,7 +200,7 @@ Partial Friend Class FormLocationsEditor
             ' tool.
             layerChecked = CType(tlb_PipeConfig.Tools("Layer_" & LAYER3), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
             For sectionNr As Integer = section.BeginElementNr To section.EndElementNr
-                _pipeline.ElementState(sectionNr, layerChecked) = value
+                _pipeline.ElementState(sectionNr - _pipeline.FirstNodeNr + 1, layerChecked) = value
             Next
             ctr_PipeConfig.Invalidate()
         End Set
