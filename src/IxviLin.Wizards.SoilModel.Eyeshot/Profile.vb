@@ -249,20 +249,23 @@ Friend MustInherit Class ProfileLayerEntityBase
 
     Private Function GetLayerMaterial(ByVal layerType As Integer, ByVal layerColor As Color, ByVal tileCount As Integer) As Material
         Dim layerBitmap As Bitmap
+        Dim resourceBitmap As Bitmap
         Select Case layerType
             Case 1
-                layerBitmap = New Bitmap(My.Resources.Zand16)
+                resourceBitmap = My.Resources.Zand16
             Case 2
-                layerBitmap = New Bitmap(My.Resources.Klei16)
+                resourceBitmap = My.Resources.Klei16
             Case 3
-                layerBitmap = New Bitmap(My.Resources.Veen16)
+                resourceBitmap = My.Resources.Veen16
             Case 4
-                layerBitmap = New Bitmap(My.Resources.Grind16)
+                resourceBitmap = My.Resources.Grind16
             Case 5
-                layerBitmap = New Bitmap(My.Resources.Leem16)
+                resourceBitmap = My.Resources.Leem16
             Case Else
-                layerBitmap = New Bitmap(My.Resources.blank)
+                resourceBitmap = My.Resources.blank
         End Select
+        layerBitmap = New Bitmap(resourceBitmap)
+        resourceBitmap.Dispose()
         'change bitmap colors
         For xx = 0 To layerBitmap.Width - 1
             For yy = 0 To layerBitmap.Height - 1
@@ -276,7 +279,12 @@ Friend MustInherit Class ProfileLayerEntityBase
         Next
         ' A W by H image with tileCount 4 becomes 4W by 4H. A tileCount of 0 gives a zero-size
         ' bitmap, which the Bitmap constructor rejects.
-        layerBitmap = RepeatBitmap(layerBitmap, tileCount, tileCount)
+        Dim colouredBitmap As Bitmap = layerBitmap
+        Try
+            layerBitmap = RepeatBitmap(colouredBitmap, tileCount, tileCount)
+        Finally
+            colouredBitmap.Dispose()
+        End Try
 
         ' The name depends only on type and colour, so layers that share both get equal
         ' material names. ApplyMaterial is later passed Description, which is set to the same
