@@ -275,7 +275,9 @@ Public Class ViewportBasic
         Labels.AddRange(stuff.LabelList)
         'drawing the stuff organized per layer, preserving the undo/redo functionality
         For Each vpLayer As Layer In stuff.LayerEntities.Keys
-            Layers.Add(vpLayer)
+            If Not Layers.Contains(vpLayer) Then
+                Layers.Add(vpLayer)
+            End If
             Entities.AddRange(stuff.LayerEntities.Item(vpLayer), vpLayer.Name)
         Next
 
