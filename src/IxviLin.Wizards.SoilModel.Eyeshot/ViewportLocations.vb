@@ -18,6 +18,7 @@ Public Class ViewPortLocations
   Private _previousRotate As Double
   Private ReadOnly _listOfRotations As New List(Of Double)
   Private _currentZoomMode As ViewPortLocations.ZoomMode
+  Private _zoomPlusCursor, _zoomMinusCursor, _rotateXCursor, _rotateYCursor, _rotateZCursor As Cursor
 
 #Region "Initialization"
   Public Sub New()
@@ -542,9 +543,9 @@ Public Class ViewPortLocations
         Case ZoomMode.Plus
           ' The cursor is read from an embedded resource named relative to this type's
           ' namespace.
-          Cursor = New Cursor(Me.[GetType](), "ZoomPlus.cur")
+          Cursor = GetCachedCursor(_zoomPlusCursor, "ZoomPlus.cur")
         Case ZoomMode.Minus
-          Cursor = New Cursor(Me.[GetType](), "ZoomMinus.cur")
+          Cursor = GetCachedCursor(_zoomMinusCursor, "ZoomMinus.cur")
       End Select
     End Set
   End Property
@@ -555,14 +556,19 @@ Public Class ViewPortLocations
       _currentRotateMode = Value
       Select Case (Value)
         Case RotateMode.X
-          Cursor = New Cursor(Me.[GetType](), "RotateX.cur")
+          Cursor = GetCachedCursor(_rotateXCursor, "RotateX.cur")
         Case RotateMode.Y
-          Cursor = New Cursor(Me.[GetType](), "RotateY.cur")
+          Cursor = GetCachedCursor(_rotateYCursor, "RotateY.cur")
         Case RotateMode.Z
-          Cursor = New Cursor(Me.[GetType](), "RotateZ.cur")
+          Cursor = GetCachedCursor(_rotateZCursor, "RotateZ.cur")
       End Select
     End Set
   End Property
+
+  Private Function GetCachedCursor(ByRef cached As Cursor, name As String) As Cursor
+    If cached Is Nothing Then cached = New Cursor(Me.[GetType](), name)
+    Return cached
+  End Function
 
   Private Sub OnToolZoomClicked(sender As Object, e As ToolClickEventArgs)
     If Not IsNothing(e.Tool) Then
