@@ -253,12 +253,6 @@ Partial Friend Class FormLocationsEditor
                 .Add(toolLayerButtonIdentPages)
                 .Add(toolLayerButtonVerticals)
 
-                'Add an optionset to the tools so they can be toggled on/off
-                toolLayerButtonGroundl.OptionSetKey = optionLayers.Key
-                toolLayerButtonWaterl.OptionSetKey = optionLayers.Key
-                toolLayerButtonIdentPages.OptionSetKey = optionLayers.Key
-                toolLayerButtonVerticals.OptionSetKey = optionLayers.Key
-
             End With
             ' This .Tools is the toolbar's own collection, not the manager's.
             With .Tools
