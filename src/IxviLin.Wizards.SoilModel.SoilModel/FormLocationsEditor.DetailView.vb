@@ -70,17 +70,22 @@ Partial Friend Class FormLocationsEditor
 
 							assignSecondProfile = CType(CType(.Items(1), ToolStripMenuItem).DropDownItems(0), ToolStripComboBox)
 							assignSecondProfile.SelectedIndex = -1
+							' The cached items stay disabled from an earlier designer empty profile.
+							assignFirstProfile.Enabled = True
+							.Items(1).Enabled = True
+							.Items(2).Enabled = True
 							' A designer empty profile locks the location: its combo and the
 							' following menu items are disabled.
 							If _currentProfileRows(0)("profile_id").ToString = ProfileId.EMPTY_PROFILE_DESIGNER.ToString Then
 								emptyProfileWasSelected = True
-								CType(CType(.Items(0), ToolStripMenuItem).DropDownItems(0), ToolStripMenuItem).DropDownItems(0).Enabled = False
+								assignFirstProfile.Enabled = False
 								.Items(1).Enabled = False
 								.Items(2).Enabled = False
 							End If
 						Case 2
 							.Items.AddRange(_contextMenuListDictionary.Item(ContextMenuSection.IdentWithTwoProfiles))
 							.Items(1).Enabled = True
+							.Items(2).Enabled = True
 							CType(CType(CType(.Items(0), ToolStripMenuItem).DropDownItems(0), ToolStripMenuItem).DropDownItems(0), ToolStripComboBox).Enabled = True
 							CType(CType(CType(.Items(0), ToolStripMenuItem).DropDownItems(1), ToolStripMenuItem).DropDownItems(0), ToolStripComboBox).Enabled = True
 
@@ -192,6 +197,7 @@ Partial Friend Class FormLocationsEditor
 				End If
 			End With
 		End If
+		_isLoading = False
 	End Sub
 
 	''' <summary>
@@ -402,7 +408,7 @@ Partial Friend Class FormLocationsEditor
 		End With
 
 		With cmb_IdentList
-			For i = 1 To .Items.Count
+			For i = 1 To .Items.Count - 1
 				If .Items(i).DataValue.ToString = identName Then
 					.SelectedIndex = i
 					Exit For
