@@ -390,8 +390,6 @@ Public Class WizardForm
                     Select Case kmMeaning
                         Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind, Settings.ShortcutMeaning.HelpToc
 
-                            Dim tmpForm As New System.Windows.Forms.Form
-
                             'First just try to get help on specific topic. If this does not work, try
                             'to get hold of the table of contents. 
                             Dim topic As String = _wizardPages(WizardItemTabControl.ActiveTab.Index).HelpTopic
@@ -400,9 +398,9 @@ Public Class WizardForm
                             ' opens topic "Inputs.htm" of the help file in the application folder.
                             If topic <> Nothing Then
                                 topic = topic & ".htm"
-                                System.Windows.Forms.Help.ShowHelp(tmpForm, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.Topic, topic)
+                                System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.Topic, topic)
                             Else
-                                System.Windows.Forms.Help.ShowHelp(tmpForm, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.TableOfContents)
+                                System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.TableOfContents)
                             End If
 
                     End Select
@@ -425,16 +423,14 @@ Public Class WizardForm
             'Suppose there is no such thing as a help file for this Wizard
             If _helpFile = Nothing Then
             Else
-                Dim tmpForm As New System.Windows.Forms.Form
-
                 'First just try to get help on specific topic. If this does not work, try
                 'to get hold of the table of contents. 
                 Dim topic As String = _wizardPages(WizardItemTabControl.ActiveTab.Index).HelpTopic
                 If topic <> Nothing Then
                     topic = topic & ".htm"
-                    System.Windows.Forms.Help.ShowHelp(tmpForm, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.Topic, topic)
+                    System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.Topic, topic)
                 Else
-                    System.Windows.Forms.Help.ShowHelp(tmpForm, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.TableOfContents)
+                    System.Windows.Forms.Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _helpFile, System.Windows.Forms.HelpNavigator.TableOfContents)
                 End If
             End If
         End If

@@ -283,7 +283,7 @@ Partial Friend Class FormLocationsEditor
                 Case Settings.ShortcutMeaning.HelpItem,
                      Settings.ShortcutMeaning.HelpFind,
                      Settings.ShortcutMeaning.HelpToc
-                    item = New System.Windows.Forms.Form
+                    item = Me
                     Dim path As String = My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile
                     System.Windows.Forms.Help.ShowHelp(
                         item,
@@ -314,7 +314,7 @@ Partial Friend Class FormLocationsEditor
     Private Sub btnHelp_Click(sender As Object, e As EventArgs) Handles btnHelp.Click
         If IsNothing(_wizardForm) Then Exit Sub
         If _wizardForm.HelpFile = vbNullString Then Exit Sub
-        Dim item As New System.Windows.Forms.Form
+        Dim item As System.Windows.Forms.Form = Me
         Dim path As String = My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile
         System.Windows.Forms.Help.ShowHelp(
             item,

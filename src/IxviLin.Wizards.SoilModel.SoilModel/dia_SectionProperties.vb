@@ -95,10 +95,9 @@ Friend Class dia_SectionProperties
                 keySettingsKey = Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, e.KeyData)
 
                 If keySettingsKey = Settings.ShortcutMeaning.HelpFind OrElse keySettingsKey = Settings.ShortcutMeaning.HelpToc OrElse keySettingsKey = Settings.ShortcutMeaning.HelpItem Then
-                    Dim dummyForm As New Form()
                     Dim helpContext As String = "ProfileLocationEditor"
                     helpContext += ".htm"
-                    Help.ShowHelp(dummyForm, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, helpContext)
+                    Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, helpContext)
                 End If
             Else
                 e.Handled = False
