@@ -528,7 +528,8 @@ Partial Friend Class FormLocationsEditor
 	Private Sub ctr_PipeConfig_DragDrop(sender As Object, e As DragEventArgs) Handles ctr_PipeConfig.DragDrop
 
 		If Not _isReadOnly Then
-			Dim objectView As UltraTree = CType(_sourceObject, UltraTree)
+			Dim objectView As UltraTree = TryCast(_sourceObject, UltraTree)
+			If objectView Is Nothing Then Exit Sub
 
 			Dim locationPoint As Point = ctr_PipeConfig.PointToClient(New Point(e.X, e.Y))
 			' The data is read by the array type that DoDragDrop stored. This needs _sourceObject
@@ -567,7 +568,8 @@ Partial Friend Class FormLocationsEditor
 	Private Sub ctr_DetailView_DragDrop(sender As Object, e As DragEventArgs) Handles ctr_DetailView.DragDrop
 
 		If Not _isReadOnly Then
-			Dim objectView As UltraTree = CType(_sourceObject, UltraTree)
+			Dim objectView As UltraTree = TryCast(_sourceObject, UltraTree)
+			If objectView Is Nothing Then Exit Sub
 
 			Dim profileNodes() As Object = CType(e.Data.GetData(CType(objectView.SelectedNodes.All, Object()).GetType()), Object())
 

@@ -512,14 +512,13 @@ Friend Class FormSoilProfileLayersEditor
 
         'check required fields
         If RequiredFields.RequiredFieldsFilled() Then
-            'force same order of layers to be positive at end
-            If Me.cmbProfileTop.SelectedIndex = 1 Then
+            If Me.cmbProfileTop.SelectedIndex = 2 Then
                 ' info for case that profile top is
                 Messages.InfoMsg("Please note when this soil profile is attached to a location where ground level lies above 0," & vbCrLf &
                                  "the height of the uppermost soil layer is extended to reach, at least, the ground level.",
                                  "Profile fixed at 0 (zero)")
             End If
-            If Me._signOfLayerOrderIsPositive Then
+            If Not Me._signOfLayerOrderIsPositive Then
                 For Each LayerRow As DataRow In _profileRow.GetChildRows("x0_Profile_x0_ProfileLayers")
                     ' Same -x-1 mapping as in the constructor, so orders 0, 1, 2 are written back
                     ' as -1, -2, -3. It runs only after every check above has passed.
@@ -583,7 +582,8 @@ Friend Class FormSoilProfileLayersEditor
 
         ' Only the tree starts drags, so _sourceObject is expected to be the UltraTree set on its
         ' MouseDown.
-        TR = CType(_sourceObject, Infragistics.Win.UltraWinTree.UltraTree)
+        TR = TryCast(_sourceObject, Infragistics.Win.UltraWinTree.UltraTree)
+        If TR Is Nothing Then Exit Sub
         ' The data is fetched by the runtime type of SelectedNodes.All, the same object passed to
         ' DoDragDrop.
         Nodes = CType(e.Data.GetData(TR.SelectedNodes.All.GetType), Object())
@@ -671,6 +671,7 @@ Friend Class FormSoilProfileLayersEditor
                         ' index from the last time the list was opened.
                         .SelectedIndex = _lastSelection
                     End If
+                    f.Dispose()
                 End If
                 .EndUpdate()
             End With
@@ -703,12 +704,11 @@ Friend Class FormSoilProfileLayersEditor
             If (e.Control Or e.Alt) And e.KeyCode >= Keys.Space OrElse (e.KeyCode >= System.Windows.Forms.Keys.F1 And e.KeyCode <= System.Windows.Forms.Keys.F24) Then
                 Select Case Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
                     Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind
-                        Dim _helpDummyForm As New System.Windows.Forms.Form
                         Dim _helpTopic As String = "SoilProfileEditor"
                         _helpTopic = _helpTopic & ".htm"
 
                         ' The help file is resolved relative to the application folder.
-                        Help.ShowHelp(_helpDummyForm, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, _helpTopic)
+                        Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, _helpTopic)
                 End Select
             Else
                 e.Handled = False
@@ -719,11 +719,10 @@ Friend Class FormSoilProfileLayersEditor
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         ' As with the shortcut keys, an empty HelpFile also counts as Nothing here.
         If Not IsNothing(_wizardForm) AndAlso _wizardForm.HelpFile <> Nothing Then
-            Dim _helpDummyForm As New System.Windows.Forms.Form
             Dim _helpTopic As String = "SoilProfileEditor"
             _helpTopic = _helpTopic & ".htm"
 
-            Help.ShowHelp(_helpDummyForm, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, _helpTopic)
+            Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, _helpTopic)
         End If
     End Sub
 
