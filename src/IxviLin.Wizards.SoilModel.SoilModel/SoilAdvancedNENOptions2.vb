@@ -313,6 +313,7 @@ Public Class SoilAdvancedNENOptions2
         Dim selectedAdvancedSetting As Integer = -1
         Dim itemAdvancedSetting As Integer = 0
         Dim isNull As Boolean = False
+        Dim nullSeen As Boolean = False
         Dim isHomogeneous As Boolean = True
 
         Dim itemRows As DataRow() = GetSelectedNodeRows()
@@ -361,9 +362,8 @@ Public Class SoilAdvancedNENOptions2
                     isNull = IsDBNull(itemRow.Item("deformation_speed2"))
             End Select
 
-            ' A null seen before any value is skipped, while a null after a value makes the set
-            ' mixed. Example: null, 1 shows 1; 1, null shows nothing. All rows null leaves -1, so
-            ' nothing is checked.
+            ' A null together with a value makes the set mixed. Example: null, 1 and 1, null both
+            ' show nothing. All rows null leaves -1, so nothing is checked.
             If isNull Then
                 'row is null, meaning no options are selected
                 If selectedAdvancedSetting >= 0 Then
@@ -372,8 +372,14 @@ Public Class SoilAdvancedNENOptions2
                     Exit For
                 Else
                     'Go to next iteration
+                    nullSeen = True
                     Continue For
                 End If
+            End If
+
+            If nullSeen Then
+                isHomogeneous = False
+                Exit For
             End If
 
             Select Case cmbAdvancedSettings.SelectedIndex
@@ -619,6 +625,9 @@ Public Class SoilAdvancedNENOptions2
 
             If Not IsNothing(tn) Then
                 'Remove old images
+                For Each oldImage As Object In tn.LeftImages
+                    If TypeOf oldImage Is Image Then DirectCast(oldImage, Image).Dispose()
+                Next
                 tn.LeftImages.Clear()
                 'This is where most of the work happens
                 Dim firstColor As Color = System.Drawing.Color.White
@@ -854,7 +863,10 @@ Public Class SoilAdvancedNENOptions2
     Private Function GetAdvancedOptionImage(ByVal at As Color, ByVal after As Color) As Bitmap
         ' Drawing happens on a new bitmap built from the blank resource, so each call returns its
         ' own image.
-        Dim theResultImage As Bitmap = New Bitmap(My.Resources.blank)
+        Dim theResultImage As Bitmap
+        Using blankImage As Image = My.Resources.blank
+            theResultImage = New Bitmap(blankImage)
+        End Using
 
         ' White as the after colour means a single-colour icon, so white can never be drawn as a
         ' separate after-ident colour.
