@@ -376,8 +376,9 @@ Public Class SoilDefaultsPage
         If Not IsNothing(e.Cell) AndAlso e.Column.Key = "Value" Then
             Dim cell As UltraTreeNodeCell = e.Cell
             Dim value As Object = cell.Value
+            Dim storedValue As Object = value
             'Check if value is a lenght, force or some other answer and calc/convert if needed
-            SetAnswerResult(value, e.Cell.Node)
+            SetAnswerResult(storedValue, e.Cell.Node)
             cell.Value = value
         End If
     End Sub
@@ -451,7 +452,7 @@ Public Class SoilDefaultsPage
             'Convert value if needed
 
             Dim answer As String
-            If Not IsNothing(value) Then
+            If Not IsNothing(value) AndAlso Not IsDBNull(value) Then
                 answer = CStr(value)
             Else
                 answer = Nothing
@@ -496,7 +497,7 @@ Public Class SoilDefaultsPage
             answerResultRow.SetParentRow(CType(answerRow, SoilModelDataSet.x0_AnswerRow))
             ' A Double is written with the current culture's separator, which is why readers map
             ' both '.' and ',' back before parsing.
-            answerResultRow("answer_text") = value.ToString
+            answerResultRow("answer_text") = Convert.ToString(value)
             _dataManager.GetMeData("x0_QuestionResults").Rows.Add(answerResultRow)
         End If
 
