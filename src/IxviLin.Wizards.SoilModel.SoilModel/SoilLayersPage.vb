@@ -137,8 +137,6 @@ Public Class SoilLayersPage
             AndAlso CType(trList.SelectedNodes(0), SoilTypeNode).IsLocked Then
             Return
         End If
-        _wizardForm.StatusbarManager.SetStatusMessage(String.Format("Busy..."))
-        _wizardForm.Cursor = Cursors.WaitCursor
         ' The upper bound plus one is the number of selected rows.
         Select Case rows_to_delete.GetUpperBound(0) + 1
             Case 0
@@ -156,6 +154,8 @@ Public Class SoilLayersPage
             Exit Sub
         End If
         If IsNothing(rows_to_delete(0)) Then Exit Sub 'No items to delete
+        _wizardForm.StatusbarManager.SetStatusMessage(String.Format("Busy..."))
+        _wizardForm.Cursor = Cursors.WaitCursor
         Dim sMsg As String = "Are you sure you want to delete" & sNofSelectedNodes & "?"
         Dim profilerows As New List(Of DataRow)
         Dim ident_row As DataRow
@@ -167,7 +167,7 @@ Public Class SoilLayersPage
         For Each rowMarkedForDelete As DataRow In rows_to_delete
             If Not IsNothing(rowMarkedForDelete) _
                 AndAlso CType(trList.SelectedNodes(0), SoilTypeNode).IsUsed Then
-                Dim childProfiles As DataRow() = rows_to_delete(0).GetChildRows("x0_Layer_x0_ProfileLayers")
+                Dim childProfiles As DataRow() = rowMarkedForDelete.GetChildRows("x0_Layer_x0_ProfileLayers")
                 ' x0_Profile is loaded first so that GetParentRow can find the profile rows in the
                 ' DataSet.
                 _dataManager.LoadMeData("x0_Profile")
