@@ -754,7 +754,7 @@ Public Class SoilLayersPage
             strCopy += 1
             ' Suffixes run from 2 to 99. When all of them are taken, Nothing is returned and the
             ' copy gets no name.
-            If strCopy > 99 Then
+            If strCopy > 99 AndAlso Not IsUniqueSoilTypeName(strName) Then
                 Messages.BugMsg("Failed to create a unique soil layer name.", _
                     "No unique soil layer name, i > 99", True)
                 Return Nothing

@@ -195,7 +195,11 @@ Public Class SoilProfilesPage
         Dim selectedRows() As DataRow = GetSelectedNodeRows()
         ' An empty array has an upper bound of -1, so this gives 0 items.
         Dim numberOfItemsToBeDeleted As Integer = selectedRows.GetUpperBound(0) + 1
-        If numberOfItemsToBeDeleted = 0 Then Exit Sub
+        If numberOfItemsToBeDeleted = 0 Then
+            _wizardForm.StatusbarManager.SetStatusMessage("Ready")
+            _wizardForm.Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         Dim sItem As String
         If numberOfItemsToBeDeleted = 1 Then
@@ -204,7 +208,11 @@ Public Class SoilProfilesPage
             sItem = " the " & CStr(numberOfItemsToBeDeleted) & " selected items"
         End If
 
-        If IsNothing(selectedRows(0)) Then Exit Sub
+        If IsNothing(selectedRows(0)) Then
+            _wizardForm.StatusbarManager.SetStatusMessage("Ready")
+            _wizardForm.Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         Dim sMeldingWeg As String = "Are you sure you want to delete" & sItem & "?"
         'initialise list of input rows that use the profiles
@@ -520,7 +528,7 @@ Public Class SoilProfilesPage
             suffix += 1
             ' Only suffixes 2 to 99 are tried. After that, Nothing is returned and CopyItem
             ' cancels the copy.
-            If suffix > 99 Then
+            If suffix > 99 AndAlso Not IsUniqueSoilProfileName(columnName) Then
                 BugMsg("Failed to create a unique soil profile name.", "No unique soil profile name, i > 99", True)
                 Return Nothing
             End If
@@ -683,6 +691,7 @@ Public Class SoilProfilesPage
                         'reselect 'at groundlevel
                         .SelectedIndex = 0
                     End If
+                    formProfileTop.Dispose()
                 End If
                 .EndUpdate()
             End With
