@@ -142,6 +142,8 @@ Public Class SoilWizard
         ' Every exit path below must reset both navigation and the cursor. Keep each failure
         ' branch paired with this.
         LockedPageNavigation = True
+        _hasWarnings = False
+        _warnings.Clear()
 
 
         Dim definDefin As DefDefin
