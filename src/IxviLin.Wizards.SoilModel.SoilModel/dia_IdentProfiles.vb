@@ -119,6 +119,9 @@ Class dia_IdentProfiles
           Return result
         End If
       Case 2
+        If UltraComboEditor1.SelectedIndex < 0 Or UltraComboEditor2.SelectedIndex < 0 Then
+          Return Nothing
+        End If
         Dim result2 As DataRow() = {Me._allProfileRows(UltraComboEditor1.SelectedIndex), Me._allProfileRows(UltraComboEditor2.SelectedIndex)}
         Return result2
       Case Else
@@ -151,7 +154,7 @@ Class dia_IdentProfiles
       sMeaning = IxviLin.Common.Utils.Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
       Select Case sMeaning
         Case 18, 19, 20
-          Dim frm As New Form
+          Dim frm As Form = Me
           Dim asdf As String = "ProfileLocationEditor"
           asdf = asdf & ".htm"
           ' The help file path is taken relative to the application directory.
