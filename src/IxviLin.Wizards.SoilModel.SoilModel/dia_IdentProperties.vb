@@ -191,11 +191,11 @@ Friend Class dia_IdentProperties
             Select Case shortcut
                 Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind
                     'Build the html-helpfile
-                    Dim dummy As New Form
+                    Dim dummy As Form = Me
                     helpFile = "ProfileLocationEditor"
                     helpFile = helpFile & ".htm"
                     ' Every help shortcut opens the same ProfileLocationEditor topic, resolved
-                    ' against the application directory. The new Form only serves as the owner
+                    ' against the application directory. This dialog only serves as the owner
                     ' argument.
                     Help.ShowHelp(dummy, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, helpFile)
             End Select
