@@ -141,7 +141,6 @@ Public Class PolarYAxis
     End Try
     _caledTiks = Nothing
 
-
   End Sub
 
 #End Region
