@@ -188,11 +188,6 @@ Partial Friend Class FormLocationsEditor
             .Text = "Layers"
 
 
-            Dim optionLayers As New Infragistics.Win.UltraWinToolbars.OptionSet("Layers")
-            With optionLayers
-                .AllowAllUp = True
-            End With
-
             ' Add Controls Global
             Dim toolLayerButtonGroundl As New Infragistics.Win.UltraWinToolbars.StateButtonTool("Layer_" & PlePipeline.Layer.GroundLevel)
             With toolLayerButtonGroundl
