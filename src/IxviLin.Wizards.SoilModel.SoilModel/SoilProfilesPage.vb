@@ -189,17 +189,10 @@ Public Class SoilProfilesPage
     Protected Overrides Sub DeleteItem()
         If Me.IsReadOnly Then Exit Sub
 
-        _wizardForm.StatusbarManager.SetStatusMessage("Busy...")
-        _wizardForm.Cursor = Cursors.WaitCursor
-
         Dim selectedRows() As DataRow = GetSelectedNodeRows()
         ' An empty array has an upper bound of -1, so this gives 0 items.
         Dim numberOfItemsToBeDeleted As Integer = selectedRows.GetUpperBound(0) + 1
-        If numberOfItemsToBeDeleted = 0 Then
-            _wizardForm.StatusbarManager.SetStatusMessage("Ready")
-            _wizardForm.Cursor = Cursors.Default
-            Exit Sub
-        End If
+        If numberOfItemsToBeDeleted = 0 Then Exit Sub
 
         Dim sItem As String
         If numberOfItemsToBeDeleted = 1 Then
@@ -208,11 +201,9 @@ Public Class SoilProfilesPage
             sItem = " the " & CStr(numberOfItemsToBeDeleted) & " selected items"
         End If
 
-        If IsNothing(selectedRows(0)) Then
-            _wizardForm.StatusbarManager.SetStatusMessage("Ready")
-            _wizardForm.Cursor = Cursors.Default
-            Exit Sub
-        End If
+        If IsNothing(selectedRows(0)) Then Exit Sub
+        _wizardForm.StatusbarManager.SetStatusMessage("Busy...")
+        _wizardForm.Cursor = Cursors.WaitCursor
 
         Dim sMeldingWeg As String = "Are you sure you want to delete" & sItem & "?"
         'initialise list of input rows that use the profiles
