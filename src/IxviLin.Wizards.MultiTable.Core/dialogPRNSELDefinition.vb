@@ -417,7 +417,6 @@ Friend Class dialogPRNSELDefinition
 
                 Select Case meaning
                     Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind, Settings.ShortcutMeaning.HelpToc
-                        Dim iFrm As Form = Me
                         Dim topic As String = Nothing
                         Select Case CType(Me._wizardForm.WizardCommunicator, PRNSELWizard).PRNSELMode
                             Case PRNSELMode.Print
@@ -432,7 +431,7 @@ Friend Class dialogPRNSELDefinition
                         topic &= ".htm"
                         ' The topic file name is built from the wizard mode and opened in the help
                         ' file found in the application directory.
-                        Help.ShowHelp(iFrm, My.Application.Info.DirectoryPath & "\" & Me._wizardForm.HelpFile, HelpNavigator.Topic, topic)
+                        Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & Me._wizardForm.HelpFile, HelpNavigator.Topic, topic)
                     Case Else
                         'Just discard the key (like a beep ;-))
                 End Select

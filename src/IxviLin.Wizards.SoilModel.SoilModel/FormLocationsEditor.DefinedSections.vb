@@ -274,7 +274,6 @@ Partial Friend Class FormLocationsEditor
 
     Private Sub FormLocationsEditor_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If IsNothing(_wizardForm) Then Exit Sub
-        Dim item As System.Windows.Forms.Form
         If _wizardForm.HelpFile = vbNullString Then
             e.Handled = False
             Exit Sub
@@ -283,10 +282,9 @@ Partial Friend Class FormLocationsEditor
                 Case Settings.ShortcutMeaning.HelpItem,
                      Settings.ShortcutMeaning.HelpFind,
                      Settings.ShortcutMeaning.HelpToc
-                    item = Me
                     Dim path As String = My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile
                     System.Windows.Forms.Help.ShowHelp(
-                        item,
+                        Me,
                         path,
                         System.Windows.Forms.HelpNavigator.Topic,
                         "ProfileLocationEditor" & ".htm")
@@ -314,10 +312,9 @@ Partial Friend Class FormLocationsEditor
     Private Sub btnHelp_Click(sender As Object, e As EventArgs) Handles btnHelp.Click
         If IsNothing(_wizardForm) Then Exit Sub
         If _wizardForm.HelpFile = vbNullString Then Exit Sub
-        Dim item As System.Windows.Forms.Form = Me
         Dim path As String = My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile
         System.Windows.Forms.Help.ShowHelp(
-            item,
+            Me,
             path,
             System.Windows.Forms.HelpNavigator.Topic,
             "ProfileLocationEditor" & ".htm")

@@ -154,11 +154,10 @@ Class dia_IdentProfiles
       sMeaning = IxviLin.Common.Utils.Settings.GetShortcutMeaning(_wizardForm.WizardCommunicator.KeyMappings, CType(e.KeyData, Shortcut))
       Select Case sMeaning
         Case 18, 19, 20
-          Dim frm As Form = Me
           Dim asdf As String = "ProfileLocationEditor"
           asdf = asdf & ".htm"
           ' The help file path is taken relative to the application directory.
-          Help.ShowHelp(frm, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, asdf)
+          Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, asdf)
       End Select
     Else
       e.Handled = False

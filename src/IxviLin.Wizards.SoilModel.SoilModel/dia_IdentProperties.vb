@@ -191,13 +191,12 @@ Friend Class dia_IdentProperties
             Select Case shortcut
                 Case Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpItem, Settings.ShortcutMeaning.HelpFind
                     'Build the html-helpfile
-                    Dim dummy As Form = Me
                     helpFile = "ProfileLocationEditor"
                     helpFile = helpFile & ".htm"
                     ' Every help shortcut opens the same ProfileLocationEditor topic, resolved
                     ' against the application directory. This dialog only serves as the owner
                     ' argument.
-                    Help.ShowHelp(dummy, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, helpFile)
+                    Help.ShowHelp(Me, My.Application.Info.DirectoryPath & "\" & _wizardForm.HelpFile, HelpNavigator.Topic, helpFile)
             End Select
         Else
             e.Handled = False
