@@ -1444,11 +1444,12 @@ Public Class SoilPoint
                         ' Each layer counts only for the part inside [zBottom, zTop]. The Ereal is
                         ' evaluated once over the whole range, so every layer uses the same stress
                         ' level.
+                        ' The lowest layer in range counts down to zBottom, as in GetHeight.
+                        Dim lowestInRange As SoilProfileLayer = _soilProfile.GetSoilLayersByRange(zTop, zBottom).LastOrDefault()
                         For Each sp As SoilProfileLayer In _soilProfile.GetSoilLayersByRangeAndType(zTop, zBottom, EnumSoilType.Sand)
                             Dim zT As Double = Math.Min(sp.ZTop, zTop)
                             Dim zB As Double = Math.Max(sp.ZBottom, zBottom)
-                            ' The lowest layer in range counts down to zBottom, as in GetHeight.
-                            If sp.Equals(_soilProfile.GetSoilLayersByRange(zTop, zBottom).Last()) Then zB = zBottom
+                            If sp.Equals(lowestInRange) Then zB = zBottom
                             Dim ereal As Double = GetErealForDepth(zTop, zBottom, zReference, EnumSoilType.Sand)
                             Dim h As Double = zT - zB
                             Dim p As Double = sp.GetPhiValueForEreal(ereal)
