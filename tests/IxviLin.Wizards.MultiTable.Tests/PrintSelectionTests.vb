@@ -43,6 +43,15 @@ Public Class PrintSelectionTests
         Next
     End Sub
 
+    ''' <summary>The definition dialog (save or load) given that name and closed with OK.</summary>
+    Private Shared Function DefinitionNamed(name As String) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
+        Return [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
+                      Sub(f)
+                          Find(Of Control)(f, "UltraComboEditor1").Text = name
+                          Click(f, "btnOK")
+                      End Sub)
+    End Function
+
     <Fact>
     Public Sub Print_TwoTablesInCustomOrderWithMinima_GivesThatList()
         Using main As New FormMain()
@@ -142,11 +151,7 @@ Public Class PrintSelectionTests
                              Click(f, "btnFinish")
                          End Sub),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.Yes),
-                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
-                         Sub(f)
-                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
-                             Click(f, "btnOK")
-                         End Sub))
+                  DefinitionNamed("Nodes only"))
             Assert.Equal({"ORIGIN", "DIAM"}, main.RunPrintSelection(PRNSELMode.Export, workbook).Select(Function(t) t.TableName))
             Assert.Equal({"ORIGIN", "DIAM"}, ModPrintSelection.SheetNames(workbook))
 
@@ -158,22 +163,14 @@ Public Class PrintSelectionTests
             Assert.Equal({"A", "5", "-3", "8", "1", "0", "0"}, main.Project.Tables.Tables("di_ORIGIN").Select().Single().ItemArray.Select(Function(v) v.ToString()))
 
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(Find(Of Control)(f, "PRNSELSelectionsPage"), "btnLoadDefinition")),
-                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
-                         Sub(f)
-                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
-                             Click(f, "btnOK")
-                         End Sub),
+                  DefinitionNamed("Nodes only"),
                   [When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(f, "btnFinish")),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.No))
             Assert.Equal({"ORIGIN", "DIAM"}, main.RunPrintSelection(PRNSELMode.Print, preview:=False).Select(Function(t) t.TableName))
 
             ' Changed, then saved under a new name: the copy holds the tables as chosen, the original stays as stored.
             Drive([When](Function(f) TypeOf f Is PRNSELWizardForm, Sub(f) Click(Find(Of Control)(f, "PRNSELSelectionsPage"), "btnLoadDefinition")),
-                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
-                         Sub(f)
-                             Find(Of Control)(f, "UltraComboEditor1").Text = "Nodes only"
-                             Click(f, "btnOK")
-                         End Sub),
+                  DefinitionNamed("Nodes only"),
                   [When](Function(f) TypeOf f Is PRNSELWizardForm,
                          Sub(f)
                              Tree(f, "PRNSELSelectionsPage").GetNodeByKey("ORIGIN").CheckedState = CheckState.Unchecked
@@ -186,11 +183,7 @@ Public Class PrintSelectionTests
                              Click(f, "btnFinish")
                          End Sub),
                   [When](AddressOf IsMessage, Sub(f) f.DialogResult = DialogResult.Yes),
-                  [When](Function(f) f.GetType().Name = "dialogPRNSELDefinition",
-                         Sub(f)
-                             Find(Of Control)(f, "UltraComboEditor1").Text = "Pipe first"
-                             Click(f, "btnOK")
-                         End Sub))
+                  DefinitionNamed("Pipe first"))
             main.RunPrintSelection(PRNSELMode.Print, preview:=False)
             Dim stored As New DataTable()
             Using adapter As New OleDbDataAdapter("SELECT d.PRNSEL_name || ' ' || s.table_name FROM t0_SelectedTables s JOIN t0_PRNSELDefinition d ON d.PRNSEL_id = s.PRNSEL_id ORDER BY 1", main.Project.ConnectionString)
