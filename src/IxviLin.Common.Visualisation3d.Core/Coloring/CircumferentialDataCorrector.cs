@@ -34,12 +34,11 @@ namespace IxviLin.Common.Visualisation3d.Core.Coloring
 
         /// <summary>
         /// Each group keeps its maximum. For 10 values and 3 points the groups have 3 values, so
-        /// values 9 and up are dropped. A preferredCount of 0 returns the list, since it is always
-        /// &gt;= Count.
+        /// values 9 and up are dropped. A preferredCount of 0 returns the list.
         /// </summary>
         public List<double?> ReduceTo(int key, List<double?> values, int preferredCount)
         {
-            if (preferredCount >= values.Count)
+            if (preferredCount == 0 || preferredCount >= values.Count)
             {
                 return values;
             }
