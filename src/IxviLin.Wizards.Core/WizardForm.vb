@@ -345,7 +345,7 @@ Public Class WizardForm
             End If
 
             'Set the information label.
-            lbl_ControlInformation.Text = activatedPage.PageInformation
+            lbl_ControlInformation.Text = activatedPage?.PageInformation
 
         End If
         wItc = Nothing
