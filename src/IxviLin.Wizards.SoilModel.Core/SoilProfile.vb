@@ -73,14 +73,14 @@ Public Class SoilProfile
     End Get
   End Property
 
-  Default Public ReadOnly Property SoilLayer(layerName As String) As Double
+  Default Public ReadOnly Property SoilLayer(layerName As String) As SoilProfileLayer
     Get
       If _soilLayers.Contains(layerName) Then
         Return _soilLayers(layerName)
       Else
         MsgBox("Missing soil layer " & layerName & " for soil profile " & _name)
       End If
-      Return 0
+      Return Nothing
     End Get
   End Property
 
