@@ -676,7 +676,7 @@ Friend Class PleImporter
                 soilPointsRow = soilPointsRowChildren(0)
             End If
 
-            If sisPipeEnd = InnerPipeSISEnd.None Then
+            If sisPipeEnd = InnerPipeSISEnd.None AndAlso Not noWeaks Then
                 ' The ToString comparison also covers DBNull, whose string is empty, so only a
                 ' stored -12 is cleared.
                 If soilPointsRow("profile_id1").ToString = (-12).ToString Then soilPointsRow("profile_id1") = DBNull.Value
