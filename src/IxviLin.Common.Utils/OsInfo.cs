@@ -14,7 +14,7 @@ namespace IxviLin.Common.Utils
         public Version ServicePack { get; private set; }
         public Char Edition { get; private set; }
         public Byte Architecture { get; private set; }
-        public Byte CountryCode { get; private set; }
+        public UInt16 CountryCode { get; private set; }
         public String Culture { get; private set; }
         public UInt32 Language { get; private set; }
         public UInt64 Memory { get; private set; }
@@ -84,10 +84,8 @@ namespace IxviLin.Common.Utils
                     if (pCountryCode == null)
                         throw new Exception("CountryCode not found");
                     var pstrCountryCode = pCountryCode.ToString();
-                    Byte countryCode;
-                    // The country code must fit in a byte, and a larger value marks the whole
-                    // object invalid.
-                    if (!Byte.TryParse(pstrCountryCode, out countryCode))
+                    UInt16 countryCode;
+                    if (!UInt16.TryParse(pstrCountryCode, out countryCode))
                         throw new Exception("Invalid country code");
                     CountryCode = countryCode;
 
