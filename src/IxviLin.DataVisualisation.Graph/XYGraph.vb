@@ -855,12 +855,12 @@ Public Class XYGraph
     End Sub
 
     Private Sub ScaleWeaks()
+        ' The list is replaced before the checks, so without weaks or without a positive scale on
+        ' curve 0 no weak lines are drawn.
+        _scaledWeaks = New List(Of Single)
         If _weaks Is Nothing Then Exit Sub
         If _weaks.Count() < 1 Then Exit Sub
         EventLogger.LogVerbose("XYGraph.ScaleWeaks()", "G")
-        ' The list is replaced before the scale check, so without a positive scale on curve 0 no
-        ' weak lines are drawn.
-        _scaledWeaks = New List(Of Single)
         If _curves Is Nothing OrElse _curves.Length < 1 OrElse _curves(0).CurveScale.IsEmpty OrElse
            (_curves(0).CurveScale.X <= 0) Then Exit Sub
         ' All weak lines use curve 0's X scale and the same -5..6 times clamping as ScaleData.

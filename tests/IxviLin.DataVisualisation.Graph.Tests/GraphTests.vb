@@ -56,6 +56,15 @@ Public Class GraphTests
         Assert.True(Near(bmp, 20, 280, Color.Blue))
         Assert.True(Near(bmp, 200, 150, Color.Blue))
         Assert.True(Near(bmp, 380, 20, Color.Blue))
+
+        ' A weak at x 5 is a red line; cleared, it is gone.
+        Dim g = CType(_form.Controls(0), XYGraph)
+        g.WeaksData = New List(Of Single) From {5}
+        g.ReCalculate()
+        Assert.True(Near(Render(g, 400, 300), 110, 100, Color.Red))
+        g.WeaksData = Nothing
+        g.ReCalculate()
+        Assert.False(Near(Render(g, 400, 300), 110, 100, Color.Red))
     End Sub
 
     <Fact>
