@@ -182,7 +182,9 @@ namespace IxviLin.DataVisualisation.Visualisation3dUC
       }
       catch (Exception ex)
       {
-        IsDrawingFinished = true;
+        // A failure while building the pipeline is reported as a failed work is.
+        OnDrawingException(this, new DrawingExceptionEventArgs { Message = ex.Message });
+        OnDrawingFinishedOrCancelled();
       }
     }
 
