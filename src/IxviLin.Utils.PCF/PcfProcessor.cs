@@ -646,6 +646,7 @@ namespace IxviLin.Utils.PCF
 
                 previousEndpoint = current.Tail;
                 previousDiameter = current.TailDiam;
+                isIncrd = false;
             } while (current != null);
             // A closing End point at the last tail, with the last diameter.
             _data.Idents.Add(new Ident("End", PipeType.Undefined, previousEndpoint, previousDiameter));
