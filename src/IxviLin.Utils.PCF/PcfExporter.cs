@@ -218,7 +218,7 @@ namespace IxviLin.Utils.PCF
         private Results SetPipelineRef()
         {
             //Origin
-            Point3D points = new Point3D((double)this._tables[_origin_].Rows[0]["X-S"], (double)this._tables[_origin_].Rows[0]["Y-S"], (double)this._tables[_origin_].Rows[0]["Z-S"]);
+            Point3D points = new Point3D((double)this._tables[_origin_].Rows[0]["X-S"], (double)this._tables[_origin_].Rows[0]["Y-S"], (double)this._tables[_origin_].Rows[0]["Z-S"]).Multiply(this._lengthFactor);
             Pipeline pipe = new Pipeline(this.ProjectName.ToUnderscored());
             // Version is null-checked because AssemblyName.Version can be null; the text then ends
             // with " v".
@@ -255,7 +255,7 @@ namespace IxviLin.Utils.PCF
 
 				// Only DX and DY are offsets; Z-N is taken as an absolute value and is never added
 				// to.
-				tail = new Point3D((double)this._tables[_polydif_].Rows[i]["DX-N"], (double)this._tables[_polydif_].Rows[i]["DY-N"], (double)this._tables[_polydif_].Rows[i]["Z-N"]);
+				tail = new Point3D((double)this._tables[_polydif_].Rows[i]["DX-N"], (double)this._tables[_polydif_].Rows[i]["DY-N"], (double)this._tables[_polydif_].Rows[i]["Z-N"]).Multiply(this._lengthFactor);
 				// After a bend the offset is measured from the bend centre, not from the previous
 				// tail.
 				tail.X += (bend) ? bendCenter.X : head.X;
@@ -269,7 +269,7 @@ namespace IxviLin.Utils.PCF
 					// The computed point is the bend's intersection point; the pipe then stops at
 					// the first tangent point T1 and the bend runs to T2.
 					bendCenter = tail;
-					bendRadius = (double)this._tables[_polydif_].Rows[i]["BENDRAD"];
+					bendRadius = (double)this._tables[_polydif_].Rows[i]["BENDRAD"] * this._lengthFactor;
 					// Find needs IDENT as primary key on SHAPEB. Without a SHAPEB row (the bend
 					// shape not computed) the tangent points follow from the radius and the
 					// neighbouring route points.
@@ -277,13 +277,13 @@ namespace IxviLin.Utils.PCF
 					if (row == null)
 					{
 						DataRow next = this._tables[_polydif_].Rows[i + 1];
-						Point3D after = new Point3D((double)next["DX-N"] + bendCenter.X, (double)next["DY-N"] + bendCenter.Y, (double)next["Z-N"]);
+						Point3D after = new Point3D((double)next["DX-N"] * this._lengthFactor + bendCenter.X, (double)next["DY-N"] * this._lengthFactor + bendCenter.Y, (double)next["Z-N"] * this._lengthFactor);
 						Tangents(previous, bendCenter, after, bendRadius, out tail, out bendTail);
 					}
 					else
 					{
-						tail = new Point3D((double)row["T1-X"], (double)row["T1-Y"], (double)row["T1-Z"]);
-						bendTail = new Point3D((double)row["T2-X"], (double)row["T2-Y"], (double)row["T2-Z"]);
+						tail = new Point3D((double)row["T1-X"], (double)row["T1-Y"], (double)row["T1-Z"]).Multiply(this._lengthFactor);
+						bendTail = new Point3D((double)row["T2-X"], (double)row["T2-Y"], (double)row["T2-Z"]).Multiply(this._lengthFactor);
 					}
 					bendHead = tail;
 				}

@@ -45,6 +45,10 @@ Public Class PcfJobTests
             main.NewProject(Temp(".plex"))
             Assert.Equal(Wizards.Core2.WizardResult.Success, main.ImportPcf({exported}))
             Assert.Equal(polygon, Rows(main, "di_POLYDIF"))
+
+            main.Project.Tables.Tables("Info").Rows(0)("L_UNIT") = "m"
+            Assert.Equal(Results.Success, main.ExportPcf(exported))
+            Assert.Contains("END-POINT" & vbTab & "2500000 500000 0", File.ReadAllText(exported))
             main.CloseProject(False)
         End Using
     End Sub
