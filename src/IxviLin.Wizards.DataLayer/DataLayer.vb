@@ -95,6 +95,7 @@ Public Class DataLayer
         Try
             oDbDataAdapter.Fill(CoDataSet, strTable)
         Catch e As Exception
+            Throw
         End Try
 
     End Sub

@@ -47,6 +47,8 @@ Public Class DataLayerTests
         Dim layer As New DataLayer(connectionString) With {.OrderBy = "Length"}
         layer.LoadMeData("Segment", all.GetMeData("Pipe").Rows.Find(1), {all.GetMeData("Pipe").Columns("PipeId")})
         Assert.Equal({11, 10}, Ids(layer.GetMeData("Segment")))
+        layer.OrderBy = "NoSuchColumn"
+        Assert.ThrowsAny(Of System.Data.Common.DbException)(Sub() layer.LoadMeData("Pipe"))
     End Sub
 
     <Fact>
