@@ -106,9 +106,10 @@ Public Class DataLayer
         If Not IsNothing(oRow) And Not IsNothing(oRelation) Then
 
             Select Case strTable
-                ' Both cases filter on the parent key column names and read their values from
-                ' oRow. If strTable matches neither table, nothing is loaded.
-                Case oRelation.ChildTable.TableName : LoadMeData(strTable, oRow, oRelation.ParentKeyConstraint.Columns)
+                ' oRow is a parent row: its children are loaded through the relation's child
+                ' columns, or the row itself on its key. If strTable matches neither table,
+                ' nothing is loaded.
+                Case oRelation.ChildTable.TableName : LoadMeDataChilds(oRelation, oRow)
                 Case oRelation.ParentTable.TableName : LoadMeData(strTable, oRow, oRelation.ParentKeyConstraint.Columns)
 
             End Select

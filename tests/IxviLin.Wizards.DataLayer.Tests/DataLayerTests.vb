@@ -16,7 +16,7 @@ Public Class DataLayerTests
             command.CommandText = schema.ReadToEnd() &
                 "CREATE TABLE Pipe (PipeId INT PRIMARY KEY, Name TEXT); INSERT INTO Pipe VALUES (1, 'P1'), (2, 'P2');" &
                 "CREATE TABLE Segment (SegId INT PRIMARY KEY, PipeId INT, Length DOUBLE); INSERT INTO Segment VALUES (10, 1, 5.5), (11, 1, 2), (20, 2, 1);" &
-                "CREATE TABLE Point (PointId INT PRIMARY KEY, SegId INT, X DOUBLE); INSERT INTO Point VALUES (100, 10, 0), (101, 10, 1), (110, 11, 0), (200, 20, 0);"
+                "CREATE TABLE Point (PointId INT PRIMARY KEY, OnSeg INT, X DOUBLE); INSERT INTO Point VALUES (100, 10, 0), (101, 10, 1), (110, 11, 0), (200, 20, 0);"
             command.ExecuteNonQuery()
         End Using
         Return connectionString
@@ -30,7 +30,7 @@ Public Class DataLayerTests
             layer.GetMeData(name).PrimaryKey = {layer.GetMeData(name).Columns(0)}
         Next
         layer.DataSet.Relations.Add("PipeSegment", layer.GetMeData("Pipe").Columns("PipeId"), layer.GetMeData("Segment").Columns("PipeId"))
-        layer.DataSet.Relations.Add("SegmentPoint", layer.GetMeData("Segment").Columns("SegId"), layer.GetMeData("Point").Columns("SegId"))
+        layer.DataSet.Relations.Add("SegmentPoint", layer.GetMeData("Segment").Columns("SegId"), layer.GetMeData("Point").Columns("OnSeg"))
         Return layer
     End Function
 
@@ -63,6 +63,9 @@ Public Class DataLayerTests
 
         layer.LoadMeDataJoin("Point", {pipe}, {all.DataSet.Relations("SegmentPoint"), all.DataSet.Relations("PipeSegment")})
         Assert.Equal({100, 101, 110}, Ids(layer.GetMeData("Point")).OrderBy(Function(i) i))
+        Dim points As New DataLayer(connectionString)
+        points.LoadMeData("Point", all.GetMeData("Segment").Rows.Find(10), all.DataSet.Relations("SegmentPoint"))
+        Assert.Equal({100, 101}, Ids(points.GetMeData("Point")))
     End Sub
 
     <Fact>
