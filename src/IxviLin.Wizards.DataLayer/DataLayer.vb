@@ -107,10 +107,10 @@ Public Class DataLayer
 
             Select Case strTable
                 ' oRow is a parent row: its children are loaded through the relation's child
-                ' columns, or the row itself on its key. If strTable matches neither table,
-                ' nothing is loaded.
+                ' columns, or the row itself on the parent columns. If strTable matches neither
+                ' table, nothing is loaded.
                 Case oRelation.ChildTable.TableName : LoadMeDataChilds(oRelation, oRow)
-                Case oRelation.ParentTable.TableName : LoadMeData(strTable, oRow, oRelation.ParentKeyConstraint.Columns)
+                Case oRelation.ParentTable.TableName : LoadMeData(strTable, oRow, oRelation.ParentColumns)
 
             End Select
 

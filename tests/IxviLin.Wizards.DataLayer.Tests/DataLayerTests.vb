@@ -66,6 +66,8 @@ Public Class DataLayerTests
         Dim points As New DataLayer(connectionString)
         points.LoadMeData("Point", all.GetMeData("Segment").Rows.Find(10), all.DataSet.Relations("SegmentPoint"))
         Assert.Equal({100, 101}, Ids(points.GetMeData("Point")))
+        points.LoadMeData("Segment", all.GetMeData("Segment").Rows.Find(10), New DataRelation("NoKeys", all.GetMeData("Segment").Columns("SegId"), all.GetMeData("Point").Columns("OnSeg"), False))
+        Assert.Equal({10}, Ids(points.GetMeData("Segment")))
     End Sub
 
     <Fact>
