@@ -116,7 +116,13 @@ Public Class PCLCompiler
                     If (line.Contains("%3") AndAlso Not IsNothing(_parameters)) Then
                         If (_parameters.Length > 2) Then line = line.Replace("%3", _parameters(2))
                     End If
-                    pclCommand = GetCommand(line)
+                    Try
+                        pclCommand = GetCommand(line)
+                    Catch ex As Exception
+                        ' A parser that throws rejects its line like one that returns Nothing.
+                        WriteErrorToOutput(line & vbCrLf & ">>>       " & ex.Message)
+                        pclCommand = Nothing
+                    End Try
                     If IsNothing(pclCommand) Then
                         If _errMesGiven = False Then
                             errMessage = line & vbCrLf & ">>>       Command not recognized"
