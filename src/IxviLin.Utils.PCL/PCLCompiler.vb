@@ -2173,6 +2173,7 @@ Public Class PCLCompiler
         If IsNothing(lastInsertValue) OrElse Not TypeOf (lastInsertValue) Is PCLVariable Then
             strpleVariable = errStr & vbCrLf & ">>>       A IxviLin variable can be only be assigned to a PCL variable"
             WriteErrorToOutput(strpleVariable)
+            Return Nothing
         End If
         listParameters.Add(lastInsertValue)
         AddPCLVariable(lastInsertValue)
@@ -2349,6 +2350,7 @@ Public Class PCLCompiler
         If IsNothing(lastInsertValue) OrElse Not TypeOf (lastInsertValue) Is PCLVariable Then
             errStr = pclLine & vbCrLf & ">>>       Last processed function number can only be assigned to a PCL variable"
             WriteErrorToOutput(errStr)
+            Return Nothing
         End If
         listParameters.Add(lastInsertValue)
         AddPCLVariable(lastInsertValue)

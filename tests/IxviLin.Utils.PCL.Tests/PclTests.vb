@@ -73,10 +73,11 @@ Public Class PclTests
 
     <Fact>
     Public Sub Script_WithAnError_WritesErr_AndDoesNotRun()
-        Dim pcl As String = Run("x = 1", "print x", "y =", "x 2", "print x")
+        Dim pcl As String = Run("x = 1", "print x", "y =", "x 2", "getplevar 5 length", "print x")
 
         Assert.Contains("line 3: " & vbCrLf & "y =", File.ReadAllText(pcl & ".err"))
         Assert.Contains("Missing = sign", File.ReadAllText(pcl & ".err"))
+        Assert.DoesNotContain("System Error", File.ReadAllText(pcl & ".err"))
         Assert.False(File.Exists(pcl & ".log"))
     End Sub
 
