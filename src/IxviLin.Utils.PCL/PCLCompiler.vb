@@ -1697,11 +1697,11 @@ Public Class PCLCompiler
             msg = pclLine & vbCrLf & ">>>       The OPEN command only allows one (PathFile) parameter"
             WriteErrorToOutput(msg)
             Return Nothing
-        Else
+        ElseIf nkar > 0 Then ' SkipBlanks returns 0 when there is no argument
             pclLine = pclLine.Substring(nkar).Trim()
-            ' The last character is taken as the closing quote and replaced, so 'C:\p\a'
-            ' becomes 'C:\p\a.plex'. The test is case-sensitive.
-            If pclLine.EndsWith(".plex'") = False Then
+            ' For a quoted path the last character is taken as the closing quote and replaced,
+            ' so 'C:\p\a' becomes 'C:\p\a.plex'. The test is case-sensitive.
+            If pclLine.StartsWith("'") AndAlso pclLine.EndsWith(".plex'") = False Then
                 pclLine = pclLine.Substring(0, pclLine.Length - 1) & ".plex'"
             End If
             nkar = 0
@@ -1757,12 +1757,18 @@ Public Class PCLCompiler
         errStr = pclLine.Trim()
         nkar = SkipBlanks(pclLine, 1)
         Dim lenStr As Integer = pclLine.Length
+        ' SkipBlanks returns 0 when there is no argument.
+        If nkar <= 0 Then
+            msg = errStr & vbCrLf & ">>>       The SAVEAS command requires a Path\File name"
+            WriteErrorToOutput(msg)
+            Return Nothing
+        End If
 
         pclLine = pclLine.Substring(nkar).Trim()
         blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.saveas)
         lenStr = pclLine.Length
         ' Same extension rule as OPEN: 'C:\p\b' becomes 'C:\p\b.plex'.
-        If pclLine.EndsWith(".plex'") = False Then
+        If pclLine.StartsWith("'") AndAlso pclLine.EndsWith(".plex'") = False Then
             pclLine = pclLine.Substring(0, pclLine.Length - 1) & ".plex'"
         End If
         lastInsertValue = GetParameter(pclLine, nkar)

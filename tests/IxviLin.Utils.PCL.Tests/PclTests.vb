@@ -82,6 +82,18 @@ Public Class PclTests
     End Sub
 
     <Fact>
+    Public Sub OpenAndSaveAs_APathInAPclVariable_AreUsed_AndNoPathIsAnError()
+        Dim other As String = Project.Create(Path.Combine(_dir, "other.plex")).FullPath
+        Run("other = '" & other & "'", "open other")
+        Assert.Equal(other, _main.Project.FullPath)
+        Run("copy = '" & Path.Combine(_dir, "copy.plex") & "'", "saveas copy")
+        Assert.Equal(Path.Combine(_dir, "copy.plex"), _main.Project.FullPath)
+
+        Assert.Contains("requires a PathFile name", File.ReadAllText(Run("open") & ".err"))
+        Assert.Contains("requires a Path\File name", File.ReadAllText(Run("saveas") & ".err"))
+    End Sub
+
+    <Fact>
     Public Sub PleVariable_WithAt_ReadsTheProjectsUnit()
         Assert.Equal({"mm"}, File.ReadAllLines(Run("print @L_UNIT") & ".log"))
     End Sub
