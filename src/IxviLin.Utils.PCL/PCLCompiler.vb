@@ -3302,11 +3302,11 @@ Public Class PCLCompiler
     ''' <summary>
     ''' Keeps a sign after an E inside the token only when the text up to the next separator is
     ''' numeric. "1E-3 + x" ends at 4, keeping 1E-3. "LINE-1" also ends at 4, which leaves the
-    ''' '-' out of the name.
+    ''' '-' out of the name. A leading sign is kept the same way: "-5 x" ends at 2.
     ''' </summary>
     Private Function CheckEpower(pclLine As String, minPos As Integer, arrOperators As Char()) As Integer
         pclLine = pclLine.ToUpperInvariant()
-        If pclLine(minPos - 1) <> "E" Then Return minPos
+        If minPos > 0 AndAlso pclLine(minPos - 1) <> "E" Then Return minPos
         Dim valuePos As Integer
         valuePos = pclLine.IndexOfAny(arrOperators, minPos + 1)
         If valuePos < 0 Then valuePos = pclLine.Length

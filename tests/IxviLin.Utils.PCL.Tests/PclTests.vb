@@ -46,7 +46,7 @@ Public Class PclTests
     Public Sub Script_WithLoopsTablesAndPrint_RunsOnTheProject_AndLeavesLogAndTable()
         Dim pcl As String = Run("n = 0", "total = 0", "while n < 4", "  n = n + 1", "  total = total + n * 2", "endwhile",
                                 "if total > 10 then", "  print 'total ' total", "else", "  print 'small'", "endif",
-                                "print n", "message 'ran ' n", "addtablerow [Functions] row",
+                                "print n", "wait -1", "message 'ran ' n", "addtablerow [Functions] row",
                                 "[Functions(Code,row)] = 7", "[Functions(LongName,row)] = 'seven'",
                                 "x = [Functions(Code,row)] * 3", "print 'code ' x", "save", "close")
 
