@@ -830,6 +830,7 @@ Public Class PCLCompiler
         If IsNothing(lastInsertValue) OrElse (Not TypeOf (lastInsertValue) Is TableName) And Not TypeOf (lastInsertValue) Is PCLVariable Then
             msg = errStr & vbCrLf & ">>>       First parameter in DELTABLEROW command must be a Ple table name or a valid PCL variable"
             WriteErrorToOutput(msg)
+            Return Nothing
         Else
             listParameters.Add(lastInsertValue)
         End If
