@@ -626,7 +626,7 @@ Public Class PCLCompiler
         While nkar < lenStr
             pclLine = pclLine.Substring(nkar).Trim()
             nkar = 0
-            blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.concatenate)
+            If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.concatenate) Then blnValid = False
             lenStr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) OrElse Not TypeOf (lastInsertValue) Is ScalarParameter Then
@@ -1206,7 +1206,7 @@ Public Class PCLCompiler
         ' XLIMPORTTABLES yields a command with an empty table list.
         While nkar >= 1 And nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
-            blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.xlimporttables)
+            If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.xlimporttables) Then blnValid = False
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Or Not TypeOf (lastInsertValue) Is TableName Then
@@ -1419,7 +1419,7 @@ Public Class PCLCompiler
         While nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
             nkar = 0
-            blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.test)
+            If Not OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.test) Then blnValid = False
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Or Not TypeOf (lastInsertValue) Is TableName Then
@@ -1524,7 +1524,7 @@ Public Class PCLCompiler
         lenstr = pclLine.Length
         While nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
-            blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.print)
+            If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.print) Then blnValid = False
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Then
@@ -1561,7 +1561,7 @@ Public Class PCLCompiler
         ' the command word itself.
         While nkar >= 1 And nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
-            blnValid = OperatorAtIndexNotAllowed(pclLine, 0, CommandID.message)
+            If Not OperatorAtIndexNotAllowed(pclLine, 0, CommandID.message) Then blnValid = False
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Then
@@ -2534,7 +2534,7 @@ Public Class PCLCompiler
         While nkar < lenstr
             pclLine = pclLine.Substring(nkar).Trim()
             nkar = 0
-            blnValid = OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.open)
+            If Not OperatorAtIndexNotAllowed(pclLine, nkar, CommandID.open) Then blnValid = False
             lenstr = pclLine.Length
             lastInsertValue = GetParameter(pclLine, nkar)
             If IsNothing(lastInsertValue) Then

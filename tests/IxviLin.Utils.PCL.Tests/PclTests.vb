@@ -73,6 +73,7 @@ Public Class PclTests
 
     <Fact>
     Public Sub Script_WithAnError_WritesErr_AndDoesNotRun()
+        Assert.False(File.Exists(Run("print 'b'", "print [di_DIAM(NOSUCH)] 'a'") & ".log"))
         Assert.False(File.Exists(Run("print 'b'", "deltablerow [nosuch] 1") & ".log"))
         Dim pcl As String = Run("x = 1", "print x", "y =", "x 2", "getplevar 5 length", "print x")
 
